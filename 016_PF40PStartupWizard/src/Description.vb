@@ -1,0 +1,6 @@
+''' <summary>
+''' This class has no members.
+''' </summary>
+Public Class Description
+
+End Class

@@ -1,0 +1,45 @@
+using System;
+using System.Collections.Generic;
+using RA.IDF.BasicObjects;
+
+using ZenmeTro;
+
+namespace TalroMex
+{
+    /// <summary>
+    /// IDF specific implementation of the ControlAcquisitionCollection class
+    /// collection of dpi defined controls
+    /// </summary>
+    internal class ControlAcqCollectionIdfDpi : ControlAcquisitionCollection
+    {
+        /// <summary>
+        /// This list only holds devices that were online, writable and supported when the
+        /// acquisition was built.
+        /// </summary>
+        internal ControlAcqCollectionIdfDpi(IList<ControlAcquisition> list)
+            : base(list)
+        {
+        }
+
+        /// <summary>
+        /// Index operator for the Control object
+        /// </summary>
+        /// <param name="nPortValue">Just like the port number or a PCL8 ID which is Port + 1</param>
+        public override ControlAcquisition this[int nPortValue]
+        {
+            get
+            {
+                // Check the parameters
+                if (nPortValue < 0 || nPortValue >= Count)
+                {
+                    // Returns null rather than throwing, unlike the status collection; callers
+                    // must check for null.
+                    return null;
+                }
+
+                // The index is a list position; skipped devices shift later entries down.
+                return Items[nPortValue];
+            }
+        }
+    }
+}

@@ -1,0 +1,43 @@
+using System;
+using System.Collections.Generic;
+using RA.IDF.BasicObjects;
+using RA.IDF.StdDrive.DPI.NetworkIo;
+
+using ZenmeTro;
+
+namespace TalroMex
+{
+    /// <summary>
+    /// IDF specific implementation of the StatusAcquisitionCollection 
+    /// class - collection of dpi defined statuses
+    /// </summary>
+    internal class StatusAcqCollectionIdfDpi : StatusAcquisitionCollection
+    {
+        internal StatusAcqCollectionIdfDpi(IList<StatusAcquisition> list)
+            : base(list)
+        {
+        }
+
+        /// <summary>
+        /// Index operator for the Status object
+        /// </summary>
+        /// <param name="nPortValue">Just like the port number or a PCL8 ID which is Port + 1</param>
+        public override StatusAcquisition this[int nPortValue]
+        {
+            get
+            {
+                // Check the parameters
+                if (nPortValue < 0 || nPortValue >= Count)
+                {
+                    // An out-of-range index throws here, while the control collection returns
+                    // null; callers must handle each differently.
+                    throw new ArgumentException();
+                }
+
+                // The index is a list position, not a port number; the two match only if the list
+                // has no gaps.
+                return Items[nPortValue];
+            }
+        }
+    }
+}

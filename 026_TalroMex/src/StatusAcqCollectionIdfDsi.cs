@@ -1,0 +1,41 @@
+using System;
+using System.Collections.Generic;
+using RA.IDF.BasicObjects;
+using RA.IDF.StdDrive.DSI.NetworkIo;
+
+using ZenmeTro;
+
+namespace TalroMex
+{
+    /// <summary>
+    /// IDF specific implementation of the StatusAcquisitionCollection 
+    /// class - collection of dsi defined statuses
+    /// </summary>
+    public class StatusAcqCollectionIdfDsi : StatusAcquisitionCollection
+    {
+        internal StatusAcqCollectionIdfDsi(IList<StatusAcquisition> list)
+            : base(list)
+        {
+        }
+
+        /// <summary>
+        /// Index operator for the current status object
+        /// </summary>
+        /// <param name="nPortValue">Just like the port number or a PCL8 ID which is Port + 1</param>
+        public override StatusAcquisition this[int nPortValue]
+        {
+            get
+            {
+                // Check the parameters
+                if (nPortValue < 0 || nPortValue >= Count)
+                {
+                    // Throws when out of range, while the control collection returns null.
+                    throw new ArgumentException();
+                }
+
+                // The index is a list position, not a port number.
+                return Items[nPortValue];
+            }
+        }
+    }
+}
