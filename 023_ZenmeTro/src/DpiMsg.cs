@@ -1,3 +1,4 @@
+using DataEngineering.ParameterIndex;
 using System;
 
 /// <summary>

@@ -1,3 +1,4 @@
+using DataEngineering;
 using System;
 using System.Windows.Forms;
 using ZenmeTro;

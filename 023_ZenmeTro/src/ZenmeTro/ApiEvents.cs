@@ -1,3 +1,4 @@
+using DataEngineering;
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;

@@ -1,3 +1,4 @@
+using DataEngineering;
 using System;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
@@ -1054,7 +1055,7 @@ namespace ZenmeTro
 			public virtual int GetProtocol(out ProtocolFlags eProtocol)
 			{
 				// None is reported until a derived driver overrides this.
-				eProtocol=ProtocolFlags.None;
+				eProtocol=ProtocolFlags.NONE;
 				return 5;
 			}
 
@@ -1366,7 +1367,7 @@ namespace ZenmeTro
 				// True only when the mode equals ReadOnly exactly. Any other value reads as
 				// writable, including the enum default that eAccessMode holds until SetAccessMode
 				// is first called.
-				if (eAccessMode != AccessModes.ReadOnly)
+				if (eAccessMode != AccessModes.READ_ONLY)
 					return false;
 				else
 					return true;

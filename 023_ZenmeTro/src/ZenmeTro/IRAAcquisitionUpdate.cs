@@ -13,7 +13,7 @@ namespace ZenmeTro
 	/// This interface defines the properties and events for driving the Master Simulation Monitor.
 	/// </summary>
 	/// -----------------------------------------------------------------------------
-	public interface IRAAcquisitionUpdate
+	public interface IRAAcquisitionUpdate : IDisposable
 	{
 		/// <summary>
 		/// Read the acquisition parameters.

@@ -105,7 +105,7 @@ namespace ZenmeTro
         public int GetReferenceOrFeedBackInfo(out StructReferenceOrFeedBackInfo structRefenceFeedBackInfo)
         {
             int nResult = m_DeviceAccess.GetReferenceOrFeedBackInfo(PortNumber, out structRefenceFeedBackInfo);
-            ProtocolFlags protocol = ProtocolFlags.None;
+            ProtocolFlags protocol = ProtocolFlags.NONE;
             try
             {
                 if (nResult == DpiErrors.Okay)

@@ -9,6 +9,8 @@ using System.Windows.Forms;
 
 namespace ZenmeTro
 {
+    using DataEngineering;
+    using DataEngineering.ParameterIndex;
     [Serializable]
     [TypeConverter(typeof(Parameter_TypeConverter))]
     [DebuggerDisplay("pt {m_port}; par {m_number}; {Type}")]
@@ -256,6 +258,8 @@ namespace ZenmeTro
 }
 namespace ZenmeTro
 {
+    using DataEngineering;
+    using DataEngineering.ParameterIndex;
     [DebuggerStepThrough()]
     public class ThreadID
     {
@@ -313,6 +317,8 @@ namespace ZenmeTro
 }
 namespace ZenmeTro
 {
+    using DataEngineering;
+    using DataEngineering.ParameterIndex;
     public sealed class ThreadInvoker : IEquatable<ThreadInvoker>
     {
         private WeakReference<Thread> m_thread;
