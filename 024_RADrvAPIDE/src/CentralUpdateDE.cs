@@ -812,7 +812,7 @@ namespace RADrvAPIDE
             DateTime timeAtNextPass;
             int rc;
             string strunit = "";
-            ParameterID parser = new ParameterID(0, 0, ParameterType.Express);
+            ParameterID parser = new ParameterID(0, 0, ParameterType.Undefined);
 
             while (m_bContinueParameterThread)
             {

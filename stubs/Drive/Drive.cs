@@ -46,7 +46,7 @@ namespace DriveStub
         /// <summary>Header value, "" when absent.</summary>
         public string this[string key] { get { string s; return Info.TryGetValue(key, out s) ? s : ""; } }
 
-        public static string Folder { get { return Path.Combine(Path.GetDirectoryName(typeof(Drive).Assembly.Location), "drives"); } }
+        public static string Folder { get { return Path.Combine(Path.GetDirectoryName(new Uri(typeof(Drive).Assembly.CodeBase).LocalPath), "drives"); } }
         public static Drive[] All { get { lock (s_drives) return s_drives.ToArray(); } }
         public static Drive ByPort(int port) { return All.FirstOrDefault(d => d.Ports.Contains(port)); }
         public static Drive ByInstance(int instance) { return All.FirstOrDefault(d => d.Instance == instance); }
@@ -169,21 +169,28 @@ namespace DriveStub
             return Ok;
         }
 
+        /// <summary>Link source number, 0 when not linked (every parameter reads; only "l" parameters take a source).</summary>
         public int ReadLink(int number, out int source, char kind = 'p')
         {
             DriveParameter p = Find(number, kind);
             source = p == null ? 0 : p.Link;
-            return p == null ? UnknownParameter : p.Linkable ? Ok : NotSupported;
+            return p == null ? UnknownParameter : Ok;
         }
 
         public int WriteLink(int number, int source, char kind = 'p')
         {
             DriveParameter p = Find(number, kind);
             if (p == null) return UnknownParameter;
+            if (source == 0) { p.Link = 0; return Ok; }
             if (!p.Linkable) return NotSupported;
-            if (source != 0 && Find(source) == null) return OutOfRange;
+            if (Find(source) == null) return OutOfRange;
             p.Link = source;
             return Ok;
+        }
+
+        public string StatusText
+        {
+            get { int s = Status; return (s & 0x80) != 0 ? "Faulted" : (s & 2) != 0 ? "Running" : "Stopped"; }
         }
 
         /// <summary>Common logic command bits: 1 stop, 2 start, 4 jog, 8 clear fault, 0x10 forward, 0x20 reverse.

@@ -69,15 +69,15 @@ namespace DriveStub
             return v >= Number_(Min) && v <= Number_(Max);
         }
 
-        /// <summary>Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units.</summary>
-        public string ToEngineering(int raw)
+        /// <summary>Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>
+        public string ToEngineering(int raw, IFormatProvider format = null)
         {
             double v = Float ? Number_(raw) : (Number_(raw) + Offset) * Multiplier * Base / (Divisor * Math.Pow(10, Decimals));
-            return v.ToString("F" + Decimals, CultureInfo.CurrentCulture);
+            return v.ToString("F" + Decimals, format ?? CultureInfo.CurrentCulture);
         }
 
         /// <summary>Converts an engineering string (a number, or one of the enum texts) back to raw.</summary>
-        public bool FromEngineering(string text, out int raw)
+        public bool FromEngineering(string text, out int raw, IFormatProvider format = null)
         {
             raw = 0;
             text = (text ?? "").Trim();
@@ -85,7 +85,7 @@ namespace DriveStub
             int e = Array.IndexOf(EnumTexts, text);
             if (e >= 0 && !BitEnum) { raw = e; return true; }
             double v;
-            if (!double.TryParse(text, NumberStyles.Float, CultureInfo.CurrentCulture, out v)) return false;
+            if (!double.TryParse(text, NumberStyles.Float, format ?? CultureInfo.CurrentCulture, out v)) return false;
             if (Float) { raw = FloatBits((float)v); return true; }
             double r = Math.Round(v * Divisor * Math.Pow(10, Decimals) / (Multiplier * Base) - Offset);
             raw = Unsigned ? (int)(uint)r : (int)r;

@@ -855,6 +855,14 @@ namespace ZenmeTro
      /// <remarks>
      /// bCurrentNodeConnection not used by LabVIEW and may be removed in future releases..
      /// </remarks>
+	   /// <summary>
+	   /// Names the kind of device access, e.g. for thread names.
+	   /// </summary>
+	   public virtual string GetDeviceType()
+	   {
+	     return GetType().Name;
+	   }
+
 	   public virtual int GetPortDeviceType(int nPortValue, out bool bCurrentNodeConnection, 
        out bool bHasRealPort, out bool bHasVirtualPort)
      {

@@ -28,7 +28,11 @@ namespace ZenmeTro
 		DriveExplorer = 1,
 		DriveTools = 2,
 		RSLogix5000 = 3,
-		ConfigReductionWin32 = 5
+		ConfigReductionWin32 = 5,
+		/// <summary>Premier integration clients (016 leaves its motor-running pages out for them in multi-drive mode).</summary>
+		ACPremierDI = 6,
+		ACPremierIPDT = 7,
+		ACPremierSI = 8
 	}
 
 	public enum AccessModes
