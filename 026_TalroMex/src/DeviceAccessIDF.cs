@@ -10,7 +10,7 @@ namespace TalroMex
     /// Implements the RA.RADrvAPI interface for IDF modules.
     /// </summary>
     [Serializable]
-    public class DeviceAccessIDF : ZenmeTro.DeviceAccess
+    public abstract class DeviceAccessIDF : ZenmeTro.DeviceAccess
     {
         /// <summary>
         /// Generic "RADSDK_SUCCESS" value.  
@@ -298,7 +298,7 @@ namespace TalroMex
             // These port-and-number overloads are sealed. They always build a standard-type
             // parameter ID and pass it to the ID-based overload, which is where variants change
             // behavior.
-            return ConvertParameterInternalValueToEngineer(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), nParameterValue, out strParameterEngineerValue);
+            return ConvertParameterInternalValueToEngineer(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), nParameterValue, out strParameterEngineerValue);
         }
 
         /// <summary>
@@ -311,7 +311,7 @@ namespace TalroMex
         /// <returns>If the function succeeds the return value is 0.  If the function fails, the return value is not 0.</returns>
         public sealed override int ConvertParameterEngineerValueStringToInternal(int nPortValue, int nParameterNumber, string strParameterEngineerValue, out int nParameterValue)
         {
-            return ConvertParameterEngineerValueStringToInternal(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), strParameterEngineerValue, out nParameterValue);
+            return ConvertParameterEngineerValueStringToInternal(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), strParameterEngineerValue, out nParameterValue);
         }
 
         /// <summary>
@@ -323,7 +323,7 @@ namespace TalroMex
         /// <returns>If the function succeeds the return value is 0.  If the function fails, the return value is not 0.</returns>
         public sealed override int GetParameterValue(int nPortValue, int nParameterNumber, out int nParameterValue)
         {
-            return GetParameterValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), out nParameterValue);
+            return GetParameterValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), out nParameterValue);
         }
 
         /// <summary>
@@ -343,7 +343,7 @@ namespace TalroMex
         /// </returns>
         public sealed override int SetParameterValue(int nPortValue, int nParameterNumber, int nParameterValue)
         {
-            return SetParameterValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), nParameterValue);
+            return SetParameterValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), nParameterValue);
         }
 
         /// <summary>
@@ -355,7 +355,7 @@ namespace TalroMex
         /// <returns>If the function succeeds the return value is 0.  If the function fails, the return value is not 0.</returns>
         public sealed override int GetParameterEngineerValueString(int nPortValue, int nParameterNumber, out string strParameterEngineerValue)
         {
-            return GetParameterEngineerValueString(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), out strParameterEngineerValue);
+            return GetParameterEngineerValueString(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), out strParameterEngineerValue);
         }
 
         /// <summary>
@@ -367,7 +367,7 @@ namespace TalroMex
         /// <returns>If the function succeeds the return value is 0.  If the function fails, the return value is not 0.</returns>
         public sealed override int SetParameterEngineerValueString(int nPortValue, int nParameterNumber, string strParameterEngineerValue)
         {
-            return SetParameterEngineerValueString(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), strParameterEngineerValue);
+            return SetParameterEngineerValueString(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), strParameterEngineerValue);
         }
 
         #endregion Parameter APIs
@@ -408,7 +408,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetEnumText(int nPortValue, int nParameterNumber, int nEnumValue, out string strEnumText)
         {
-            return GetEnumText(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), nEnumValue, out strEnumText);
+            return GetEnumText(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), nEnumValue, out strEnumText);
         }
 
         /// <summary>
@@ -419,7 +419,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetFileCount(int nPortValue, out int nFileCount)
         {
-            return GetFileCount(nPortValue, ParameterType.Standard, out nFileCount);
+            return GetFileCount(nPortValue, ParameterType.RealParameter, out nFileCount);
         }
 
         /// <summary>
@@ -431,7 +431,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetFileName(int nPortValue, int nFileNumber, out string strFileName)
         {
-            return GetFileName(nPortValue, ParameterType.Standard, nFileNumber, out strFileName);
+            return GetFileName(nPortValue, ParameterType.RealParameter, nFileNumber, out strFileName);
         }
 
         /// <summary>
@@ -443,7 +443,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetFullParameterDescription(int nPortValue, int nParameterNumber, out structFullParameterInfo structFullParameter)
         {
-            return GetFullParameterDescription(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), out structFullParameter);
+            return GetFullParameterDescription(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), out structFullParameter);
         }
 
         /// <summary>
@@ -455,7 +455,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetGroupCount(int nPortValue, int nFileNumber, out int nGroupCount)
         {
-            return GetGroupCount(nPortValue, ParameterType.Standard, nFileNumber, out nGroupCount);
+            return GetGroupCount(nPortValue, ParameterType.RealParameter, nFileNumber, out nGroupCount);
         }
 
         /// <summary>
@@ -468,7 +468,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetGroupName(int nPortValue, int nFileNumber, int nGroupNumber, out string strGroupName)
         {
-            return GetGroupName(nPortValue, ParameterType.Standard, nFileNumber, nGroupNumber, out strGroupName);
+            return GetGroupName(nPortValue, ParameterType.RealParameter, nFileNumber, nGroupNumber, out strGroupName);
         }
 
         /// <summary>
@@ -483,7 +483,7 @@ namespace TalroMex
 
             // The number is taken even when the call fails, so on failure the out value comes from
             // whatever ID was returned.
-            int result = GetLastParameterNumber(nPortValue, ParameterType.Standard, out trueLastValidParameter);
+            int result = GetLastParameterNumber(nPortValue, ParameterType.RealParameter, out trueLastValidParameter);
 
             nParameterNumber = trueLastValidParameter.Number;
 
@@ -516,7 +516,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetParameterFormulaLinks(int nPortValue, int nParameterNumber, out int nMultiplierLink, out int nDivisorLink, out int nBaseLink, out int nOffsetLink)
         {
-            return GetParameterFormulaLinks(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), out nMultiplierLink, out nDivisorLink, out nBaseLink, out nOffsetLink);
+            return GetParameterFormulaLinks(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), out nMultiplierLink, out nDivisorLink, out nBaseLink, out nOffsetLink);
         }
 
         /// <summary>
@@ -528,7 +528,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int GetParameterLinkValue(int nPortValue, int nParameterNumber, out int nLinkValue)
         {
-            return GetParameterLinkValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), out nLinkValue);
+            return GetParameterLinkValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), out nLinkValue);
         }
 
         /// <summary>
@@ -589,7 +589,7 @@ namespace TalroMex
         /// <returns>"RADSDK_SUCCESS" on success, else returns the underlying "Communication Return Value."</returns>
         public sealed override int SetParameterLinkValue(int nPortValue, int nParameterNumber, int nSinkValue)
         {
-            return SetParameterLinkValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.Standard), nSinkValue);
+            return SetParameterLinkValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), nSinkValue);
         }
 
         /// <summary>

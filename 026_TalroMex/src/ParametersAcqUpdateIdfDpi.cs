@@ -127,7 +127,7 @@ namespace TalroMex
             TimedUpdates.UpdateInterval = new TimeSpan(0, 0, 0, 0, UpdateRate);
 
             // Choose the callback mode by priority
-            if (Priority == UpdatePriority.UpdateHighPriority)
+            if (Priority == UpdatePriority.High)
             {
                 // High priority: a callback on every change, with data that may change while it is
                 // being read.

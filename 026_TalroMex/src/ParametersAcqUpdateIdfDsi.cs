@@ -112,7 +112,7 @@ namespace TalroMex
             TimedUpdates.UpdateInterval = new TimeSpan(0, 0, 0, 0, UpdateRate);
 
             // Choose the callback mode by priority
-            if (Priority == UpdatePriority.UpdateHighPriority)
+            if (Priority == UpdatePriority.High)
             {
                 // High priority: immediate callbacks on data that may change while read.
                 TimedUpdates.CallbackData = CallbackData.SafeToUseButChanging;
