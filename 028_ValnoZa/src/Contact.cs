@@ -3,11 +3,15 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.ComponentModel;
 using System.Diagnostics;
-using LanviNixAPI;
+using ZenmeTro;
 using My.Resources;
 
 namespace ValnoZa
 {
+// Events as delegates, a thread safe way of triggering events; also used by Diagram and LinkParameter.
+internal delegate void SetSize_del(Control c, Size s);
+internal delegate void SetLocation_del(Control c, Point p);
+
 /// <summary>
 /// Diagram control for one relay contact; the document supplies state, this class only lays out,
 /// paints and forwards clicks.
@@ -475,10 +479,6 @@ public class Contact : Control, IDiagramControl
         UpdateColor();
     }
 
-    #region "Events as delegates, a thread safe way of triggering events"
-    private delegate void SetSize_del(Control c, Size s);
-    private delegate void SetLocation_del(Control c, Point p);
-    #endregion
     #endregion
 
     #region "Utility functions"

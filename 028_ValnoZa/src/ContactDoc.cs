@@ -212,7 +212,7 @@ namespace ValnoZa
 
             // The parameter number comes from data base.Deserialize has already read, so this has
             // to follow that call.
-            DefaultParameter = new ParameterID(DiagramDocOwner.Port, m_DDO_ParameterNumber, ParameterType.Configuration);
+            DefaultParameter = new ParameterID(DiagramDocOwner.Port, m_DDO_ParameterNumber, ParameterType.RealParameter);
 
             // The contact is anchored at the center of its stored rectangle, e.g. left 10, right
             // 30, top 20, bottom 40 gives (20, 30).

@@ -131,9 +131,6 @@ namespace ValnoZa
             }
         }
 
-        [DllImport("USER32.dll")]
-        static extern IntPtr SendMessage(IntPtr hWnd, int msg, int wp, int lp);
-
         [SecurityPermission(SecurityAction.LinkDemand, Flags = SecurityPermissionFlag.UnmanagedCode)]
         protected override void WndProc(ref Message m)
         {
@@ -147,7 +144,7 @@ namespace ValnoZa
                 if (null != Parent && Parent.IsHandleCreated)
                 {
                     Parent.Focus();
-                    SendMessage(Parent.Handle, m.Msg, m.WParam.ToInt32(), m.LParam.ToInt32());
+                    Parent.WindowTarget.OnMessage(ref m);
                 }
             }
             else

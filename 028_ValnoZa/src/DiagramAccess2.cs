@@ -17,13 +17,6 @@ namespace ValnoZa
     {
         public const string Namespace = "ValnoZa";
 
-        [DllImport("ole32.dll")]
-        public static extern int StgIsStorageFile([MarshalAs(UnmanagedType.LPWStr)] string pwcsName);
-
-        [DllImport("ole32.dll")]
-        public static extern int StgOpenStorage([MarshalAs(UnmanagedType.LPWStr)] string pwcsName,
-            MyIStorage pstgPriority, STGM grfMode, IntPtr snbExclude, uint reserved, out MyIStorage ppstgOpen);
-
         private DeviceAccess DeviceAccessObj;
 
         private int m_Brand;
@@ -260,9 +253,9 @@ namespace ValnoZa
         public DiagramTreeNode CreateDiagrams(DiagramSet diagramSet, DiagramRootID key, ThreadID mainThreadId)
         {
             DiagramTreeNode diagramTreeRoot = null;
-            MyIStorage pIRootStorage = null;
-            MyIStorage diagramFileStorage = null;  //dds container
-            MyIStream diagramCache = null;
+            OpenMcdf.RootStorage pIRootStorage = null;
+            OpenMcdf.Storage diagramFileStorage = null;  //dds container
+            OpenMcdf.CfbStream diagramCache = null;
             try
             {
                 // DiagramExists also sets m_ExactDiagramPath and m_DiagramName, so it must run
@@ -271,31 +264,24 @@ namespace ValnoZa
                     return null;
                 if (string.IsNullOrEmpty(this.m_DiagramName))
                     return null;
-                // StgIsStorageFile returns 0 (S_OK) only for a compound file. Any other result
-                // skips the open.
-                if (StgIsStorageFile(this.m_ExactDiagramPath) != 0)
-                    return null;
                 if (diagramSet.CancelDiagramAdd)
                     return null;
                 // Opens the file, then the sub-storage named after the file, then its
                 // DeviceDiagramSet stream. The cancel flag is checked between steps so a cancelled
-                // add stops early. The finally block releases whatever was opened.
-                if (StgOpenStorage(this.m_ExactDiagramPath, null, STGM.TRANSACTED | STGM.SHARE_DENY_WRITE, IntPtr.Zero, 0, out pIRootStorage) != 0 ||
-                    pIRootStorage == null)
-                {
-                    return null;
-                }
+                // add stops early. The finally block releases whatever was opened. A file that is
+                // not a compound file throws here and gives no diagrams.
+                pIRootStorage = OpenMcdf.RootStorage.OpenRead(this.m_ExactDiagramPath);
 
                 if (diagramSet.CancelDiagramAdd)
                     return null;
-                if (pIRootStorage.OpenStorage(this.m_DiagramName, null, STGM.SHARE_EXCLUSIVE, IntPtr.Zero, 0, out diagramFileStorage) != 0 ||
+                if (!pIRootStorage.TryOpenStorage(this.m_DiagramName, out diagramFileStorage) ||
                     diagramFileStorage == null)
                 {
                     return null;
                 }
                 if (diagramSet.CancelDiagramAdd)
                     return null;
-                if (diagramFileStorage.OpenStream("DeviceDiagramSet", IntPtr.Zero, STGM.SHARE_EXCLUSIVE, 0, out diagramCache) != 0 ||
+                if (!diagramFileStorage.TryOpenStream("DeviceDiagramSet", out diagramCache) ||
                    diagramCache == null)
                 {
                     return null;
@@ -303,8 +289,7 @@ namespace ValnoZa
                 if (diagramSet.CancelDiagramAdd)
                     return null;
 
-                var stream = new ComStream(diagramCache);
-                var reader = new BinaryReader(stream, Encoding.Unicode);
+                var reader = new BinaryReader(diagramCache, Encoding.Unicode);
                 this.m_DeviceDiagramSetVersion = reader.ReadInt32();
                 // Only set versions 1 to 4 are understood. Version 1 has an extra string that must
                 // be consumed before the fields that follow.
@@ -356,11 +341,9 @@ namespace ValnoZa
             finally
             {
                 if (diagramCache != null)
-                    Marshal.ReleaseComObject(diagramCache);
-                if (diagramFileStorage != null)
-                    Marshal.ReleaseComObject(diagramFileStorage);
+                    diagramCache.Dispose();
                 if (pIRootStorage != null)
-                    Marshal.ReleaseComObject(pIRootStorage);
+                    pIRootStorage.Dispose();
             }
 
             return diagramTreeRoot;
@@ -389,129 +372,6 @@ namespace ValnoZa
         public int DrawDocVersion { get { return this.m_DrawDocVersion; } }
         public int DeviceDiagramSetVersion { get { return this.m_DeviceDiagramSetVersion; } }
 
-        /// <summary>
-        /// Wraps a COM IStream as a .NET Stream for BinaryReader. Only offset 0 is supported in
-        /// Read and Write, because the buffer is passed to the COM call as is.
-        /// </summary>
-        public class ComStream : Stream
-        {
-            private MyIStream originalStream;
-
-            public ComStream(MyIStream stream)
-            {
-                if (stream != null)
-                    this.originalStream = stream;
-                else throw new ArgumentNullException("stream");
-            }
-
-            protected override void Dispose(bool disposing)
-            {
-                base.Dispose(disposing);
-                if (disposing)
-                {
-                    // Close releases the COM stream, so this wrapper owns the stream it was given.
-                    this.Close();
-                }
-            }
-
-            public MyIStream UnderlyingStream
-            {
-                get
-                {
-                    return this.originalStream;
-                }
-            }
-
-            public override int Read(byte[] buffer, int offset, int count)
-            {
-                if (this.originalStream == null)
-                    throw new ObjectDisposedException("originalStream");
-                if (offset != 0)
-                    throw new NotSupportedException();
-                uint _read;
-                // The count is passed as the number of bytes to read into the buffer starting at
-                // index 0. The return value is the number of bytes actually read, which is less at
-                // the end of the stream.
-                this.originalStream.Read(buffer, (uint)count, out _read);
-                return (int)_read;
-            }
-
-            public override void Write(byte[] buffer, int offset, int count)
-            {
-                if (this.originalStream == null)
-                    throw new ObjectDisposedException("originalStream");
-                if (offset != 0)
-                    throw new NotSupportedException();
-                var nb = (uint)count;
-                this.originalStream.Write(buffer, nb, out uint _written);
-            }
-
-            public override long Seek(long offset, SeekOrigin origin)
-            {
-                if (this.originalStream == null)
-                    throw new ObjectDisposedException("originalStream");
-                long pos = offset;
-                this.originalStream.Seek(pos, (uint)origin, out ulong _pos2);
-                return (long)_pos2;
-            }
-
-            public override long Length
-            {
-                get
-                {
-                    if (this.originalStream == null)
-                        throw new ObjectDisposedException("originalStream");
-                    var stats = default(System.Runtime.InteropServices.ComTypes.STATSTG); // out
-                    // Flag 0x1 (STATFLAG_NONAME) skips getting the element name, which would
-                    // otherwise need to be freed.
-                    this.originalStream.Stat(out stats, 0x1);
-                    return stats.cbSize;
-                }
-            }
-
-            public override long Position
-            {
-                get { return this.Seek(0, SeekOrigin.Current); }
-                set { this.Seek(value, SeekOrigin.Begin); }
-            }
-
-            public override void SetLength(long value)
-            {
-                if (this.originalStream == null)
-                    throw new ObjectDisposedException("originalStream");
-                this.originalStream.SetSize((ulong)value);
-            }
-
-            public override void Close()
-            {
-                if (this.originalStream != null)
-                {
-                    Marshal.ReleaseComObject(this.originalStream);
-                    this.originalStream = null;
-                    GC.SuppressFinalize(this);
-                }
-            }
-
-            public override void Flush()
-            {
-                this.originalStream.Commit(0);
-            }
-
-            public override bool CanRead
-            {
-                get { return true; }
-            }
-
-            public override bool CanWrite
-            {
-                get { return true; }
-            }
-
-            public override bool CanSeek
-            {
-                get { return true; }
-            }
-        }  //class ComStream
     }  //class DiagramAccess2
 
     /// <summary>

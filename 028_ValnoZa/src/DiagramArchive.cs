@@ -1,4 +1,4 @@
-using LanviNixAPI ;
+using ZenmeTro;
 using System.Diagnostics ;
 
 namespace ValnoZa

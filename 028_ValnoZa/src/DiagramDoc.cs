@@ -14,15 +14,9 @@ using System.Runtime.Serialization.Formatters.Binary;
 using System.Xml.Serialization;
 using System.Xml.Schema;
 
-using ValnoZa.Serialize;
-using ValnoZa.ControlDesigners;
-using ValnoZa.ParameterAccess;
-using ValnoZa.Color2;
 
-using RADrvAPI.ParameterAccess;
 
 using System.Drawing.Imaging;
-using ValnoZa.Configuration;
 
 using System.Security;
 
@@ -96,7 +90,7 @@ namespace ValnoZa
         /// picks the sub-storage to open. If that sub-storage cannot be opened, the constructor
         /// throws.
         /// </summary>
-        internal DiagramDoc(DiagramSet diagramSet, DeviceAccess deviceAccess, int port, BinaryReader reader, MyIStorage storageDDS, DiagramAccess2 diagramAccess)
+        internal DiagramDoc(DiagramSet diagramSet, DeviceAccess deviceAccess, int port, BinaryReader reader, OpenMcdf.Storage storageDDS, DiagramAccess2 diagramAccess)
         {
             m_nPort = port;
             m_DiagramSet = diagramSet;
@@ -107,14 +101,12 @@ namespace ValnoZa
             m_DiagramID = new DiagramID(m_DeviceAccess, m_nPort, reader.ReadInt32());
             m_nDiagram = m_DiagramID.Diagram;
 
-            MyIStorage newStg;
+            OpenMcdf.Storage newStg;
 
             if (
                 (
-                    storageDDS.OpenStorage(
-                        this.DiagramName,
-                        null, STGM.SHARE_EXCLUSIVE, System.IntPtr.Zero, (int)0u, out newStg)
-                        != 0 ||
+                    !storageDDS.TryOpenStorage(
+                        this.DiagramName, out newStg) ||
                         newStg == null
                         )
                         ) 
@@ -122,24 +114,24 @@ namespace ValnoZa
                 throw new Exception(); 
             }
 
-			MyIStream pstmDrawDoc = null;
-			MyIStream pstmChart = null; 
-			DiagramAccess2.ComStream stm = null;
+			OpenMcdf.CfbStream pstmDrawDoc = null;
+			OpenMcdf.CfbStream pstmChart = null; 
+			Stream stm = null;
 
             try
             {
 
                 // Each cancel check returns early and leaves the diagram partly loaded. The
-                // finally block still releases every COM object opened so far.
+                // finally block still closes every stream opened so far.
                 if (DiagramSet.CancelDiagramAdd) { return; }
 
                 
 
-                if ((newStg.OpenStream("BkImage", System.IntPtr.Zero, STGM.SHARE_EXCLUSIVE, 0, out pstmDrawDoc)) == 0)
+                if (newStg.TryOpenStream("BkImage", out pstmDrawDoc))
                 {
                     if (pstmDrawDoc != null)
                     {
-                        using (stm = new DiagramAccess2.ComStream(pstmDrawDoc))
+                        using (stm = pstmDrawDoc)
                         {
                             SetBackgroundImage(stm);
                         }
@@ -160,7 +152,7 @@ namespace ValnoZa
 
 
                 
-                if (newStg.OpenStream("Data", System.IntPtr.Zero, STGM.SHARE_EXCLUSIVE, 0, out pstmChart) != 0 || pstmChart == null)
+                if (!newStg.TryOpenStream("Data", out pstmChart) || pstmChart == null)
                 {
 
 
@@ -169,7 +161,7 @@ namespace ValnoZa
 
                 if (DiagramSet.CancelDiagramAdd) { return; }
 
-                 stm = new DiagramAccess2.ComStream(pstmChart);
+                 stm = pstmChart;
                 BinaryReader reader1 = new BinaryReader(stm);
 
                 // The fields below must be read in this exact order, even the ones whose values
@@ -210,7 +202,7 @@ namespace ValnoZa
                 byte lineColorType = reader1.ReadByte();
                 byte bkColorType = reader1.ReadByte();
 
-                ColorStruct lineColor = MfcSerializeHelpers.ReadColor(reader1);
+                System.Drawing.Color lineColor = MfcSerializeHelpers.ReadColor(reader1);
 
                 if (DiagramSet.CancelDiagramAdd) { return; }
 
@@ -287,13 +279,10 @@ namespace ValnoZa
 			finally {
                 if (stm != null) stm.Dispose();
 				if (pstmDrawDoc != null) {
-					Marshal.ReleaseComObject((object)pstmDrawDoc);
+					pstmDrawDoc.Dispose();
 				}
 				if (pstmChart != null) {
-					Marshal.ReleaseComObject((object)pstmChart);
-				}
-				if (newStg != null) {
-					Marshal.ReleaseComObject((object)newStg);
+					pstmChart.Dispose();
 				}
 			}
 

@@ -3,7 +3,7 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Threading;
 using System.Diagnostics;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace ValnoZa
 {

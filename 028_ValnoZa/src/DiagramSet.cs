@@ -278,7 +278,7 @@ namespace ValnoZa
             {
                 m_SelectedDiagramDoc.HandleUpdates = true;
                 if (m_SelectedDiagramDoc.AcquisitionUpdate != null)
-                    m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Medium);
+                    m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Normal);
             }
 
             LanviNixAPI.DiagramSetEventArgs d = new LanviNixAPI.DiagramSetEventArgs(selectedDoc);
@@ -395,7 +395,7 @@ namespace ValnoZa
                     if (bUpdateParameters)
                     {
                         if(m_SelectedDiagramDoc.AcquisitionUpdate != null)
-                            m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Medium);
+                            m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Normal);
                     }
                     else
                         m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StopUpdates();

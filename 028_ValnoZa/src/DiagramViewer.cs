@@ -8,7 +8,7 @@ using System.Threading;
 using System.Windows.Forms;
 using System.ComponentModel.Design;
 
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace ValnoZa
 {

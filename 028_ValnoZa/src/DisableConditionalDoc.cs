@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace ValnoZa
 {
@@ -60,7 +60,7 @@ namespace ValnoZa
         /// Number 0 marks the unshown parameter, which is used whenever no condition applies or
         /// values are missing.
         /// </summary>
-        private ParameterID m_UnshownParameter = new ParameterID(0, 0, ParameterType.GlobalParameter);
+        private ParameterID m_UnshownParameter = new ParameterID(0, 0, ParameterType.RealParameter);
         private ParameterID m_InternalShownParameter = new ParameterID();
         private List<ParameterID> m_ParamUpdateList = new List<ParameterID>();
         private Dictionary<ParameterID, ParameterValue_ID> m_LastReadParamValues = new Dictionary<ParameterID, ParameterValue_ID>();
@@ -175,16 +175,16 @@ namespace ValnoZa
             {
                 lstChecks = new List<ConditionalCheck>();
                 lstChecks.Add(new ConditionalCheck(new ParameterID(DiagramDocOwner.Port,
-                    scc.m_nConditionalParm[0], ParameterType.GlobalParameter),
+                    scc.m_nConditionalParm[0], ParameterType.RealParameter),
                     scc.m_CondBitNum[0], scc.m_CondValues[0] != 0));
                 lstChecks.Add(new ConditionalCheck(new ParameterID(DiagramDocOwner.Port,
-                    scc.m_nConditionalParm[1], ParameterType.GlobalParameter),
+                    scc.m_nConditionalParm[1], ParameterType.RealParameter),
                     scc.m_CondBitNum[1], scc.m_CondValues[1] != 0));
                 lstChecks.Add(new ConditionalCheck(new ParameterID(DiagramDocOwner.Port,
-                    scc.m_nConditionalParm[2], ParameterType.GlobalParameter),
+                    scc.m_nConditionalParm[2], ParameterType.RealParameter),
                     scc.m_CondBitNum[2], scc.m_CondValues[2] != 0));
                 m_ConditionalInfo.Add(new ConditionalInfo(scc.m_bSelected, new ParameterID(
-                    DiagramDocOwner.Port, scc.m_nDisplayParm, ParameterType.GlobalParameter),
+                    DiagramDocOwner.Port, scc.m_nDisplayParm, ParameterType.RealParameter),
                     lstChecks));
             }
 

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using System.Windows.Forms.VisualStyles;
 using System.Drawing.Drawing2D;
 using System.Diagnostics;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace ValnoZa
 {

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using LanviNixAPI;
+using ZenmeTro;
 using System.IO;
 
 namespace ValnoZa
@@ -78,7 +78,7 @@ namespace ValnoZa
             base.Deserialize(archive, reader);
 
             //Need to shadow Defalt parameter
-            DefaultParameter = new ParameterID(DiagramDocOwner.Port, m_DDO_ParameterNumber, ParameterType.Unit);
+            DefaultParameter = new ParameterID(DiagramDocOwner.Port, m_DDO_ParameterNumber, ParameterType.RealParameter);
 
             // The flag and mode are written to the fields directly, so no change event is raised
             // for them. The display bit goes through its property and raises the event if it

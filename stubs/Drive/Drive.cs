@@ -1,7 +1,7 @@
 // Stand-in for a real drive: an in-memory drive built from a plain text description file
 // (drives/<family>.txt). Header lines "key: value" give the identity (port, vendor, brand, family,
 // config, custom, customrev, revision, product, online ...), "generic: class instance attribute hexbytes"
-// seeds a device object; every other line is a parameter (see DriveParameter.cs). Writes are stored
+// seeds a device object, "include: family" reads that description in its place; every other line is a parameter (see DriveParameter.cs). Writes are stored
 // and read back, logic command and reference drive the status and feedback words.
 using System;
 using System.Collections.Generic;
@@ -18,7 +18,7 @@ namespace DriveStub
         public int Number, Value;
     }
 
-    public class Drive
+    public partial class Drive
     {
         public const int Ok = 0, UnknownParameter = 2, OutOfRange = 3, ReadOnly = 4, NotSupported = 5;
 
@@ -57,7 +57,7 @@ namespace DriveStub
         {
             string path = File.Exists(pathOrName) ? pathOrName : Path.Combine(Folder, pathOrName + ".txt");
             var d = new Drive();
-            foreach (string raw in File.ReadAllLines(path))
+            foreach (string raw in Lines(path))
             {
                 string line = raw.Trim();
                 if (line == "" || line.StartsWith("#")) continue;
@@ -81,6 +81,13 @@ namespace DriveStub
                 s_drives.Add(d);
             }
             return d;
+        }
+
+        /// <summary>The description's lines, each "include: family" line replaced by that description's lines.</summary>
+        static IEnumerable<string> Lines(string path)
+        {
+            return File.ReadAllLines(path).SelectMany(l => l.StartsWith("include:")
+                ? Lines(Path.Combine(Path.GetDirectoryName(path), l.Substring(8).Trim() + ".txt")) : new[] { l });
         }
 
         void Header(string key, string value)
@@ -149,14 +156,26 @@ namespace DriveStub
             return p == null ? UnknownParameter : Ok;
         }
 
-        /// <summary>Writes a raw value: unknown, read-only and out-of-range writes are refused.</summary>
+        /// <summary>Writes a raw value: unknown, read-only and out-of-range writes are refused, and so are writes a
+        /// password lock holds back ("key=N": only while parameter N holds its "secret="; "lockedby=N": not while N is nonzero).</summary>
         public int Write(int number, int value, char kind = 'p')
         {
             DriveParameter p = Find(number, kind);
             if (p == null) return UnknownParameter;
-            if (!p.Writable) return ReadOnly;
+            if (!p.Writable || Locked(p)) return ReadOnly;
             if (!p.InRange(value)) return OutOfRange;
-            return Set(p, value);
+            Set(p, value);
+            Written(p);
+            return Ok;
+        }
+
+        bool Locked(DriveParameter p)
+        {
+            string n, secret;
+            DriveParameter k;
+            if (p.Extras.TryGetValue("lockedby", out n) && (k = Find(ParseInt(n))) != null && k.Value != 0) return true;
+            return p.Extras.TryGetValue("key", out n)
+                && ((k = Find(ParseInt(n))) == null || !k.Extras.TryGetValue("secret", out secret) || ParseInt(secret) != k.Value);
         }
 
         /// <summary>Sets a value as the drive itself would (no writable or range check), e.g. an output that changes.</summary>
@@ -212,6 +231,7 @@ namespace DriveStub
                 Feedback = (s & 2) != 0 ? reference : 0;
                 if ((Status ^ Feedback) == old) return;
             }
+            StatusSet();
             if (StatusChanged != null) StatusChanged(this, EventArgs.Empty);
         }
 

@@ -69,9 +69,10 @@ namespace DriveStub
             return v >= Number_(Min) && v <= Number_(Max);
         }
 
-        /// <summary>Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>
+        /// <summary>Bit enums read as one 0/1 digit per bit, the lowest last. Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>
         public string ToEngineering(int raw, IFormatProvider format = null)
         {
+            if (BitEnum) return Convert.ToString(raw, 2).PadLeft(Math.Max(EnumTexts.Length, 1), '0');
             double v = Float ? Number_(raw) : (Number_(raw) + Offset) * Multiplier * Base / (Divisor * Math.Pow(10, Decimals));
             return v.ToString("F" + Decimals, format ?? CultureInfo.CurrentCulture);
         }
@@ -84,6 +85,7 @@ namespace DriveStub
             if (Units != "" && text.EndsWith(Units)) text = text.Substring(0, text.Length - Units.Length).Trim();
             int e = Array.IndexOf(EnumTexts, text);
             if (e >= 0 && !BitEnum) { raw = e; return true; }
+            if (BitEnum && text != "" && text.Trim('0', '1') == "") { raw = Convert.ToInt32(text, 2); return true; }
             double v;
             if (!double.TryParse(text, NumberStyles.Float, format ?? CultureInfo.CurrentCulture, out v)) return false;
             if (Float) { raw = FloatBits((float)v); return true; }

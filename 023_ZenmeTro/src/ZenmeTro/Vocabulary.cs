@@ -18,7 +18,9 @@ namespace ZenmeTro
 		Serial = 0x4,
 		TCPIP = 0x8,
 		USB = 0x10,
-		RADRV_CONNECTION_COMMS = 0x20
+		RADRV_CONNECTION_COMMS = 0x20,
+		DeviceNet = 0x40,
+		ControlNet = 0x80
 	}
 
 	/// <summary>The client application that opens the device; the browser's list ID is this value.</summary>
@@ -32,7 +34,14 @@ namespace ZenmeTro
 		/// <summary>Premier integration clients (016 leaves its motor-running pages out for them in multi-drive mode).</summary>
 		ACPremierDI = 6,
 		ACPremierIPDT = 7,
-		ACPremierSI = 8
+		ACPremierSI = 8,
+		/// <summary>Multi-drive clients that 008 (PF523) leaves its motor-running pages out for.</summary>
+		RMF = 9,
+		BMF = 10,
+		SMF = 11,
+		/// <summary>The names the launchers use: DT is DriveTools, AOP the add-on profile client (RSLogix5000).</summary>
+		DT = DriveTools,
+		AOP = RSLogix5000
 	}
 
 	public enum AccessModes
@@ -183,6 +192,14 @@ namespace ZenmeTro
 		public int nNextParameterNumber, nPreviousParameterNumber;
 		public structParameterDescriptorAttributes descriptorAttributes;
 		public ExtendedDescriptorAttributes extendedDescriptorAttributes;
+		/// <summary>The parameter's data type (SylaTec's name for descriptorAttributes.nParameterDataType).</summary>
+		public eRADrvDataType enumTypeParameter { get { return descriptorAttributes.nParameterDataType; } }
+	}
+
+	/// <summary>Link value of a parameter that is not linked.</summary>
+	public enum LinkValues
+	{
+		LINKEND = 0
 	}
 
 	public struct structFullParameterOfflineInfo

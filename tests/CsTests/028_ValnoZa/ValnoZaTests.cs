@@ -1,0 +1,126 @@
+using System;
+using System.ComponentModel;
+using System.Drawing;
+using System.Drawing.Imaging;
+using System.IO;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using DriveStub;
+using Microsoft.Win32;
+using RADrvAPIDE;
+using ValnoZa;
+using Xunit;
+using ZenmeTro;
+
+public class ValnoZaTests : IDisposable
+{
+    static readonly Drive s_drive = Drive.ByPort(7) ?? Drive.Load(CopyOnPort7());
+    readonly DeviceAccessDE m_da = new DeviceAccessDE(7, eClientApp.OEM);
+    readonly RegistryKey m_key = Registry.LocalMachine.CreateSubKey(@"SOFTWARE\Fenlevio Automation\Common");
+    readonly object m_oldPath;
+    readonly string m_dir = Path.Combine(Path.GetTempPath(), "dds" + Guid.NewGuid().ToString("N"));
+
+    public ValnoZaTests()
+    {
+        m_oldPath = m_key.GetValue("Diagrams Path");
+        m_key.SetValue("Diagrams Path", m_dir);
+    }
+
+    public void Dispose()
+    {
+        if (m_oldPath != null) m_key.SetValue("Diagrams Path", m_oldPath); else m_key.DeleteValue("Diagrams Path", false);
+        if (Directory.Exists(m_dir)) Directory.Delete(m_dir, true);
+    }
+
+    static string CopyOnPort7()
+    {
+        string path = Path.Combine(Path.GetTempPath(), "Diagram7.txt");
+        File.WriteAllText(path, File.ReadAllText(Path.Combine(Drive.Folder, "Diagram.txt")).Replace("port: 0", "port: 7"));
+        return path;
+    }
+
+    string WriteFile()
+    {
+        using (var bmp = new Bitmap(320, 180))
+        using (var ms = new MemoryStream())
+        {
+            bmp.Save(ms, ImageFormat.Png);
+            return DdsWriter.Write(m_dir, s_drive.Brand, s_drive.Family, s_drive.Config, s_drive.Custom, s_drive.MajorRev, s_drive.MinorRev, ms.ToArray());
+        }
+    }
+
+    DiagramSet LoadSet()
+    {
+        var set = new DiagramSet(new Container());
+        Assert.True(set.DiagramRoots.Add(m_da, 7));
+        return set;
+    }
+
+    static void WaitFor(Func<bool> condition)
+    {
+        for (int i = 0; i < 100 && !condition(); i++) { Application.DoEvents(); Thread.Sleep(50); }
+        Assert.True(condition());
+    }
+
+    IDiagramDoc SelectSpeedControl(DiagramSet set)
+    {
+        IDiagramDoc doc = set.DiagramRoots.FindDiagram(new DiagramID(m_da, 7, 1));
+        Assert.True(set.SetSelectedDiagramID(doc.DiagramID));
+        return doc;
+    }
+
+    [Fact]
+    public void LoadedFileGivesDiagramTreeWithObjectsAndTheirParameters()
+    {
+        WriteFile();
+        IDiagramTreeNode top = Assert.Single(LoadSet().DiagramRoots[new DiagramRootID(m_da, 7)]);
+        IDiagramDoc doc = top.DiagramDoc;
+        Assert.Equal("Speed Control", doc.DiagramName);
+        Assert.Equal("Status", Assert.Single(top).DiagramDoc.DiagramName);
+        Assert.True(doc.UnscaledBackgroundStream.Length > 0);
+        Assert.Equal(new[] { 90, 209 }, doc.GetUsedParameters(false).Select(p => p.Number));
+        Assert.Equal(new Point(20, 40), doc.LinkParameterDiagramDocs[0].UnscaledLocation);
+        Assert.Equal(new object[] { 0, EnergizedContactMode.BitIsOne, new Point(248, 72) },
+            new object[] { doc.ContactDiagramDocs[0].Contact_CompareBit, doc.ContactDiagramDocs[0].Contact_EnergizeMode, doc.ContactDiagramDocs[0].UnscaledLocation });
+        Assert.Equal(2, doc.ShowDiagramDocs[0].ShowDiagram_DiagramNumber);
+    }
+
+    [Fact]
+    public void LinkParameterShowsTheDriveValueAndFollowsAWrite()
+    {
+        WriteFile();
+        s_drive.Write(90, 1);
+        var set = LoadSet();
+        ILinkParameterDoc link = SelectSpeedControl(set).LinkParameterDiagramDocs[0];
+        WaitFor(() => link.Active_ParameterValue != null && link.Active_ParameterValue.InternalValue == 1);
+        Assert.Equal(0, m_da.SetParameterValue(7, 90, 2));
+        WaitFor(() => link.Active_ParameterValue.InternalValue == 2);
+        set.SetSelectedDiagramID(null);
+    }
+
+    [Fact]
+    public void ContactIsEnergizedOnlyWhileItsBitIsSet()
+    {
+        WriteFile();
+        s_drive.Write(209, 2);
+        var set = LoadSet();
+        IContactDoc contact = SelectSpeedControl(set).ContactDiagramDocs[0];
+        WaitFor(() => contact.ParametersUpdated_Handled);
+        Assert.False(contact.Contact_IsEnergized);
+        s_drive.Write(209, 3);
+        WaitFor(() => contact.Contact_IsEnergized && contact.Contact_IsActive);
+        set.SetSelectedDiagramID(null);
+    }
+
+    [Fact]
+    public void MissingOrDamagedFileGivesNoDiagramsAndNoException()
+    {
+        Assert.Equal(0, LoadSet().DiagramRoots.Count);
+        string path = WriteFile();
+        File.WriteAllBytes(path, File.ReadAllBytes(path).Take(2000).ToArray());
+        var set = LoadSet();
+        Assert.True(set.DiagramExists(m_da, 7));
+        Assert.Equal(0, set.DiagramRoots.Count);
+    }
+}
