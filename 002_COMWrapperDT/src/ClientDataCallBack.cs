@@ -70,9 +70,9 @@ namespace COMWrapperDT
             public int nParamRawValue;
             [MarshalAs(UnmanagedType.U4)]
             public int nParamLink;
-            [MarshalAs(UnmanagedType.BStr)]
+            [MarshalAs(UnmanagedType.LPWStr)]
             public String ParamEngValue;
-            [MarshalAs(UnmanagedType.BStr)]
+            [MarshalAs(UnmanagedType.LPWStr)]
             public String ParamRawValueAsText;
         };
   
@@ -192,7 +192,6 @@ namespace COMWrapperDT
             }
             catch
             {
-                Marshal.ReleaseComObject(m_ControlBar);
                 m_ControlBar = null;
             }
         }
@@ -201,25 +200,21 @@ namespace COMWrapperDT
         {
             if (m_DB_CPC != null)
             {
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(m_DB_CPC);
                 m_DB_CPC = null;
             }
 
             if (m_CDCallback != null)
             {
-                Marshal.ReleaseComObject(m_CDCallback);
                 m_CDCallback = null;
             }
 
             if (m_ControlWGSA != null)
             {
-                Marshal.ReleaseComObject(m_ControlWGSA);
                 m_ControlWGSA = null;
             }
 
             if (m_ControlBar != null)
             {
-                Marshal.ReleaseComObject(m_ControlBar);
                 m_ControlBar = null;
             }
         }
@@ -237,15 +232,14 @@ namespace COMWrapperDT
             // later through BeginInvoke, after the native buffer may no longer be valid.
             SAsyncParameterInfo[] psAsyncParameterInfo = new SAsyncParameterInfo[nParameters];
 
-            int IntPtrInUse = (int)pstructParamInfo;
+            IntPtr IntPtrInUse = pstructParamInfo;
 
             for (int iIndex = 0; iIndex < nParameters; iIndex++)
             {
-                psAsyncParameterInfo[iIndex] = (SAsyncParameterInfo )Marshal.PtrToStructure((System.IntPtr)IntPtrInUse, typeof(SAsyncParameterInfo));
-                // Each native record takes 20 bytes: three 4-byte ints plus two 4-byte BSTR
-                // pointers, which is the struct size in a 32-bit process. The stride must change
-                // if SAsyncParameterInfo gains, loses or resizes a field.
-                IntPtrInUse = IntPtrInUse + 20;
+                psAsyncParameterInfo[iIndex] = (SAsyncParameterInfo )Marshal.PtrToStructure(IntPtrInUse, typeof(SAsyncParameterInfo));
+                // Each native record takes the struct's size: three 4-byte ints plus two string
+                // pointers (20 bytes in a 32-bit process, 32 in a 64-bit one).
+                IntPtrInUse = IntPtrInUse + Marshal.SizeOf(typeof(SAsyncParameterInfo));
             }
 
             UpdateTypes eMsgID = (UpdateTypes)nMsgID;
@@ -276,7 +270,7 @@ namespace COMWrapperDT
                     {
                         // Unsolicited value changes are dropped when the priority is UP_UI.
                         // Solicited updates still go through.
-                        if (nEventType == (int)DataChangeTypes._DATA_CHANGE_UNSOLICITED && cdc.UpdatePriority == UpdatePriority.UP_UI)
+                        if (nEventType == (int)DataChangeTypes._DATA_CHANGE_UNSOLICITED && cdc.UpdatePriority == UpdatePriority.AtRate)
                             return;
                         List<ParameterValue_ID> pl = new List<ParameterValue_ID>();
 
@@ -296,18 +290,18 @@ namespace COMWrapperDT
                             {
                                 case UpdateTypes.UD_DIAGNOSTIC_ITEM:
                                     if (!cdc.GetPortInfo(cdc.m_PortsForSchemas[nSchemaInstanceNumber]).UseVirtualDiagnostic)
-                                        paramType = ParameterType.REALDIAG;
+                                        paramType = ParameterType.RealDiagnostic;
                                     else
-                                        paramType = ParameterType.VIRTUALDIAG;
+                                        paramType = ParameterType.VirtualDiagnostic;
                                     break;
                                 case UpdateTypes.UD_VIRTUAL_PARAM:
-                                    paramType = ParameterType.REALVIRTUAL;
+                                    paramType = ParameterType.VirtualParameter;
                                     break;
                                 default: 
                                     if (cdc.GetPortInfo(cdc.m_PortsForSchemas[nSchemaInstanceNumber]).HasReal)
-                                        paramType = ParameterType.REAL;
+                                        paramType = ParameterType.RealParameter;
                                     else
-                                        paramType = ParameterType.REALVIRTUAL;
+                                        paramType = ParameterType.VirtualParameter;
                                     break;
                             }
 
@@ -329,7 +323,7 @@ namespace COMWrapperDT
                             ParameterID param = new ParameterID(port, paramNumber, paramType);
                             ParameterValue_ID paramVal = new ParameterValue_ID(param, valueAsString,
                                 psAsyncParameterInfo[index].nParamRawValue,
-                                new ParameterID(port, -1, ParameterType.REAL));
+                                new ParameterID(port, -1, ParameterType.RealParameter));
                             pl.Add(paramVal);
                         }
                         Parameters_ValIDEventArgs et = new Parameters_ValIDEventArgs(pl);
@@ -347,7 +341,7 @@ namespace COMWrapperDT
 
                         int paramNumber = psAsyncParameterInfo[index].nParamNumber;
                         int port = cdc.m_PortsForSchemas[nSchemaInstanceNumber];
-                        ParameterID param = new ParameterID(port, paramNumber, ParameterType.REAL);
+                        ParameterID param = new ParameterID(port, paramNumber, ParameterType.RealParameter);
                         LinkEventArgs et = new LinkEventArgs(param, psAsyncParameterInfo[index].nParamLink);
 
                         // One event is raised per link record, not one per batch.

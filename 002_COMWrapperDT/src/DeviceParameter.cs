@@ -2785,8 +2785,8 @@ namespace COMWrapperDT
                     // Indirect lists are only served when type matches the device kind: PERIPHERAL
                     // for a peripheral device, REAL otherwise. A mismatch returns -1 before any
                     // COM call.
-                    if ((true == m_PortDeviceInfo.IsPeripheral && type != ParameterType.PERIPHERAL)
-                        || (false == m_PortDeviceInfo.IsPeripheral && type != ParameterType.REAL))
+                    if ((true == m_PortDeviceInfo.IsPeripheral && type != ParameterType.RealParameter)
+                        || (false == m_PortDeviceInfo.IsPeripheral && type != ParameterType.RealParameter))
                         return -1;
 
                     // only valid types are real and virtual
@@ -2847,8 +2847,8 @@ namespace COMWrapperDT
             {
                 try
                 {
-                    if ((true == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.PERIPHERAL)
-                        || (false == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.REAL))
+                    if ((true == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.RealParameter)
+                        || (false == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.RealParameter))
                         return -1;
 
                     // only valid types are real and virtual
@@ -2870,7 +2870,7 @@ namespace COMWrapperDT
                         {
                             // All entries get the queried port. The kind is taken from
                             // bPortIsPeripheral, not from the device this object wraps.
-                            paramlist.Add(new ParameterID(nPortToQuery, p, bPortIsPeripheral ? ParameterType.PERIPHERAL : ParameterType.REAL));
+                            paramlist.Add(new ParameterID(nPortToQuery, p, bPortIsPeripheral ? ParameterType.RealParameter : ParameterType.RealParameter));
                         }
                         else
                             return -1;
@@ -2905,8 +2905,8 @@ namespace COMWrapperDT
             {
                 try
                 {
-                    if ((true == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.PERIPHERAL)
-                        || (false == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.REAL))
+                    if ((true == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.RealParameter)
+                        || (false == m_PortDeviceInfo.IsPeripheral && type_param != ParameterType.RealParameter))
                         return -1;
 
                     // only valid types are real and virtual
@@ -2961,7 +2961,7 @@ namespace COMWrapperDT
                                         // from bPortIsPeripheral.
                                         if (int.TryParse(paramtype, out typeenum))
                                         {
-                                            paramlist.Add(new ParameterName_ID(new ParameterID(nPortToQuery, paramid, bPortIsPeripheral ? ParameterType.PERIPHERAL : ParameterType.REAL), paramname));
+                                            paramlist.Add(new ParameterName_ID(new ParameterID(nPortToQuery, paramid, bPortIsPeripheral ? ParameterType.RealParameter : ParameterType.RealParameter), paramname));
                                             // The array is rebuilt after each added entry, so an
                                             // exception part way through leaves the entries parsed
                                             // so far in availableParams before -1 is returned.
@@ -3001,22 +3001,18 @@ namespace COMWrapperDT
         {
             if (this.m_IRADrvParamObj != null)
             {
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_IRADrvParamObj);
                 this.m_IRADrvParamObj = null;
             }
             if (this.m_IRADrvDiagItemObj != null)
             {
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_IRADrvDiagItemObj);
                 this.m_IRADrvDiagItemObj = null;
             }
             if (this.m_IRADrvVirtParamObj != null)
             {
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_IRADrvVirtParamObj);
                 this.m_IRADrvVirtParamObj = null;
             }
             if (this.m_IRADrvSchemaManObj != null)
             {
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(this.m_IRADrvSchemaManObj);
                 this.m_IRADrvSchemaManObj = null;
             }
         }

@@ -235,7 +235,7 @@ namespace RADrvAPIDT
 
                                     m_AsyncControl.BeginInvoke(new DoOnCommLost_del(OnCommLost),
                                         new object[] { new CommLostEventArgs((int)e.Key,
-                                            (bCommLost) ? CommLostTypes.Lost : CommLostTypes.Restore)
+                                            (bCommLost) ? CommLostTypes.Lost : CommLostTypes.Found)
                                         });
                                 }
 
@@ -454,7 +454,7 @@ namespace RADrvAPIDT
                     // A zero link with low priority needs no further value update, so the
                     // parameter counts as complete now.
                     if ((e.LinkValue == 0) &&
-                        (m_ClientDataCallBack.UpdatePriority == UpdatePriority.LOW))
+                        (m_ClientDataCallBack.UpdatePriority == UpdatePriority.Low))
                     {
                         m_NeedHaveParams.SetHave(e.Parameter, true);
                         m_UpdateParams.Set();
@@ -469,7 +469,7 @@ namespace RADrvAPIDT
                     m_ParameterUpdates.Add(e.Parameter, val);
 
                     if ((e.LinkValue == 0) &&
-                        (m_ClientDataCallBack.UpdatePriority == UpdatePriority.LOW))
+                        (m_ClientDataCallBack.UpdatePriority == UpdatePriority.Low))
                     {
                         //need to get a value
                         m_AsyncControl.BeginInvoke(
@@ -675,9 +675,9 @@ namespace RADrvAPIDT
 
                 // Without a connection normal priority is lowered to low; values are then read
                 // once by InitialOfflineRead rather than streamed.
-                if (!bOnline && (Priority == UpdatePriority.NORMAL))
+                if (!bOnline && (Priority == UpdatePriority.Normal))
                 {
-                    Priority = UpdatePriority.LOW;
+                    Priority = UpdatePriority.Low;
                 }
 
                 if (m_ClientDataCallBack != null)

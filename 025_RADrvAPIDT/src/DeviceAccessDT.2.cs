@@ -264,7 +264,7 @@ namespace RADrvAPIDT
 			// The requested side is turned into a parameter type. When the port info says the real
 			// side should be used, the request goes to the overload without a side, which reads
 			// the normal device bits.
-			if ((bool)portDeviceInfo.UseReal(bVirtual ? ParameterType.Virtual : ParameterType.Real))
+			if ((bool)portDeviceInfo.UseReal(bVirtual ? ParameterType.VirtualParameter : ParameterType.RealParameter))
 			{
 				return GetPortDeviceSupportBits(nPortValue, out supportBits);
 			}
@@ -297,7 +297,7 @@ namespace RADrvAPIDT
 				return -1;
 			// This uses the same real-or-virtual choice as the basic support bits overload, so
 			// both overloads agree on which side is read.
-			if ((bool)portDeviceInfo.UseReal(bVirtual ? ParameterType.Virtual : ParameterType.Real))
+			if ((bool)portDeviceInfo.UseReal(bVirtual ? ParameterType.VirtualParameter : ParameterType.RealParameter))
 			{
 				return GetPortDeviceExtendedSupportBits(nPortValue, out extendedSupportBits);
 			}
@@ -672,8 +672,8 @@ namespace RADrvAPIDT
 					structFullParameterOffline.nOffsetParameterInstance = 0;
 					structFullParameterOffline.descriptorAttributes = descriptorAttributes;
 					// The data type is set after the attribute block is copied in, so the
-					// placeholder always reports NotAvailable.
-					structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.NotAvailable;
+					// placeholder always reports Custom.
+					structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvCustom;
 					structFullParameterOffline.extendedDescriptorAttributes = extDescriptorAttributes;
 
 					structFullParameterOffline.Exists_Valid = false;
@@ -776,64 +776,64 @@ namespace RADrvAPIDT
 					structFullParameterOffline.descriptorAttributes.bParameterWritableType = bParamWritable;
 					structFullParameterOffline.descriptorAttributes.nParameterDecimalDigits = nDecimalsDigits;
 
-					// Device codes 1 to 0x11 map one to one onto the API data types. Any other
-					// code becomes NotApplicable, which is different from the NotAvailable that
-					// code 0xb gives.
+					// Device codes are the host's SDK data types 1 to 0x11 (bits, signed and
+					// unsigned 8/16/32 with or without enum text, real, char); each maps onto the
+					// API data type of its width and kind. Any other code becomes Custom.
 					switch (nIdataType)
 					{
 						case 1:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Binary;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum8_default;
 							break;
 						case 2:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Bool;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum8_default;
 							break;
 						case 3:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Char;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum16;
 							break;
 						case 4:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Date;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum16;
 							break;
 						case 5:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.DateAndTime;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum32;
 							break;
 						case 6:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.DT;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvBitEnum32;
 							break;
 						case 7:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.DWord;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvInt8;
 							break;
 						case 8:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.EngUnits;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint8;
 							break;
 						case 9:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Float;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint8;
 							break;
 						case 0xa:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Int;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvInt16;
 							break;
 						case 0xb:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.NotAvailable;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint16;
 							break;
 						case 0xc:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Time;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint16;
 							break;
 						case 0xd:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.TimeOfDay;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvInt32;
 							break;
 						case 0xe:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.UniqueID;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint32;
 							break;
 						case 0xf:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.UInt;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvUint32;
 							break;
 						case 0x10:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.USInt;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvFloat32;
 							break;
 						case 0x11:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.Word;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvASCIIString;
 							break;
 						default:
-							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.NotApplicable;
+							structFullParameterOffline.descriptorAttributes.nParameterDataType = ZenmeTro.eRADrvDataType.eRADrvCustom;
 							break;
 					}
 				}
@@ -970,9 +970,8 @@ namespace RADrvAPIDT
 			{
 				try
 				{
-					// The dialog opens read-only only for the OPC server client type that must not
-					// write. Every other client type gets an editable dialog.
-					bool readOnly = (ClientAppType == (ZenmeTro.eClientApp)ZenmeTro.eClientApp.OPCServerNoWrite ? true : false);
+					// The dialog opens read-only when this access is read-only.
+					bool readOnly = ReadOnlyMode;
 					// The dialog's status is returned unchanged, so the codes in the summary come
 					// from the dialog.
 					int nStatus = paramProp.ShowParameterProperties(parameterID.Number, parameterID.Type, readOnly);

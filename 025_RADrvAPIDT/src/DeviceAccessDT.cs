@@ -252,7 +252,7 @@ namespace RADrvAPIDT
         /// </summary>
         override public int GetProtocol(out ProtocolFlags eProtocol)
         {
-            eProtocol = ProtocolFlags.None;
+            eProtocol = ProtocolFlags.NONE;
 
             if (IsDisposed)
                 return -1;
@@ -271,8 +271,8 @@ namespace RADrvAPIDT
                 if (objPortDeviceInfo.GetProductProtocol(out nProtocolID) != 0)
                     return -1;
 
-                // The mapping is 0 to DPI, 1 to SD3, 2 to RIO, 4 to AllProtocols, and 5 or 6 to
-                // one of the EtherNet/IP flags. Any other ID, including 3, gives None.
+                // The mapping is 0 to DPI, 1 (SD3) to SCANport, 2 (RIO) to Serial, 4 to all
+                // protocols, and 5 or 6 to TCPIP. Any other ID, including 3, gives NONE.
                 switch (nProtocolID)
                 {
                     case 0:
@@ -280,40 +280,39 @@ namespace RADrvAPIDT
                         return 0;
 
                     case 1:
-                        eProtocol = ProtocolFlags.SD3;
+                        eProtocol = ProtocolFlags.SCANport;
                         return 0;
 
                     case 2:
-                        eProtocol = ProtocolFlags.RIO;
+                        eProtocol = ProtocolFlags.Serial;
                         return 0;
 
                     case 4:
-                        eProtocol = ProtocolFlags.AllProtocols; //kludge to get SI working
+                        eProtocol = ~ProtocolFlags.NONE; //kludge to get SI working
                         return 0;
 
-                    // IDs 5 and 6 share one path. The multi-drive state picks SDN or 3P. If the
-                    // multi-drive query itself fails, the code falls back to 3P instead of
-                    // reporting an error, so the method still returns 0.
+                    // IDs 5 and 6 share one path: EtherNet/IP, in multi-drive mode or not. If the
+                    // multi-drive query itself fails, the method still returns 0.
                     case 5:
                     case 6:
                         if (objPortDeviceInfo.GetMultiDriveModeState(out bMultiDriveMode) != 0)
                         {
-                            eProtocol = ProtocolFlags.EtherNetIP_3P;
+                            eProtocol = ProtocolFlags.TCPIP;
                         }
                         else
                         {
                             if (bMultiDriveMode == true)
                             {
-                                eProtocol = ProtocolFlags.EtherNetIP_SDN;
+                                eProtocol = ProtocolFlags.TCPIP;
                             }
                             else
                             {
-                                eProtocol = ProtocolFlags.EtherNetIP_3P;
+                                eProtocol = ProtocolFlags.TCPIP;
                             }
                         }
                         return 0;
                     default:
-                        eProtocol = ProtocolFlags.None;
+                        eProtocol = ProtocolFlags.NONE;
                         return 0;
                 }
             }
