@@ -249,13 +249,12 @@ namespace DiagramWizard
             }
 
             // Registry.GetValue returns the default "" when the value is missing and null when the
-            // key is missing; both end in the exception below, which reaches whoever set the
-            // property, here InitializeComponent.
+            // key is missing; then there is no help folder and F1 finds no file.
             String path = Registry.GetValue(m_RegistryKeyPath, m_RegistryKeyValue, "") as String;
 
             if (string.IsNullOrEmpty(path))
             {
-                throw new ArgumentException();
+                return;
             }
 
             m_HelpFilePath = path + "\\";

@@ -69,20 +69,20 @@ namespace DiagramWizard
             // 
             // driveTreeView1
             // 
-            this.driveTreeView1.DiagnosticListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.DiagramOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.Always, true, false);
+            this.driveTreeView1.DiagnosticListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.DiagramOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.ShowInTree, true, false);
             this.driveTreeView1.DiagramSet = this.diagramSet1;
             resources.ApplyResources(this.driveTreeView1, "driveTreeView1");
-            this.driveTreeView1.FileOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.GroupOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
+            this.driveTreeView1.FileOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.GroupOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
             this.driveTreeView1.Name = "driveTreeView1";
-            this.driveTreeView1.NodeOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold), System.Drawing.Color.RoyalBlue, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.Root, true, true);
-            this.driveTreeView1.ParameterListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.PortOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfMultiple, false, true);
-            this.driveTreeView1.VirtualDiagnosticListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.VirtualFileOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.VirtualGroupOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
-            this.driveTreeView1.VirtualParameterListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.IfNotEmpty, true, false);
+            this.driveTreeView1.NodeOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold), System.Drawing.Color.RoyalBlue, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.ShowInTree, true, true);
+            this.driveTreeView1.ParameterListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.PortOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F, System.Drawing.FontStyle.Bold), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.ShowInTree, false, true);
+            this.driveTreeView1.VirtualDiagnosticListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.VirtualFileOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.VirtualGroupOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
+            this.driveTreeView1.VirtualParameterListOptions = new SylaTec.DriveTreeNodeOptions(new System.Drawing.Font("Microsoft Sans Serif", 8.25F), System.Drawing.SystemColors.WindowText, SylaTec.DriveTreeNodeOptions.NodeTypeVisible.HideWhenNoData_NoImmediateChild, true, false);
             // 
             // diagramSet1
             // 

@@ -13,10 +13,10 @@ using System.Resources;
 
 namespace DiagramWizard
 {
-    [ZenmeTro.WizardType(WizardTypes.Wizard)]
-    [ZenmeTro.SupportedPlatforms(PlatformFlags.Supports32Bit | PlatformFlags.Supports64Bit | PlatformFlags.SupportsWow64)]
+    [ZenmeTro.WizardType(WizardTypes.Other)]
+    [ZenmeTro.SupportedPlatforms(PlatformFlags.WIN_32)]
     [ZenmeTro.SupportedClientLevels(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2)]
-    [ZenmeTro.SupportedProtocols(ProtocolFlags.SupportsModbus | ProtocolFlags.SupportsPositron | ProtocolFlags.SupportsPromVar | ProtocolFlags.SupportsPromFile | ProtocolFlags.SupportsPromNT)]
+    [ZenmeTro.SupportedProtocols(~ProtocolFlags.NONE)]
     [ZenmeTro.SupportedClientVersion("-2,-2,-2,-2")]
     [ZenmeTro.WizardDescTip("DiagramWizard.Properties.Resources", typeof(DiagramForm))]
     [ComVisible(false)]
@@ -147,7 +147,7 @@ namespace DiagramWizard
             // Parameter updates run only while the form is visible.
             diagramSet1.SetUpdateParameters(Visible);
             if (m_parentHwnd != IntPtr.Zero && !Visible)
-                PostMessage(m_parentHwnd, (int)messages.WM_DIAGRAMSCLOSED, 0, 0);
+                try { PostMessage(m_parentHwnd, (int)messages.WM_DIAGRAMSCLOSED, 0, 0); } catch (TypeLoadException) { } // no user32 here: no host window to tell
         }
 
         public Boolean WizardCanLaunch
@@ -195,7 +195,7 @@ namespace DiagramWizard
 
             // Posts WM_DIAGRAMSCLOSED again after close. The handle is zero when the form was not
             // opened through Show(IWin32Window).
-            PostMessage(m_parentHwnd, (int)messages.WM_DIAGRAMSCLOSED, 0, 0);
+            try { PostMessage(m_parentHwnd, (int)messages.WM_DIAGRAMSCLOSED, 0, 0); } catch (TypeLoadException) { }
 
             GC.Collect();
             GC.Collect();

@@ -142,7 +142,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout1loTextBox.KeepFocusWhenInvalid = False
         Me.analogout1loTextBox.Name = "analogout1loTextBox"
         Me.analogout1loTextBox.OverrideParameterBounds = False
-        Me.analogout1loTextBox.ParameterID = New ParameterID(0, 344, ZenmeTro.ParameterType.Int16)
+        Me.analogout1loTextBox.ParameterID = New ParameterID(0, 344, ParameterType.RealParameter)
         Me.analogout1loTextBox.ParameterNumber = 344
         Me.analogout1loTextBox.PortNumber = 0
         Me.analogout1loTextBox.UserEngMaxValue = "0"
@@ -156,7 +156,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout1hiTextBox.KeepFocusWhenInvalid = False
         Me.analogout1hiTextBox.Name = "analogout1hiTextBox"
         Me.analogout1hiTextBox.OverrideParameterBounds = False
-        Me.analogout1hiTextBox.ParameterID = New ParameterID(0, 343, ZenmeTro.ParameterType.Int16)
+        Me.analogout1hiTextBox.ParameterID = New ParameterID(0, 343, ParameterType.RealParameter)
         Me.analogout1hiTextBox.ParameterNumber = 343
         Me.analogout1hiTextBox.PortNumber = 0
         Me.analogout1hiTextBox.UserEngMaxValue = "0"
@@ -172,7 +172,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout1selectComboBox.HideReserved = True
         Me.analogout1selectComboBox.KeepFocusWhenInvalid = False
         Me.analogout1selectComboBox.Name = "analogout1selectComboBox"
-        Me.analogout1selectComboBox.ParameterID = New ParameterID(0, 342, ZenmeTro.ParameterType.Int16)
+        Me.analogout1selectComboBox.ParameterID = New ParameterID(0, 342, ParameterType.RealParameter)
         Me.analogout1selectComboBox.ParameterNumber = 342
         Me.analogout1selectComboBox.PortNumber = 0
         Me.analogout1selectComboBox.SelectedEnum = -1
@@ -277,7 +277,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout1setpointTextBox.KeepFocusWhenInvalid = False
         Me.analogout1setpointTextBox.Name = "analogout1setpointTextBox"
         Me.analogout1setpointTextBox.OverrideParameterBounds = False
-        Me.analogout1setpointTextBox.ParameterID = New ParameterID(0, 377, ZenmeTro.ParameterType.Int16)
+        Me.analogout1setpointTextBox.ParameterID = New ParameterID(0, 377, ParameterType.RealParameter)
         Me.analogout1setpointTextBox.ParameterNumber = 377
         Me.analogout1setpointTextBox.PortNumber = 0
         Me.analogout1setpointTextBox.UserEngMaxValue = "0"
@@ -347,7 +347,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout2loTextBox.KeepFocusWhenInvalid = False
         Me.analogout2loTextBox.Name = "analogout2loTextBox"
         Me.analogout2loTextBox.OverrideParameterBounds = False
-        Me.analogout2loTextBox.ParameterID = New ParameterID(0, 347, ZenmeTro.ParameterType.Int16)
+        Me.analogout2loTextBox.ParameterID = New ParameterID(0, 347, ParameterType.RealParameter)
         Me.analogout2loTextBox.ParameterNumber = 347
         Me.analogout2loTextBox.PortNumber = 0
         Me.analogout2loTextBox.UserEngMaxValue = "0"
@@ -361,7 +361,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout2hiTextBox.KeepFocusWhenInvalid = False
         Me.analogout2hiTextBox.Name = "analogout2hiTextBox"
         Me.analogout2hiTextBox.OverrideParameterBounds = False
-        Me.analogout2hiTextBox.ParameterID = New ParameterID(0, 346, ZenmeTro.ParameterType.Int16)
+        Me.analogout2hiTextBox.ParameterID = New ParameterID(0, 346, ParameterType.RealParameter)
         Me.analogout2hiTextBox.ParameterNumber = 346
         Me.analogout2hiTextBox.PortNumber = 0
         Me.analogout2hiTextBox.UserEngMaxValue = "0"
@@ -377,7 +377,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout2selectComboBox.HideReserved = True
         Me.analogout2selectComboBox.KeepFocusWhenInvalid = False
         Me.analogout2selectComboBox.Name = "analogout2selectComboBox"
-        Me.analogout2selectComboBox.ParameterID = New ParameterID(0, 345, ZenmeTro.ParameterType.Int16)
+        Me.analogout2selectComboBox.ParameterID = New ParameterID(0, 345, ParameterType.RealParameter)
         Me.analogout2selectComboBox.ParameterNumber = 345
         Me.analogout2selectComboBox.PortNumber = 0
         Me.analogout2selectComboBox.SelectedEnum = -1
@@ -487,7 +487,7 @@ Partial Class PF700H_AnalogOut_Page
         Me.analogout2setpointTextBox.KeepFocusWhenInvalid = False
         Me.analogout2setpointTextBox.Name = "analogout2setpointTextBox"
         Me.analogout2setpointTextBox.OverrideParameterBounds = False
-        Me.analogout2setpointTextBox.ParameterID = New ParameterID(0, 378, ZenmeTro.ParameterType.Int16)
+        Me.analogout2setpointTextBox.ParameterID = New ParameterID(0, 378, ParameterType.RealParameter)
         Me.analogout2setpointTextBox.ParameterNumber = 378
         Me.analogout2setpointTextBox.PortNumber = 0
         Me.analogout2setpointTextBox.UserEngMaxValue = "0"

@@ -233,7 +233,7 @@ Public Class PF700H_AutoTune_Page
         driveControl.DriveLogicCommand = 0
     End Sub
 
-    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As ZenmeTro.LostControlEventArgs) Handles driveControl.ReceivedErrorMessage
+    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles driveControl.ReceivedErrorMessage
         System.Windows.Forms.MessageBox.Show(My.Resources.PF700H_AutoTune_Page2.ControlErrorMessage, My.Resources.PF700H_AutoTune_Page2.ControlError, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         StaticTuneButton.Enabled = False
         RotateTuneButton.Enabled = False
@@ -263,7 +263,7 @@ Public Class PF700H_AutoTune_Page
     ''' waits for P61 to leave the tune type, 4 reads the outcome, 5 waits for the stop again and 6
     ''' shows the tuned values and resets to idle.
     ''' </summary>
-    Protected Sub driveControl_ReceivedStatusMessage(ByVal sender As Object, ByVal e As ZenmeTro.StatusFeedbackEventArgs) Handles driveControl.ReceivedStatusMessage
+    Protected Sub driveControl_ReceivedStatusMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles driveControl.ReceivedStatusMessage
 
         If TuneStep = 0 Then 'if no tunes are running
         ElseIf TuneStep = 1 Then '1 is checking the status of an autotune.  3 is drive online already for an autotune.

@@ -136,7 +136,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin1ComboBox.HideReserved = True
         Me.digin1ComboBox.KeepFocusWhenInvalid = False
         Me.digin1ComboBox.Name = "digin1ComboBox"
-        Me.digin1ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 361, ZenmeTro.ParameterType.UINT8)
+        Me.digin1ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 361, ParameterType.RealParameter)
         Me.digin1ComboBox.ParameterNumber = 361
         Me.digin1ComboBox.PortNumber = 0
         Me.digin1ComboBox.SelectedEnum = -1
@@ -149,7 +149,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin2ComboBox.HideReserved = True
         Me.digin2ComboBox.KeepFocusWhenInvalid = False
         Me.digin2ComboBox.Name = "digin2ComboBox"
-        Me.digin2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 362, ZenmeTro.ParameterType.UINT8)
+        Me.digin2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 362, ParameterType.RealParameter)
         Me.digin2ComboBox.ParameterNumber = 362
         Me.digin2ComboBox.PortNumber = 0
         Me.digin2ComboBox.SelectedEnum = -1
@@ -162,7 +162,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin3ComboBox.HideReserved = True
         Me.digin3ComboBox.KeepFocusWhenInvalid = False
         Me.digin3ComboBox.Name = "digin3ComboBox"
-        Me.digin3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 363, ZenmeTro.ParameterType.UINT8)
+        Me.digin3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 363, ParameterType.RealParameter)
         Me.digin3ComboBox.ParameterNumber = 363
         Me.digin3ComboBox.PortNumber = 0
         Me.digin3ComboBox.SelectedEnum = -1
@@ -175,7 +175,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin4ComboBox.HideReserved = True
         Me.digin4ComboBox.KeepFocusWhenInvalid = False
         Me.digin4ComboBox.Name = "digin4ComboBox"
-        Me.digin4ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 364, ZenmeTro.ParameterType.UINT8)
+        Me.digin4ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 364, ParameterType.RealParameter)
         Me.digin4ComboBox.ParameterNumber = 364
         Me.digin4ComboBox.PortNumber = 0
         Me.digin4ComboBox.SelectedEnum = -1
@@ -188,7 +188,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin5ComboBox.HideReserved = True
         Me.digin5ComboBox.KeepFocusWhenInvalid = False
         Me.digin5ComboBox.Name = "digin5ComboBox"
-        Me.digin5ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 365, ZenmeTro.ParameterType.UINT8)
+        Me.digin5ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 365, ParameterType.RealParameter)
         Me.digin5ComboBox.ParameterNumber = 365
         Me.digin5ComboBox.PortNumber = 0
         Me.digin5ComboBox.SelectedEnum = -1
@@ -201,7 +201,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.digin6ComboBox.HideReserved = True
         Me.digin6ComboBox.KeepFocusWhenInvalid = False
         Me.digin6ComboBox.Name = "digin6ComboBox"
-        Me.digin6ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 366, ZenmeTro.ParameterType.UINT8)
+        Me.digin6ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 366, ParameterType.RealParameter)
         Me.digin6ComboBox.ParameterNumber = 366
         Me.digin6ComboBox.PortNumber = 0
         Me.digin6ComboBox.SelectedEnum = -1
@@ -314,7 +314,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset1TextBox.KeepFocusWhenInvalid = False
         Me.preset1TextBox.Name = "preset1TextBox"
         Me.preset1TextBox.OverrideParameterBounds = False
-        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(0, 101, ZenmeTro.ParameterType.UINT8)
+        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(0, 101, ParameterType.RealParameter)
         Me.preset1TextBox.ParameterNumber = 101
         Me.preset1TextBox.PortNumber = 0
         Me.preset1TextBox.UserEngMaxValue = "0"
@@ -366,7 +366,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset2TextBox.KeepFocusWhenInvalid = False
         Me.preset2TextBox.Name = "preset2TextBox"
         Me.preset2TextBox.OverrideParameterBounds = False
-        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(0, 102, ZenmeTro.ParameterType.UINT8)
+        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(0, 102, ParameterType.RealParameter)
         Me.preset2TextBox.ParameterNumber = 102
         Me.preset2TextBox.PortNumber = 0
         Me.preset2TextBox.UserEngMaxValue = "0"
@@ -390,7 +390,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset3TextBox.KeepFocusWhenInvalid = False
         Me.preset3TextBox.Name = "preset3TextBox"
         Me.preset3TextBox.OverrideParameterBounds = False
-        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(0, 103, ZenmeTro.ParameterType.UINT8)
+        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(0, 103, ParameterType.RealParameter)
         Me.preset3TextBox.ParameterNumber = 103
         Me.preset3TextBox.PortNumber = 0
         Me.preset3TextBox.UserEngMaxValue = "0"
@@ -414,7 +414,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset4TextBox.KeepFocusWhenInvalid = False
         Me.preset4TextBox.Name = "preset4TextBox"
         Me.preset4TextBox.OverrideParameterBounds = False
-        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(0, 104, ZenmeTro.ParameterType.UINT8)
+        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(0, 104, ParameterType.RealParameter)
         Me.preset4TextBox.ParameterNumber = 104
         Me.preset4TextBox.PortNumber = 0
         Me.preset4TextBox.UserEngMaxValue = "0"
@@ -438,7 +438,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset7TextBox.KeepFocusWhenInvalid = False
         Me.preset7TextBox.Name = "preset7TextBox"
         Me.preset7TextBox.OverrideParameterBounds = False
-        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(0, 107, ZenmeTro.ParameterType.UINT8)
+        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(0, 107, ParameterType.RealParameter)
         Me.preset7TextBox.ParameterNumber = 107
         Me.preset7TextBox.PortNumber = 0
         Me.preset7TextBox.UserEngMaxValue = "0"
@@ -462,7 +462,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset6TextBox.KeepFocusWhenInvalid = False
         Me.preset6TextBox.Name = "preset6TextBox"
         Me.preset6TextBox.OverrideParameterBounds = False
-        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(0, 106, ZenmeTro.ParameterType.UINT8)
+        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(0, 106, ParameterType.RealParameter)
         Me.preset6TextBox.ParameterNumber = 106
         Me.preset6TextBox.PortNumber = 0
         Me.preset6TextBox.UserEngMaxValue = "0"
@@ -486,7 +486,7 @@ Partial Class PF700H_DigitalIn_Page
         Me.preset5TextBox.KeepFocusWhenInvalid = False
         Me.preset5TextBox.Name = "preset5TextBox"
         Me.preset5TextBox.OverrideParameterBounds = False
-        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(0, 105, ZenmeTro.ParameterType.UINT8)
+        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(0, 105, ParameterType.RealParameter)
         Me.preset5TextBox.ParameterNumber = 105
         Me.preset5TextBox.PortNumber = 0
         Me.preset5TextBox.UserEngMaxValue = "0"

@@ -176,7 +176,7 @@ Public Class PF700H_DigitalIn_Page
     Protected Sub IndicatorUpdater()
         Dim sEng As String = ""
         Do While IndicatorUpdate
-            If DeviceAccessObj.GetParameterEngineerValueString(portNumber, 216, sEng) = ZenmeTro.ReturnCode.Success Then
+            If DeviceAccessObj.GetParameterEngineerValueString(portNumber, 216, sEng) = ZenmeTro.DpiErrors.Okay Then
                 ' The monitor string holds one character per input, with input 1 in the last
                 ' position and input 6 in the sixth from last, so it must be at least six
                 ' characters long. For example, a value ending in "000101" lights inputs 1 and 3

@@ -106,7 +106,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout2levelTextBox.KeepFocusWhenInvalid = False
         Me.digout2levelTextBox.Name = "digout2levelTextBox"
         Me.digout2levelTextBox.OverrideParameterBounds = False
-        Me.digout2levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 385, ZenmeTro.ParameterType.Integer)
+        Me.digout2levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 385, ParameterType.RealParameter)
         Me.digout2levelTextBox.ParameterNumber = 385
         Me.digout2levelTextBox.PortNumber = 0
         Me.digout2levelTextBox.UserEngMaxValue = "0"
@@ -120,7 +120,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout1levelTextBox.KeepFocusWhenInvalid = False
         Me.digout1levelTextBox.Name = "digout1levelTextBox"
         Me.digout1levelTextBox.OverrideParameterBounds = False
-        Me.digout1levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 381, ZenmeTro.ParameterType.Integer)
+        Me.digout1levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 381, ParameterType.RealParameter)
         Me.digout1levelTextBox.ParameterNumber = 381
         Me.digout1levelTextBox.PortNumber = 0
         Me.digout1levelTextBox.UserEngMaxValue = "0"
@@ -136,7 +136,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout2ComboBox.HideReserved = True
         Me.digout2ComboBox.KeepFocusWhenInvalid = False
         Me.digout2ComboBox.Name = "digout2ComboBox"
-        Me.digout2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 384, ZenmeTro.ParameterType.Integer)
+        Me.digout2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 384, ParameterType.RealParameter)
         Me.digout2ComboBox.ParameterNumber = 384
         Me.digout2ComboBox.PortNumber = 0
         Me.digout2ComboBox.SelectedEnum = -1
@@ -149,7 +149,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout1ComboBox.HideReserved = True
         Me.digout1ComboBox.KeepFocusWhenInvalid = False
         Me.digout1ComboBox.Name = "digout1ComboBox"
-        Me.digout1ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 380, ZenmeTro.ParameterType.Integer)
+        Me.digout1ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 380, ParameterType.RealParameter)
         Me.digout1ComboBox.ParameterNumber = 380
         Me.digout1ComboBox.PortNumber = 0
         Me.digout1ComboBox.SelectedEnum = -1
@@ -262,7 +262,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig1ontimeTextBox.KeepFocusWhenInvalid = False
         Me.dig1ontimeTextBox.Name = "dig1ontimeTextBox"
         Me.dig1ontimeTextBox.OverrideParameterBounds = False
-        Me.dig1ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 382, ZenmeTro.ParameterType.Integer)
+        Me.dig1ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 382, ParameterType.RealParameter)
         Me.dig1ontimeTextBox.ParameterNumber = 382
         Me.dig1ontimeTextBox.PortNumber = 0
         Me.dig1ontimeTextBox.UserEngMaxValue = "0"
@@ -276,7 +276,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig1offtimeTextBox.KeepFocusWhenInvalid = False
         Me.dig1offtimeTextBox.Name = "dig1offtimeTextBox"
         Me.dig1offtimeTextBox.OverrideParameterBounds = False
-        Me.dig1offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 383, ZenmeTro.ParameterType.Integer)
+        Me.dig1offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 383, ParameterType.RealParameter)
         Me.dig1offtimeTextBox.ParameterNumber = 383
         Me.dig1offtimeTextBox.PortNumber = 0
         Me.dig1offtimeTextBox.UserEngMaxValue = "0"
@@ -290,7 +290,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig2ontimeTextBox.KeepFocusWhenInvalid = False
         Me.dig2ontimeTextBox.Name = "dig2ontimeTextBox"
         Me.dig2ontimeTextBox.OverrideParameterBounds = False
-        Me.dig2ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 386, ZenmeTro.ParameterType.Integer)
+        Me.dig2ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 386, ParameterType.RealParameter)
         Me.dig2ontimeTextBox.ParameterNumber = 386
         Me.dig2ontimeTextBox.PortNumber = 0
         Me.dig2ontimeTextBox.UserEngMaxValue = "0"
@@ -304,7 +304,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig2offtimeTextBox.KeepFocusWhenInvalid = False
         Me.dig2offtimeTextBox.Name = "dig2offtimeTextBox"
         Me.dig2offtimeTextBox.OverrideParameterBounds = False
-        Me.dig2offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 387, ZenmeTro.ParameterType.Integer)
+        Me.dig2offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 387, ParameterType.RealParameter)
         Me.dig2offtimeTextBox.ParameterNumber = 387
         Me.dig2offtimeTextBox.PortNumber = 0
         Me.dig2offtimeTextBox.UserEngMaxValue = "0"
@@ -472,7 +472,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout3levelTextBox.KeepFocusWhenInvalid = False
         Me.digout3levelTextBox.Name = "digout3levelTextBox"
         Me.digout3levelTextBox.OverrideParameterBounds = False
-        Me.digout3levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 389, ZenmeTro.ParameterType.Integer)
+        Me.digout3levelTextBox.ParameterID = New ZenmeTro.ParameterID(0, 389, ParameterType.RealParameter)
         Me.digout3levelTextBox.ParameterNumber = 389
         Me.digout3levelTextBox.PortNumber = 0
         Me.digout3levelTextBox.UserEngMaxValue = "0"
@@ -488,7 +488,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.digout3ComboBox.HideReserved = True
         Me.digout3ComboBox.KeepFocusWhenInvalid = False
         Me.digout3ComboBox.Name = "digout3ComboBox"
-        Me.digout3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 388, ZenmeTro.ParameterType.Integer)
+        Me.digout3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 388, ParameterType.RealParameter)
         Me.digout3ComboBox.ParameterNumber = 388
         Me.digout3ComboBox.PortNumber = 0
         Me.digout3ComboBox.SelectedEnum = -1
@@ -530,7 +530,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig3offtimeTextBox.KeepFocusWhenInvalid = False
         Me.dig3offtimeTextBox.Name = "dig3offtimeTextBox"
         Me.dig3offtimeTextBox.OverrideParameterBounds = False
-        Me.dig3offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 391, ZenmeTro.ParameterType.Integer)
+        Me.dig3offtimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 391, ParameterType.RealParameter)
         Me.dig3offtimeTextBox.ParameterNumber = 391
         Me.dig3offtimeTextBox.PortNumber = 0
         Me.dig3offtimeTextBox.UserEngMaxValue = "0"
@@ -544,7 +544,7 @@ Partial Class PF700H_DigitalOut_Page
         Me.dig3ontimeTextBox.KeepFocusWhenInvalid = False
         Me.dig3ontimeTextBox.Name = "dig3ontimeTextBox"
         Me.dig3ontimeTextBox.OverrideParameterBounds = False
-        Me.dig3ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 390, ZenmeTro.ParameterType.Integer)
+        Me.dig3ontimeTextBox.ParameterID = New ZenmeTro.ParameterID(0, 390, ParameterType.RealParameter)
         Me.dig3ontimeTextBox.ParameterNumber = 390
         Me.dig3ontimeTextBox.PortNumber = 0
         Me.dig3ontimeTextBox.UserEngMaxValue = "0"

@@ -133,7 +133,7 @@ Partial Public Class PF700H_DirectionTest_Page
         Me.jogRefTextBox.KeepFocusWhenInvalid = False
         Me.jogRefTextBox.Name = "jogRefTextBox"
         Me.jogRefTextBox.OverrideParameterBounds = False
-        Me.jogRefTextBox.ParameterID = New ParameterID(0, 100, ParameterType.Dynamic32)
+        Me.jogRefTextBox.ParameterID = New ParameterID(0, 100, ParameterType.RealParameter)
         Me.jogRefTextBox.ParameterNumber = 100
         Me.jogRefTextBox.PortNumber = 0
         Me.jogRefTextBox.UserEngMaxValue = "0"
@@ -256,7 +256,7 @@ Partial Public Class PF700H_DirectionTest_Page
         Me.speedReferenceComboBox.HideReserved = True
         Me.speedReferenceComboBox.KeepFocusWhenInvalid = False
         Me.speedReferenceComboBox.Name = "speedReferenceComboBox"
-        Me.speedReferenceComboBox.ParameterID = New ParameterID(0, 90, ParameterType.Dynamic32)
+        Me.speedReferenceComboBox.ParameterID = New ParameterID(0, 90, ParameterType.RealParameter)
         Me.speedReferenceComboBox.ParameterNumber = 90
         Me.speedReferenceComboBox.PortNumber = 0
         Me.speedReferenceComboBox.SelectedEnum = CType(-1, Short)

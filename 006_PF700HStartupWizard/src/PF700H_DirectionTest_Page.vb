@@ -396,7 +396,7 @@ Public Class PF700H_DirectionTest_Page
 
     End Sub
 
-    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As ZenmeTro.LostControlEventArgs) Handles driveControl.ReceivedErrorMessage
+    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles driveControl.ReceivedErrorMessage
         MessageBox.Show(My.Resources.PF700H_DirectionTest_Page2.CommLossMessage, My.Resources.PF700H_DirectionTest_Page2.CommLossTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Me.DisableDriveControl()
     End Sub

@@ -70,7 +70,7 @@ Partial Class PF700H_MotorData_Page
         Me.motornppowerTextBox.KeepFocusWhenInvalid = False
         Me.motornppowerTextBox.Name = "motornppowerTextBox"
         Me.motornppowerTextBox.OverrideParameterBounds = False
-        Me.motornppowerTextBox.ParameterID = New ParameterID(CType(0, Short), 45, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motornppowerTextBox.ParameterID = New ParameterID(CType(0, Short), 45, ParameterType.RealParameter)
         Me.motornppowerTextBox.ParameterNumber = 45
         Me.motornppowerTextBox.PortNumber = 0
         Me.motornppowerTextBox.UserEngMaxValue = "0"
@@ -84,7 +84,7 @@ Partial Class PF700H_MotorData_Page
         Me.motornpflaTextBox.KeepFocusWhenInvalid = False
         Me.motornpflaTextBox.Name = "motornpflaTextBox"
         Me.motornpflaTextBox.OverrideParameterBounds = False
-        Me.motornpflaTextBox.ParameterID = New ParameterID(CType(0, Short), 42, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motornpflaTextBox.ParameterID = New ParameterID(CType(0, Short), 42, ParameterType.RealParameter)
         Me.motornpflaTextBox.ParameterNumber = 42
         Me.motornpflaTextBox.PortNumber = 0
         Me.motornpflaTextBox.UserEngMaxValue = "0"
@@ -98,7 +98,7 @@ Partial Class PF700H_MotorData_Page
         Me.motornpvoltsTextBox.KeepFocusWhenInvalid = False
         Me.motornpvoltsTextBox.Name = "motornpvoltsTextBox"
         Me.motornpvoltsTextBox.OverrideParameterBounds = False
-        Me.motornpvoltsTextBox.ParameterID = New ParameterID(CType(0, Short), 41, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motornpvoltsTextBox.ParameterID = New ParameterID(CType(0, Short), 41, ParameterType.RealParameter)
         Me.motornpvoltsTextBox.ParameterNumber = 41
         Me.motornpvoltsTextBox.PortNumber = 0
         Me.motornpvoltsTextBox.UserEngMaxValue = "0"
@@ -112,7 +112,7 @@ Partial Class PF700H_MotorData_Page
         Me.motornphertzTextBox.KeepFocusWhenInvalid = False
         Me.motornphertzTextBox.Name = "motornphertzTextBox"
         Me.motornphertzTextBox.OverrideParameterBounds = False
-        Me.motornphertzTextBox.ParameterID = New ParameterID(CType(0, Short), 43, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motornphertzTextBox.ParameterID = New ParameterID(CType(0, Short), 43, ParameterType.RealParameter)
         Me.motornphertzTextBox.ParameterNumber = 43
         Me.motornphertzTextBox.PortNumber = 0
         Me.motornphertzTextBox.UserEngMaxValue = "0"
@@ -126,7 +126,7 @@ Partial Class PF700H_MotorData_Page
         Me.motornprpmTextBox.KeepFocusWhenInvalid = False
         Me.motornprpmTextBox.Name = "motornprpmTextBox"
         Me.motornprpmTextBox.OverrideParameterBounds = False
-        Me.motornprpmTextBox.ParameterID = New ParameterID(CType(0, Short), 44, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motornprpmTextBox.ParameterID = New ParameterID(CType(0, Short), 44, ParameterType.RealParameter)
         Me.motornprpmTextBox.ParameterNumber = 44
         Me.motornprpmTextBox.PortNumber = 0
         Me.motornprpmTextBox.UserEngMaxValue = "0"
@@ -140,7 +140,7 @@ Partial Class PF700H_MotorData_Page
         Me.motorpolesTextBox.KeepFocusWhenInvalid = False
         Me.motorpolesTextBox.Name = "motorpolesTextBox"
         Me.motorpolesTextBox.OverrideParameterBounds = False
-        Me.motorpolesTextBox.ParameterID = New ParameterID(CType(0, Short), 49, ParameterID.ParameterType.kParameterTypeNone)
+        Me.motorpolesTextBox.ParameterID = New ParameterID(CType(0, Short), 49, ParameterType.RealParameter)
         Me.motorpolesTextBox.ParameterNumber = 49
         Me.motorpolesTextBox.PortNumber = 0
         Me.motorpolesTextBox.UserEngMaxValue = "0"
@@ -221,7 +221,7 @@ Partial Class PF700H_MotorData_Page
         Me.powerunitsComboBox.HideReserved = True
         Me.powerunitsComboBox.KeepFocusWhenInvalid = False
         Me.powerunitsComboBox.Name = "powerunitsComboBox"
-        Me.powerunitsComboBox.ParameterID = New ParameterID(CType(0, Short), 46, ParameterID.ParameterType.kParameterTypeNone)
+        Me.powerunitsComboBox.ParameterID = New ParameterID(CType(0, Short), 46, ParameterType.RealParameter)
         Me.powerunitsComboBox.ParameterNumber = 46
         Me.powerunitsComboBox.PortNumber = 0
         Me.powerunitsComboBox.SelectedEnum = -1

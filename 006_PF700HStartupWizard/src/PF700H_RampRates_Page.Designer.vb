@@ -83,7 +83,7 @@ Partial Class PF700H_RampRates_Page
         Me.scurveTextBox.KeepFocusWhenInvalid = False
         Me.scurveTextBox.Name = "scurveTextBox"
         Me.scurveTextBox.OverrideParameterBounds = False
-        Me.scurveTextBox.ParameterID = New ParameterID(0, 146, ParameterType.Param)
+        Me.scurveTextBox.ParameterID = New ParameterID(0, 146, ParameterType.RealParameter)
         Me.scurveTextBox.ParameterNumber = 146
         Me.scurveTextBox.PortNumber = 0
         Me.scurveTextBox.UserEngMaxValue = "0"
@@ -97,7 +97,7 @@ Partial Class PF700H_RampRates_Page
         Me.deceltime1TextBox.KeepFocusWhenInvalid = False
         Me.deceltime1TextBox.Name = "deceltime1TextBox"
         Me.deceltime1TextBox.OverrideParameterBounds = False
-        Me.deceltime1TextBox.ParameterID = New ParameterID(0, 142, ParameterType.Param)
+        Me.deceltime1TextBox.ParameterID = New ParameterID(0, 142, ParameterType.RealParameter)
         Me.deceltime1TextBox.ParameterNumber = 142
         Me.deceltime1TextBox.PortNumber = 0
         Me.deceltime1TextBox.UserEngMaxValue = "0"
@@ -111,7 +111,7 @@ Partial Class PF700H_RampRates_Page
         Me.acceltime1TextBox.KeepFocusWhenInvalid = False
         Me.acceltime1TextBox.Name = "acceltime1TextBox"
         Me.acceltime1TextBox.OverrideParameterBounds = False
-        Me.acceltime1TextBox.ParameterID = New ParameterID(0, 140, ParameterType.Param)
+        Me.acceltime1TextBox.ParameterID = New ParameterID(0, 140, ParameterType.RealParameter)
         Me.acceltime1TextBox.ParameterNumber = 140
         Me.acceltime1TextBox.PortNumber = 0
         Me.acceltime1TextBox.UserEngMaxValue = "0"
@@ -154,7 +154,7 @@ Partial Class PF700H_RampRates_Page
         Me.minspeedTextBox.KeepFocusWhenInvalid = False
         Me.minspeedTextBox.Name = "minspeedTextBox"
         Me.minspeedTextBox.OverrideParameterBounds = False
-        Me.minspeedTextBox.ParameterID = New ParameterID(0, 81, ParameterType.Param)
+        Me.minspeedTextBox.ParameterID = New ParameterID(0, 81, ParameterType.RealParameter)
         Me.minspeedTextBox.ParameterNumber = 81
         Me.minspeedTextBox.PortNumber = 0
         Me.minspeedTextBox.UserEngMaxValue = "0"
@@ -168,7 +168,7 @@ Partial Class PF700H_RampRates_Page
         Me.maxspeedTextBox.KeepFocusWhenInvalid = False
         Me.maxspeedTextBox.Name = "maxspeedTextBox"
         Me.maxspeedTextBox.OverrideParameterBounds = False
-        Me.maxspeedTextBox.ParameterID = New ParameterID(0, 82, ParameterType.Param)
+        Me.maxspeedTextBox.ParameterID = New ParameterID(0, 82, ParameterType.RealParameter)
         Me.maxspeedTextBox.ParameterNumber = 82
         Me.maxspeedTextBox.PortNumber = 0
         Me.maxspeedTextBox.UserEngMaxValue = "0"
@@ -203,7 +203,7 @@ Partial Class PF700H_RampRates_Page
         Me.revspeedTextBox.KeepFocusWhenInvalid = False
         Me.revspeedTextBox.Name = "revspeedTextBox"
         Me.revspeedTextBox.OverrideParameterBounds = False
-        Me.revspeedTextBox.ParameterID = New ParameterID(0, 454, ParameterType.Param)
+        Me.revspeedTextBox.ParameterID = New ParameterID(0, 454, ParameterType.RealParameter)
         Me.revspeedTextBox.ParameterNumber = 454
         Me.revspeedTextBox.PortNumber = 0
         Me.revspeedTextBox.UserEngMaxValue = "0"

@@ -24,7 +24,7 @@ Public Class PF700H_RampRates_Page
         If Me.DesignMode Then
             MyBase.OnLoad(e)
         Else
-            Dim rParameter As Parameter
+            Dim rParameter As CachedParameter
 
             ' Set here, before ModifyMinMax below installs this page's own engineering limits on
             ' these boxes.
@@ -109,7 +109,7 @@ Public Class PF700H_RampRates_Page
     ''' written separately because it has no bound box.
     ''' </summary>
     Public Overrides Function ApplyChanges() As WriteResult
-        Dim rParameterInfo As ParameterInfo
+        Dim rParameterInfo As structFullParameterInfo
         Dim ecrWritten As Boolean = False
 
         Dim result As WriteResult
@@ -141,8 +141,8 @@ Public Class PF700H_RampRates_Page
 
     Public Overrides Function GetPendingChanges() As System.Collections.ArrayList
         Dim pendingChanges As New System.Collections.ArrayList
-        Dim rParameter As Parameter
-        Dim rParameterInfo As ParameterInfo
+        Dim rParameter As CachedParameter
+        Dim rParameterInfo As structFullParameterInfo
         Dim strValue As String
         Dim nValue As Integer
 
@@ -474,7 +474,7 @@ Public Class PF700H_RampRates_Page
 
             ' Whether P79 exists is asked only once per page instance; the two flags keep the
             ' answer.
-            Wizard.DeviceAccessObj.GetDoesParameterExists(New ParameterID(0, 79, ParameterType.Param), UnitsParamExists)
+            Wizard.DeviceAccessObj.GetDoesParameterExists(New ParameterID(0, 79, ParameterType.RealParameter), UnitsParamExists)
             CheckedUnitsParam = True
 
         End If

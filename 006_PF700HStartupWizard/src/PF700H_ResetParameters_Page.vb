@@ -236,7 +236,7 @@ Public Class PF700H_ResetParameters_Page
             Exit Sub
         End If
 
-        Dim param As RAController.RAParameter
+        Dim param As SylaTec.CachedParameter
         param = Me.Wizard.GetCachedParameter(Me.portNumber, 202)
         ' This changes only the cached parameter and does not write to the drive.
         param.SetInternalValue(Me.voltageclassComboBox.SelectedIndex)

@@ -133,7 +133,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.speedcontrolComboBox.HideReserved = True
         Me.speedcontrolComboBox.KeepFocusWhenInvalid = False
         Me.speedcontrolComboBox.Name = "speedcontrolComboBox"
-        Me.speedcontrolComboBox.ParameterID = New ParameterID(0, 90, ParameterType.Settings)
+        Me.speedcontrolComboBox.ParameterID = New ParameterID(0, 90, ParameterType.RealParameter)
         Me.speedcontrolComboBox.ParameterNumber = 90
         Me.speedcontrolComboBox.PortNumber = 0
         Me.speedcontrolComboBox.SelectedEnum = -1
@@ -184,7 +184,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed1TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed1TextBox.Name = "presetspeed1TextBox"
         Me.presetspeed1TextBox.OverrideParameterBounds = False
-        Me.presetspeed1TextBox.ParameterID = New ParameterID(0, 101, ParameterType.Settings)
+        Me.presetspeed1TextBox.ParameterID = New ParameterID(0, 101, ParameterType.RealParameter)
         Me.presetspeed1TextBox.ParameterNumber = 101
         Me.presetspeed1TextBox.PortNumber = 0
         Me.presetspeed1TextBox.UserEngMaxValue = "0"
@@ -198,7 +198,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed2TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed2TextBox.Name = "presetspeed2TextBox"
         Me.presetspeed2TextBox.OverrideParameterBounds = False
-        Me.presetspeed2TextBox.ParameterID = New ParameterID(0, 102, ParameterType.Settings)
+        Me.presetspeed2TextBox.ParameterID = New ParameterID(0, 102, ParameterType.RealParameter)
         Me.presetspeed2TextBox.ParameterNumber = 102
         Me.presetspeed2TextBox.PortNumber = 0
         Me.presetspeed2TextBox.UserEngMaxValue = "0"
@@ -212,7 +212,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed3TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed3TextBox.Name = "presetspeed3TextBox"
         Me.presetspeed3TextBox.OverrideParameterBounds = False
-        Me.presetspeed3TextBox.ParameterID = New ParameterID(0, 103, ParameterType.Settings)
+        Me.presetspeed3TextBox.ParameterID = New ParameterID(0, 103, ParameterType.RealParameter)
         Me.presetspeed3TextBox.ParameterNumber = 103
         Me.presetspeed3TextBox.PortNumber = 0
         Me.presetspeed3TextBox.UserEngMaxValue = "0"
@@ -226,7 +226,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed4TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed4TextBox.Name = "presetspeed4TextBox"
         Me.presetspeed4TextBox.OverrideParameterBounds = False
-        Me.presetspeed4TextBox.ParameterID = New ParameterID(0, 104, ParameterType.Settings)
+        Me.presetspeed4TextBox.ParameterID = New ParameterID(0, 104, ParameterType.RealParameter)
         Me.presetspeed4TextBox.ParameterNumber = 104
         Me.presetspeed4TextBox.PortNumber = 0
         Me.presetspeed4TextBox.UserEngMaxValue = "0"
@@ -240,7 +240,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed5TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed5TextBox.Name = "presetspeed5TextBox"
         Me.presetspeed5TextBox.OverrideParameterBounds = False
-        Me.presetspeed5TextBox.ParameterID = New ParameterID(0, 105, ParameterType.Settings)
+        Me.presetspeed5TextBox.ParameterID = New ParameterID(0, 105, ParameterType.RealParameter)
         Me.presetspeed5TextBox.ParameterNumber = 105
         Me.presetspeed5TextBox.PortNumber = 0
         Me.presetspeed5TextBox.UserEngMaxValue = "0"
@@ -254,7 +254,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed6TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed6TextBox.Name = "presetspeed6TextBox"
         Me.presetspeed6TextBox.OverrideParameterBounds = False
-        Me.presetspeed6TextBox.ParameterID = New ParameterID(0, 106, ParameterType.Settings)
+        Me.presetspeed6TextBox.ParameterID = New ParameterID(0, 106, ParameterType.RealParameter)
         Me.presetspeed6TextBox.ParameterNumber = 106
         Me.presetspeed6TextBox.PortNumber = 0
         Me.presetspeed6TextBox.UserEngMaxValue = "0"
@@ -268,7 +268,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.presetspeed7TextBox.KeepFocusWhenInvalid = False
         Me.presetspeed7TextBox.Name = "presetspeed7TextBox"
         Me.presetspeed7TextBox.OverrideParameterBounds = False
-        Me.presetspeed7TextBox.ParameterID = New ParameterID(0, 107, ParameterType.Settings)
+        Me.presetspeed7TextBox.ParameterID = New ParameterID(0, 107, ParameterType.RealParameter)
         Me.presetspeed7TextBox.ParameterNumber = 107
         Me.presetspeed7TextBox.PortNumber = 0
         Me.presetspeed7TextBox.UserEngMaxValue = "0"
@@ -311,7 +311,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.moprateTextBox.KeepFocusWhenInvalid = False
         Me.moprateTextBox.Name = "moprateTextBox"
         Me.moprateTextBox.OverrideParameterBounds = False
-        Me.moprateTextBox.ParameterID = New ParameterID(0, 195, ParameterType.Settings)
+        Me.moprateTextBox.ParameterID = New ParameterID(0, 195, ParameterType.RealParameter)
         Me.moprateTextBox.ParameterNumber = 195
         Me.moprateTextBox.PortNumber = 0
         Me.moprateTextBox.UserEngMaxValue = "0"
@@ -342,7 +342,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.analogln1hiTextBox.KeepFocusWhenInvalid = False
         Me.analogln1hiTextBox.Name = "analogln1hiTextBox"
         Me.analogln1hiTextBox.OverrideParameterBounds = False
-        Me.analogln1hiTextBox.ParameterID = New ParameterID(0, 322, ParameterType.Settings)
+        Me.analogln1hiTextBox.ParameterID = New ParameterID(0, 322, ParameterType.RealParameter)
         Me.analogln1hiTextBox.ParameterNumber = 322
         Me.analogln1hiTextBox.PortNumber = 0
         Me.analogln1hiTextBox.UserEngMaxValue = "0"
@@ -356,7 +356,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.analogln1loTextBox.KeepFocusWhenInvalid = False
         Me.analogln1loTextBox.Name = "analogln1loTextBox"
         Me.analogln1loTextBox.OverrideParameterBounds = False
-        Me.analogln1loTextBox.ParameterID = New ParameterID(0, 323, ParameterType.Settings)
+        Me.analogln1loTextBox.ParameterID = New ParameterID(0, 323, ParameterType.RealParameter)
         Me.analogln1loTextBox.ParameterNumber = 323
         Me.analogln1loTextBox.PortNumber = 0
         Me.analogln1loTextBox.UserEngMaxValue = "0"
@@ -370,7 +370,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.analogln2hiTextBox.KeepFocusWhenInvalid = False
         Me.analogln2hiTextBox.Name = "analogln2hiTextBox"
         Me.analogln2hiTextBox.OverrideParameterBounds = False
-        Me.analogln2hiTextBox.ParameterID = New ParameterID(0, 325, ParameterType.Settings)
+        Me.analogln2hiTextBox.ParameterID = New ParameterID(0, 325, ParameterType.RealParameter)
         Me.analogln2hiTextBox.ParameterNumber = 325
         Me.analogln2hiTextBox.PortNumber = 0
         Me.analogln2hiTextBox.UserEngMaxValue = "0"
@@ -384,7 +384,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.analogln2loTextBox.KeepFocusWhenInvalid = False
         Me.analogln2loTextBox.Name = "analogln2loTextBox"
         Me.analogln2loTextBox.OverrideParameterBounds = False
-        Me.analogln2loTextBox.ParameterID = New ParameterID(0, 326, ParameterType.Settings)
+        Me.analogln2loTextBox.ParameterID = New ParameterID(0, 326, ParameterType.RealParameter)
         Me.analogln2loTextBox.ParameterNumber = 326
         Me.analogln2loTextBox.PortNumber = 0
         Me.analogln2loTextBox.UserEngMaxValue = "0"
@@ -398,7 +398,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.speedrefahiTextBox.KeepFocusWhenInvalid = False
         Me.speedrefahiTextBox.Name = "speedrefahiTextBox"
         Me.speedrefahiTextBox.OverrideParameterBounds = False
-        Me.speedrefahiTextBox.ParameterID = New ParameterID(0, 91, ParameterType.Settings)
+        Me.speedrefahiTextBox.ParameterID = New ParameterID(0, 91, ParameterType.RealParameter)
         Me.speedrefahiTextBox.ParameterNumber = 91
         Me.speedrefahiTextBox.PortNumber = 0
         Me.speedrefahiTextBox.UserEngMaxValue = "0"
@@ -412,7 +412,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.speedrefaloTextBox.KeepFocusWhenInvalid = False
         Me.speedrefaloTextBox.Name = "speedrefaloTextBox"
         Me.speedrefaloTextBox.OverrideParameterBounds = False
-        Me.speedrefaloTextBox.ParameterID = New ParameterID(0, 92, ParameterType.Settings)
+        Me.speedrefaloTextBox.ParameterID = New ParameterID(0, 92, ParameterType.RealParameter)
         Me.speedrefaloTextBox.ParameterNumber = 92
         Me.speedrefaloTextBox.PortNumber = 0
         Me.speedrefaloTextBox.UserEngMaxValue = "0"
@@ -475,7 +475,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.loss1ComboBox.HideReserved = True
         Me.loss1ComboBox.KeepFocusWhenInvalid = False
         Me.loss1ComboBox.Name = "loss1ComboBox"
-        Me.loss1ComboBox.ParameterID = New ParameterID(0, 324, ParameterType.Settings)
+        Me.loss1ComboBox.ParameterID = New ParameterID(0, 324, ParameterType.RealParameter)
         Me.loss1ComboBox.ParameterNumber = 324
         Me.loss1ComboBox.PortNumber = 0
         Me.loss1ComboBox.SelectedEnum = -1
@@ -488,7 +488,7 @@ Partial Class PF700H_SpeedTorqueControl_Page
         Me.loss2ComboBox.HideReserved = True
         Me.loss2ComboBox.KeepFocusWhenInvalid = False
         Me.loss2ComboBox.Name = "loss2ComboBox"
-        Me.loss2ComboBox.ParameterID = New ParameterID(0, 327, ParameterType.Settings)
+        Me.loss2ComboBox.ParameterID = New ParameterID(0, 327, ParameterType.RealParameter)
         Me.loss2ComboBox.ParameterNumber = 327
         Me.loss2ComboBox.PortNumber = 0
         Me.loss2ComboBox.SelectedEnum = -1

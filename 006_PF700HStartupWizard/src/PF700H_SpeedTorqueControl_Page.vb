@@ -235,7 +235,7 @@ Public Class PF700H_SpeedTorqueControl_Page
         While IndicatorUpdate
             If (GetSpeedControlComboBox_SelIndex() >= 0) Then
                 If GetSpeedControlComboBox_SelItem.EnumValue = ANALOG1INDEX Then
-                    If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 16, value) = WriteResult.ResultType.Success Then
+                    If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 16, value) = ZenmeTro.DpiErrors.Okay Then
                         Me.SetLabelText(AnalogValue, value)
                         System.Threading.Thread.Sleep(500)
                     Else
@@ -249,7 +249,7 @@ Public Class PF700H_SpeedTorqueControl_Page
                         End If
                     End If
                 ElseIf GetSpeedControlComboBox_SelItem.EnumValue = ANALOG2INDEX Then
-                    If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 17, value) = WriteResult.ResultType.Success Then
+                    If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 17, value) = ZenmeTro.DpiErrors.Okay Then
                         Me.SetLabelText(AnalogValue, value)
                         System.Threading.Thread.Sleep(500)
                     Else
@@ -332,7 +332,7 @@ Public Class PF700H_SpeedTorqueControl_Page
         ' Existence is checked on port 0, while the value is read from portNumber. Values 2 to 4
         ' are shifted down by 2, so raw 1 and 3 show RPM, and 0, 2, 4 or any other value show Hz.
         ' Without P79 the unit labels keep their resource text.
-        Wizard.DeviceAccessObj.GetDoesParameterExists(New ParameterID(0, 79, ParameterType.Settings), testbit)
+        Wizard.DeviceAccessObj.GetDoesParameterExists(New ParameterID(0, 79, ParameterType.RealParameter), testbit)
         If testbit Then
             Dim value As Integer = (Wizard.GetCachedParameter(portNumber, 79).InternalValue)
             If value > 1 And value <= 4 Then

@@ -85,7 +85,7 @@ Partial Class PF700VC_StopBrakeModes_Page
         Me.dcbraketimeTextBox.KeepFocusWhenInvalid = False
         Me.dcbraketimeTextBox.Name = "dcbraketimeTextBox"
         Me.dcbraketimeTextBox.OverrideParameterBounds = False
-        Me.dcbraketimeTextBox.ParameterID = New ParameterID(0, 159, ParameterType.piTypeBinary)
+        Me.dcbraketimeTextBox.ParameterID = New ParameterID(0, 159, ParameterType.RealParameter)
         Me.dcbraketimeTextBox.ParameterNumber = 159
         Me.dcbraketimeTextBox.PortNumber = 0
         Me.dcbraketimeTextBox.UserEngMaxValue = "0"
@@ -101,7 +101,7 @@ Partial Class PF700VC_StopBrakeModes_Page
         Me.dbresistortypeComboBox.HideReserved = True
         Me.dbresistortypeComboBox.KeepFocusWhenInvalid = False
         Me.dbresistortypeComboBox.Name = "dbresistortypeComboBox"
-        Me.dbresistortypeComboBox.ParameterID = New ParameterID(0, 163, ParameterType.piTypeBinary)
+        Me.dbresistortypeComboBox.ParameterID = New ParameterID(0, 163, ParameterType.RealParameter)
         Me.dbresistortypeComboBox.ParameterNumber = 163
         Me.dbresistortypeComboBox.PortNumber = 0
         Me.dbresistortypeComboBox.SelectedEnum = CType(-1, Short)
@@ -112,7 +112,7 @@ Partial Class PF700VC_StopBrakeModes_Page
         Me.dcbrakelevelTextBox.KeepFocusWhenInvalid = False
         Me.dcbrakelevelTextBox.Name = "dcbrakelevelTextBox"
         Me.dcbrakelevelTextBox.OverrideParameterBounds = False
-        Me.dcbrakelevelTextBox.ParameterID = New ParameterID(0, 158, ParameterType.piTypeBinary)
+        Me.dcbrakelevelTextBox.ParameterID = New ParameterID(0, 158, ParameterType.RealParameter)
         Me.dcbrakelevelTextBox.ParameterNumber = 158
         Me.dcbrakelevelTextBox.PortNumber = 0
         Me.dcbrakelevelTextBox.UserEngMaxValue = "0"
@@ -128,7 +128,7 @@ Partial Class PF700VC_StopBrakeModes_Page
         Me.stopmodeComboBox.HideReserved = True
         Me.stopmodeComboBox.KeepFocusWhenInvalid = False
         Me.stopmodeComboBox.Name = "stopmodeComboBox"
-        Me.stopmodeComboBox.ParameterID = New ParameterID(0, 155, ParameterType.piTypeBinary)
+        Me.stopmodeComboBox.ParameterID = New ParameterID(0, 155, ParameterType.RealParameter)
         Me.stopmodeComboBox.ParameterNumber = 155
         Me.stopmodeComboBox.PortNumber = 0
         Me.stopmodeComboBox.SelectedEnum = CType(-1, Short)
@@ -151,7 +151,7 @@ Partial Class PF700VC_StopBrakeModes_Page
         Me.busRegModeComboBox.HideReserved = True
         Me.busRegModeComboBox.KeepFocusWhenInvalid = False
         Me.busRegModeComboBox.Name = "busRegModeComboBox"
-        Me.busRegModeComboBox.ParameterID = New ParameterID(0, 161, ParameterType.piTypeBinary)
+        Me.busRegModeComboBox.ParameterID = New ParameterID(0, 161, ParameterType.RealParameter)
         Me.busRegModeComboBox.ParameterNumber = 161
         Me.busRegModeComboBox.PortNumber = 0
         Me.busRegModeComboBox.SelectedEnum = CType(-1, Short)

@@ -2,7 +2,6 @@ Option Strict Off
 
 Imports SylaTec
 Imports ZenmeTro
-Imports RADrvAPI.RADrvAPI
 Imports PF700HStartupWizard.My.Resources.PF700H_StopBrakeModes_Page2
 
 Public Class PF700VC_StopBrakeModes_Page

@@ -1,7 +1,7 @@
 using System;
 using System.ComponentModel;
 using System.Windows.Forms;
-using LanviNixAPI;
+using ZenmeTro;
 using SylaTec.My.Resources;
 
 namespace SylaTec
@@ -16,7 +16,7 @@ namespace SylaTec
 		/// <summary>
 		/// The API form to which this object belongs
 		/// </summary>
-		public LanviNixAPIForm apiForm;
+		public RADrvAPIForm apiForm;
 
 		/// <summary>
 		/// public parameter information.  Each of the fields is an array. 
@@ -58,7 +58,7 @@ namespace SylaTec
 		/// Replaced by InitializeFromConstructor, so the port 0, number 0 ID only remains when
 		/// construction returned early.
 		/// </summary>
-		private ParameterID m_parameterID = new ParameterID(0, 0, ParameterType.ParamTypeVendor);
+		private ParameterID m_parameterID = new ParameterID(0, 0, ParameterType.RealParameter);
 
 		public ParameterID ParameterID
 		{
@@ -85,18 +85,18 @@ namespace SylaTec
 		/// <param name="portNumber">port that this parameter belongs to</param>
 		/// <param name="parameterNumber">index of this parameter</param>
 		/// <param name="apiForm">the LanviNixAPIform that wraps this device object</param>
-		public CachedParameter(int portNumber, int parameterNumber, LanviNixAPIForm apiForm)
+		public CachedParameter(int portNumber, int parameterNumber, RADrvAPIForm apiForm)
 		{
-			InitializeFromConstructor(new ParameterID(portNumber, parameterNumber, ParameterType.ParamTypeVendor), apiForm);
+			InitializeFromConstructor(new ParameterID(portNumber, parameterNumber, ParameterType.RealParameter), apiForm);
 		}
 
 		/// <summary>
 		/// Constructor. The first parameter is the ParameterID object that defines this parameter.  
-		/// The second argument is the reference to the LanviNixAPIForm object that wraps this Device object.
+		/// The second argument is the reference to the RADrvAPIForm object that wraps this Device object.
 		/// </summary>
 		/// <param name="parameterID"></param>
 		/// <param name="apiForm"></param>
-		public CachedParameter(ParameterID parameterID, LanviNixAPIForm apiForm)
+		public CachedParameter(ParameterID parameterID, RADrvAPIForm apiForm)
 		{
 			InitializeFromConstructor(parameterID, apiForm);
 		}
@@ -105,7 +105,7 @@ namespace SylaTec
 		/// On a null form or device access object only Exists_Valid is cleared. apiForm stays null,
 		/// so the Set methods would throw on this object.
 		/// </summary>
-		private void InitializeFromConstructor(ParameterID parameterID, LanviNixAPIForm apiForm)
+		private void InitializeFromConstructor(ParameterID parameterID, RADrvAPIForm apiForm)
 		{
 			if (apiForm == null)
 			{
@@ -137,7 +137,7 @@ namespace SylaTec
 			apiForm.BeginInvoke(m_del_UpdateLink);
 			// Created here but not subscribed anywhere. Callers attach it through
 			// ParameterUpdateDelegate.
-			m_UpdateEventHandler = new LanviNixAPI.Parameters_ValIDEventHandler(ParamUpdateHandler);
+			m_UpdateEventHandler = new ZenmeTro.Parameters_ValIDEventHandler(ParamUpdateHandler);
 		}
 
 		/// <summary>
@@ -406,7 +406,7 @@ namespace SylaTec
 		/// can be added manually to an event chain of parameter updates.
 		/// </summary>
 		/// <returns>reference to delegate object for parameter updates</returns>
-		public LanviNixAPI.Parameters_ValIDEventHandler ParameterUpdateDelegate
+		public ZenmeTro.Parameters_ValIDEventHandler ParameterUpdateDelegate
 		{
 			get
 			{
@@ -414,13 +414,13 @@ namespace SylaTec
 			}
 		}
 
-		protected LanviNixAPI.Parameters_ValIDEventHandler m_UpdateEventHandler;
+		protected ZenmeTro.Parameters_ValIDEventHandler m_UpdateEventHandler;
 
 		/// <summary>
 		/// Applies only the first entry matching this parameter's ID, and only when the internal
 		/// value differs.
 		/// </summary>
-		protected void ParamUpdateHandler(object sender, LanviNixAPI.Parameters_ValIDEventArgs e)
+		protected void ParamUpdateHandler(object sender, ZenmeTro.Parameters_ValIDEventArgs e)
 		{
 			foreach (ParameterValue_ID info in e.ParameterInfo)
 			{
@@ -559,7 +559,7 @@ namespace SylaTec
 			}
 			// Legality is checked before any write. In deferred mode an illegal link is still
 			// stored locally but not hooked to a source.
-			m_bIsLinkLegal = apiForm.IsParameterLinkLegal(nSource, m_parameterID) == LanviNixAPIForm.LinkLegalReasons.IsValid;
+			m_bIsLinkLegal = apiForm.IsParameterLinkLegal(nSource, m_parameterID) == RADrvAPIForm.LinkLegalReasons.IsValid;
 
 			if (apiForm.IsImmediateCommit)
 			{

@@ -290,7 +290,7 @@ namespace SylaTec
         protected delegate void AddLabel_del(string LabelText, out Label label);
         private delegate object EditControlMember_del(Control control, string MemberName, BindingFlags Flags, object[] param);
 
-        public object EditControlMember(Control control, string MemberName, BindingFlags Flags, object[] param)
+        public object EditControlMember(Control control, string MemberName, BindingFlags Flags, params object[] param)
         {
             if (control.InvokeRequired) 
             {

@@ -85,7 +85,7 @@ namespace SylaTec
 		private string m_AuxError;
 		private string m_Error="";
 		private bool m_bIsexpanded;
-		protected LanviNixAPIForm apiForm;
+		protected RADrvAPIForm apiForm;
 		protected WizardPage wizardPage;
 
 		public bool IsValid()
@@ -245,12 +245,12 @@ namespace SylaTec
 		}
 
 		[Browsable(false)]
-		public LanviNixAPIForm SDKForm
+		public RADrvAPIForm SDKForm
 		{
 			get
 			{
                 // Walks up the parent chain and caches the result. A WizardPage supplies its
-                // Wizard; a LanviNixAPIForm found first is used directly. Before the control is
+                // Wizard; a RADrvAPIForm found first is used directly. Before the control is
                 // parented this returns null and searches again on the next call.
                 if (apiForm == null)
                 {
@@ -267,9 +267,9 @@ namespace SylaTec
                             apiForm = wizardPage.Wizard;
                             break;
                         }
-                        else if (parentControl is LanviNixAPIForm)
+                        else if (parentControl is RADrvAPIForm)
                         {
-                            apiForm = parentControl as LanviNixAPIForm;
+                            apiForm = parentControl as RADrvAPIForm;
                             break;
                         }
 
@@ -305,9 +305,9 @@ namespace SylaTec
                             apiForm = wizardPage.Wizard;
                             break;
                         }
-                        else if (parentControl is LanviNixAPIForm)
+                        else if (parentControl is RADrvAPIForm)
                         {
-                            apiForm = parentControl as LanviNixAPIForm;
+                            apiForm = parentControl as RADrvAPIForm;
                             break;
                         }
 

@@ -3,6 +3,7 @@ using System.Windows.Forms;
 
 namespace SylaTec
 {
+    public delegate void StepChangeEventHandler(object sender, CurrentStepChange e);
     /// <summary>
     /// Event data for a change of the current step; both step numbers are fixed when the object is
     /// built.

@@ -31,8 +31,8 @@ namespace SylaTec
     /// <summary>
     /// Weak handlers let subscribers be collected without unsubscribing.
     /// </summary>
-    private SylaTec.WeakEventHandler<SylaTec.ChildAddedEventArgs> m_ChildrenAdded = new WeakEventHandler<ChildAddedEventArgs>();
-    private SylaTec.WeakEventHandler<System.EventArgs> m_Initialized = new WeakEventHandler<EventArgs>();
+    private global::WeakEventHandler<SylaTec.ChildAddedEventArgs> m_ChildrenAdded = new WeakEventHandler<ChildAddedEventArgs>();
+    private global::WeakEventHandler<System.EventArgs> m_Initialized = new WeakEventHandler<EventArgs>();
 
     protected DTN_BaseDoc(SylaTec.APIFormDA_ID apiID, SylaTec.TreeNodeID treeNodeID, SylaTec.IDTN_Document parent)
     {

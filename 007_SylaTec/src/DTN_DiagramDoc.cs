@@ -3,7 +3,7 @@
 using System;
 using System.Diagnostics;
 using System.Windows.Forms;
-using RADrvAPI_DA = RADrvAPI.RADrvAPI;
+using RADrvAPI_DA = ZenmeTro;
 
 #endregion
 

@@ -4,7 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.Windows.Forms;
-using RADrvAPI_DA = RADrvAPI.RADrvAPI;
+using RADrvAPI_DA = ZenmeTro;
 
 #endregion
 
@@ -74,7 +74,7 @@ namespace SylaTec
             [DebuggerStepThrough]
             get
             {
-                if (m_Type != ParameterType.Parameter)
+                if (m_Type != ParameterType.RealParameter)
                     return NodeTypes.VirtualFile;
                 else
                     return NodeTypes.File;
@@ -103,14 +103,14 @@ namespace SylaTec
                 // Add Real parameter files
                 if (initData.HasReal)
                 {
-                    nRetVal = da.GetFileCount(initData.Port, ParameterType.Parameter, out fileCount);
+                    nRetVal = da.GetFileCount(initData.Port, ParameterType.RealParameter, out fileCount);
                     if (nRetVal == 0 && fileCount > 0)
                     {
                         // File numbers are 1-based, so the loop runs up to and including
                         // fileCount.
                         for (x = 1; x <= fileCount; x++)
                         {
-                            toAdd.Add(new DTN_FileDoc(initData.Parent.MainID, initData.Port, ParameterType.Parameter, x, initData.Parent));
+                            toAdd.Add(new DTN_FileDoc(initData.Parent.MainID, initData.Port, ParameterType.RealParameter, x, initData.Parent));
                         }
                     }
                 }

@@ -90,7 +90,7 @@ namespace SylaTec
             [DebuggerStepThrough]
             get
             {
-                if (m_Type != ParameterType.Parameter)
+                if (m_Type != ParameterType.RealParameter)
                     return NodeTypes.VirtualGroup;
                 else
                     return NodeTypes.Group;

@@ -4,7 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.Windows.Forms;
-using RADrvAPI_DA = RADrvAPI.RADrvAPI;
+using RADrvAPI_DA = ZenmeTro;
 
 #endregion
 
@@ -100,11 +100,11 @@ namespace SylaTec
                 {
                     case ParameterType.VirtualParameter:
                         return NodeTypes.VirtualParameterList;
-                    case ParameterType.DiagnosticItem:
+                    case ParameterType.RealDiagnostic:
                         return NodeTypes.DiagnosticList;
-                    case ParameterType.VirtualDiagnosticItem:
+                    case ParameterType.VirtualDiagnostic:
                         return NodeTypes.VirtualDiagnosticList;
-                    case ParameterType.Parameter:
+                    case ParameterType.RealParameter:
                     default:
                         return NodeTypes.ParameterList;
                 }
@@ -130,10 +130,10 @@ namespace SylaTec
                 {
                     // A list is only added when the query returns 0 and reports at least one
                     // parameter. A failed or empty query leaves that list out of the tree.
-                    nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.Parameter, out lastParamID);
+                    nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.RealParameter, out lastParamID);
                     if (nRetVal == 0 && lastParamID.Number > 0)
                     {
-                        toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.Parameter,
+                        toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.RealParameter,
                             lastParamID.Number, initData.IsPeripheral, initData.Parent));
                     }
 
@@ -141,10 +141,10 @@ namespace SylaTec
                     // is supported. Virtual diagnostics have no such check.
                     if (initData.RealSupportBits.DiagnosticClassSupported)
                     {
-                        nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.DiagnosticItem, out lastParamID);
+                        nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.RealDiagnostic, out lastParamID);
                         if (nRetVal == 0 && lastParamID.Number > 0)
                         {
-                            toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.DiagnosticItem,
+                            toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.RealDiagnostic,
                                 lastParamID.Number, initData.IsPeripheral, initData.Parent));
                         }
                     }
@@ -159,10 +159,10 @@ namespace SylaTec
                             lastParamID.Number, initData.IsPeripheral, initData.Parent));
                     }
 
-                    nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.VirtualDiagnosticItem, out lastParamID);
+                    nRetVal = da.GetLastParameterNumber(initData.Port, ParameterType.VirtualDiagnostic, out lastParamID);
                     if (nRetVal == 0 && lastParamID.Number > 0)
                     {
-                        toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.VirtualDiagnosticItem,
+                        toAdd.Add(new DTN_LinearListDoc(initData.Parent.MainID, initData.Port, ParameterType.VirtualDiagnostic,
                             lastParamID.Number, initData.IsPeripheral, initData.Parent));
                     }
                 }
@@ -187,11 +187,11 @@ namespace SylaTec
                 return;
             switch (this.Type)
             {
-                case ParameterType.DiagnosticItem:
-                case ParameterType.VirtualDiagnosticItem:
+                case ParameterType.RealDiagnostic:
+                case ParameterType.VirtualDiagnostic:
                     this.Text = My.Resources.WizardControlsResource.DiagnosticItemList;
                     break;
-                case ParameterType.Parameter:
+                case ParameterType.RealParameter:
                     // Port 0 and non-peripheral ports get the plain parameter list caption. Only
                     // peripheral ports above 0 use the device parameters caption.
                     if (this.Port == 0 || !this.IsPeripheral)
@@ -206,11 +206,11 @@ namespace SylaTec
 
             switch (this.Type)
             {
-                case ParameterType.DiagnosticItem:
-                case ParameterType.VirtualDiagnosticItem:
+                case ParameterType.RealDiagnostic:
+                case ParameterType.VirtualDiagnostic:
                     this.ImageIndex = ImageIndicies.Diagnostic_LL;
                     break;
-                case ParameterType.Parameter:
+                case ParameterType.RealParameter:
                     this.ImageIndex = ImageIndicies.Parameter_LL;
                     break;
                 case ParameterType.VirtualParameter:

@@ -1,4 +1,4 @@
-using LanviNixAPI;
+using ZenmeTro;
 using System.Collections;
 using System.Collections.Generic;
 using System;
@@ -50,9 +50,9 @@ namespace SylaTec {
         #endregion //Event firing functions
 		
 		#region Internal members and properties
-		private LanviNixAPIForm apiForm;
-		private LanviNixAPI.DeviceAccess deviceAccess;
-		private LanviNixAPI.IRAAcquisitionUpdate acqUpdate;
+		private RADrvAPIForm apiForm;
+		private ZenmeTro.DeviceAccess deviceAccess;
+		private ZenmeTro.IRAAcquisitionUpdate acqUpdate;
 		private ToolTip wizardToolTip;
 
 		private ControlAcquisition control;
@@ -168,11 +168,11 @@ namespace SylaTec {
 		}
 		
 		[System.ComponentModel.Browsable(false) ]
-		public LanviNixAPIForm SDKForm {
+		public RADrvAPIForm SDKForm {
 			get {
 				if( apiForm == null ) {
 					WizardPage wz;
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wz );
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wz );
 				}
 				return apiForm;
 			}
@@ -216,7 +216,7 @@ namespace SylaTec {
 		}
 
 		[System.ComponentModel.Browsable(false) ]
-		protected LanviNixAPI.StatusAcquisition StatusObj {
+		protected ZenmeTro.StatusAcquisition StatusObj {
 			get {
 				if ( status == null ) {
 					if ( AcquisitionUpdate != null) {
@@ -233,7 +233,7 @@ namespace SylaTec {
 			}
 		}
 
-		protected LanviNixAPI.ControlAcquisition ControlObj {
+		protected ZenmeTro.ControlAcquisition ControlObj {
 			get {
 				if ( control == null ) {
 					if ( AcquisitionUpdate != null) {
@@ -251,7 +251,7 @@ namespace SylaTec {
 		}
 
 		private void AcqUpdate_CommLost( object sender, CommLostEventArgs e ) {
-			m_bInCommunication = (e.CommLossType == CommLostTypes.CommunicationLost);
+			m_bInCommunication = (e.CommLossType == CommLostTypes.Lost);
 		}
 
 		public void Start() {
@@ -315,7 +315,7 @@ namespace SylaTec {
 			base.OnVisibleChanged( e );
 			if ( Visible ) {
 				if ( StatusObj != null ) {
-					LanviNixAPI.StructReferenceOrFeedBackInfo refFdbkInfo;
+					ZenmeTro.StructReferenceOrFeedBackInfo refFdbkInfo;
 					// A result of zero means the info is valid; otherwise the unit labels are
 					// cleared.
 					if( StatusObj.GetReferenceOrFeedBackInfo( out refFdbkInfo ) == 0 ) {
@@ -915,7 +915,7 @@ namespace SylaTec {
 			this.jogRefTextBox.Location = new System.Drawing.Point( 5, 79 );
 			this.jogRefTextBox.Name = "jogRefTextBox";
 			this.jogRefTextBox.OverrideParameterBounds = false;
-			this.jogRefTextBox.ParameterID = new ParameterID( 0, 0, ParameterType.Device );
+			this.jogRefTextBox.ParameterID = new ParameterID( 0, 0, ParameterType.RealParameter );
 			this.jogRefTextBox.PortNumber = 0;
 			this.jogRefTextBox.Size = new System.Drawing.Size( 100, 20 );
 			this.jogRefTextBox.TabIndex = 4;

@@ -42,7 +42,7 @@ namespace SylaTec
         throw new System.InvalidOperationException();
 
       // Nodes must be created on the GUI thread because they are put straight into the tree.
-      if (SylaTec.ThreadID.Current !=m_DriveTreeView.ThreadID_GUI)
+      if (ZenmeTro.ThreadID.Current !=m_DriveTreeView.ThreadID_GUI)
         throw new System.InvalidOperationException();
 
       if (sdkForm == null)
@@ -174,7 +174,7 @@ namespace SylaTec
       if (sdkForm == null)
         throw new System.InvalidOperationException();
 
-      if (SylaTec.ThreadID.Current != this.m_DriveTreeView.ThreadID_GUI)
+      if (ZenmeTro.ThreadID.Current != this.m_DriveTreeView.ThreadID_GUI)
         throw new System.InvalidOperationException();
 
       SylaTec.DriveTreeView.SetMainThreadDA(item, ThreadID.Current, sdkForm);

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
-using LanviNixAPI;
+using ZenmeTro;
 using System.Windows.Forms;
 using System.Drawing;
 
@@ -18,12 +18,12 @@ namespace SylaTec
         /// thread's entry is registered by SetMainThreadDA. Other threads get clones on demand from
         /// GetDeviceAccess.
         /// </summary>
-        private static Dictionary<APIFormDA_ID, Dictionary<ThreadID, LanviNixAPI.DeviceAccess>> m_ThreadDeviceAccess = new Dictionary<APIFormDA_ID, Dictionary<ThreadID, LanviNixAPI.DeviceAccess>>();
+        private static Dictionary<APIFormDA_ID, Dictionary<ThreadID, ZenmeTro.DeviceAccess>> m_ThreadDeviceAccess = new Dictionary<APIFormDA_ID, Dictionary<ThreadID, ZenmeTro.DeviceAccess>>();
         /// <summary>
         /// Diagram set per exact main-thread device access, filled by SetMainThreadDiagramSet and
         /// read by GetDiagramSet.
         /// </summary>
-        private static Dictionary<ExactDA_ID, LanviNixAPI.IDiagramSet> m_DiagramDocData = new Dictionary<ExactDA_ID, LanviNixAPI.IDiagramSet>();
+        private static Dictionary<ExactDA_ID, ZenmeTro.IDiagramSet> m_DiagramDocData = new Dictionary<ExactDA_ID, ZenmeTro.IDiagramSet>();
         /// <summary>
         /// One root document per API form, created lazily by IDriveTreeLocation.Document. Accessed
         /// under a lock on this dictionary itself, not AsyncObject.
@@ -59,8 +59,8 @@ namespace SylaTec
         private DriveTreeStateInfo m_StateInfo;
         private DriveTreeNodeOptions m_Options;
         private DriveTreeNodeCollection m_ImmediateNodes;
-        private LanviNixAPIForm m_APIForm;
-        private LanviNixAPI.IDiagramSet m_DiagramSet;
+        private RADrvAPIForm m_APIForm;
+        private ZenmeTro.IDiagramSet m_DiagramSet;
         private DriveTreeNodeOptions m_NodeOptions;
         private DriveTreeNodeOptions m_PortOptions;
         private DriveTreeNodeOptions m_ParameterListOptions;
@@ -208,7 +208,7 @@ namespace SylaTec
         /// The API Form associated with this tree, if there is one.
         /// </summary>
         [Browsable(false)]
-        public LanviNixAPIForm SDKForm
+        public RADrvAPIForm SDKForm
         {
             // Resolves the form lazily on first use and caches it. A null result is looked up
             // again on the next call.
@@ -217,7 +217,7 @@ namespace SylaTec
                 if (m_APIForm == null)
                 {
                     WizardPage bogus;
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out m_APIForm, out bogus);
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out m_APIForm, out bogus);
                 }
                 return m_APIForm;
             }
@@ -233,7 +233,7 @@ namespace SylaTec
         /// </summary>
         [Description("The diagram set associated with the diagrams for this tree.")]
         [DefaultValue(null)]
-        public LanviNixAPI.IDiagramSet DiagramSet
+        public ZenmeTro.IDiagramSet DiagramSet
         {
             get { return m_DiagramSet; }
             // Unhooks the old set before hooking the new one, so a replaced set no longer drives
@@ -581,7 +581,7 @@ namespace SylaTec
             {
                 // Virtual and Intermediate groups always use the virtual group options, on any
                 // port. Only real groups on port 0 use the combined options.
-                if (nodeID.Type == ParameterType.Virtual || nodeID.Type == ParameterType.Intermediate)
+                if (nodeID.Type == ParameterType.VirtualDiagnostic || nodeID.Type == ParameterType.VirtualParameter)
                 {
                     VirtualGroupOptionsChanged += optionsChangedHandler;
                     return m_VirtualGroupOptions;
@@ -599,7 +599,7 @@ namespace SylaTec
             }
             else if (nodeID.File >= 0)
             {
-                if (nodeID.Type == ParameterType.Virtual || nodeID.Type == ParameterType.Intermediate)
+                if (nodeID.Type == ParameterType.VirtualDiagnostic || nodeID.Type == ParameterType.VirtualParameter)
                 {
                     VirtualFileOptionsChanged += optionsChangedHandler;
                     return m_VirtualFileOptions;
@@ -615,19 +615,19 @@ namespace SylaTec
                     return m_FileOptions;
                 }
             }
-            else if (nodeID.Type != ParameterType.Any)
+            else if (nodeID.Type != ParameterType.Undefined)
             {
-                if (nodeID.Type == ParameterType.Intermediate)
+                if (nodeID.Type == ParameterType.VirtualParameter)
                 {
                     VirtualParameterListOptionsChanged += optionsChangedHandler;
                     return m_VirtualParamListOptions;
                 }
-                else if (nodeID.Type == ParameterType.Virtual)
+                else if (nodeID.Type == ParameterType.VirtualDiagnostic)
                 {
                     VirtualDiagnosticOptionsChanged += optionsChangedHandler;
                     return m_VirtualDiagnosticListOptions;
                 }
-                else if (nodeID.Type == ParameterType.Normal)
+                else if (nodeID.Type == ParameterType.RealParameter)
                 {
                     if (nodeID.Port == 0)
                     {
@@ -778,7 +778,7 @@ namespace SylaTec
         /// <summary>
         /// Returns the calling thread's own device access for the given main access and form.
         /// </summary>
-        internal static LanviNixAPI.DeviceAccess GetDeviceAccess(LanviNixAPI.DeviceAccess mainThreadDA, LanviNixAPIForm form)
+        internal static ZenmeTro.DeviceAccess GetDeviceAccess(ZenmeTro.DeviceAccess mainThreadDA, RADrvAPIForm form)
         {
             var ID = new APIFormDA_ID(form, mainThreadDA);
             return GetDeviceAccess(ID);
@@ -788,13 +788,13 @@ namespace SylaTec
         /// ArgumentException. Returns null once the main access is disposed or cannot be cloned. A
         /// disposed per-thread clone is replaced with a fresh clone.
         /// </summary>
-        internal static LanviNixAPI.DeviceAccess GetDeviceAccess(APIFormDA_ID apiID)
+        internal static ZenmeTro.DeviceAccess GetDeviceAccess(APIFormDA_ID apiID)
         {
             lock (AsyncObject)
             {
                 ThreadID ID = ThreadID.Current;
 
-                Dictionary<ThreadID, LanviNixAPI.DeviceAccess> wd = null;
+                Dictionary<ThreadID, ZenmeTro.DeviceAccess> wd = null;
                 DeviceAccess mainDA = apiID.DeviceAccess;
 
                 if (mainDA == null || mainDA.IsDisposed)
@@ -836,12 +836,12 @@ namespace SylaTec
         /// <summary>
         /// Returns null when no diagram set was registered for this exact device access.
         /// </summary>
-        internal static LanviNixAPI.IDiagramSet GetDiagramSet(LanviNixAPI.DeviceAccess mainThreadDA)
+        internal static ZenmeTro.IDiagramSet GetDiagramSet(ZenmeTro.DeviceAccess mainThreadDA)
         {
             lock (AsyncObject)
             {
                 ExactDA_ID ID = new ExactDA_ID(mainThreadDA);
-                LanviNixAPI.IDiagramSet ans;
+                ZenmeTro.IDiagramSet ans;
                 if (m_DiagramDocData.TryGetValue(ID, out ans))
                 {
                     return ans;
@@ -859,7 +859,7 @@ namespace SylaTec
         /// <param name="mainThreadDA">the device accesss</param>
         /// <param name="mainThreadID">the thread we're starting from</param>
         /// <remarks>Must be called after each time connect is pressed, since the DA may have been cloned.</remarks>
-        internal static void SetMainThreadDA(LanviNixAPI.DeviceAccess mainThreadDA, ThreadID mainThreadID, LanviNixAPIForm form)
+        internal static void SetMainThreadDA(ZenmeTro.DeviceAccess mainThreadDA, ThreadID mainThreadID, RADrvAPIForm form)
         {
             // Registering the same live instance again is a no-op. A different or disposed entry
             // for the thread is overwritten, but the old object is not disposed here.
@@ -870,11 +870,11 @@ namespace SylaTec
 
             lock (AsyncObject)
             {
-                Dictionary<ThreadID, LanviNixAPI.DeviceAccess> wd = null;
+                Dictionary<ThreadID, ZenmeTro.DeviceAccess> wd = null;
                 APIFormDA_ID ID = new APIFormDA_ID(form, mainThreadDA);
                 if (!m_ThreadDeviceAccess.TryGetValue(ID, out wd))
                 {
-                    wd = new Dictionary<ThreadID, LanviNixAPI.DeviceAccess>();
+                    wd = new Dictionary<ThreadID, ZenmeTro.DeviceAccess>();
                     m_ThreadDeviceAccess.Add(ID, wd);
                 }
                 if (!wd.ContainsKey(mainThreadID))
@@ -883,7 +883,7 @@ namespace SylaTec
                 }
                 else
                 {
-                    LanviNixAPI.DeviceAccess maDA = wd[mainThreadID];
+                    ZenmeTro.DeviceAccess maDA = wd[mainThreadID];
                     if (maDA != null && !maDA.IsDisposed && Object.ReferenceEquals(maDA, mainThreadDA))
                     {
                         //its already set to the same thing.
@@ -898,14 +898,14 @@ namespace SylaTec
         /// Sets the diagram set from the main thread, it must be called on the main thread
         /// </summary>
         /// <remarks>Must be called after each time connect is pressed, since the DA may have been cloned.</remarks>
-        internal static void SetMainThreadDiagramSet(LanviNixAPI.DeviceAccess mainThreadDA, LanviNixAPI.IDiagramSet diagramSet)
+        internal static void SetMainThreadDiagramSet(ZenmeTro.DeviceAccess mainThreadDA, ZenmeTro.IDiagramSet diagramSet)
         {
             SetMainThreadDiagramSet(new ExactDA_ID(mainThreadDA), diagramSet);
         }
         /// <summary>
         /// Last write wins for a given device access.
         /// </summary>
-        internal static void SetMainThreadDiagramSet(ExactDA_ID id, LanviNixAPI.IDiagramSet diagramSet)
+        internal static void SetMainThreadDiagramSet(ExactDA_ID id, ZenmeTro.IDiagramSet diagramSet)
         {
             lock (AsyncObject)
             {
@@ -923,10 +923,10 @@ namespace SylaTec
         {
             lock (AsyncObject)
             {
-                LanviNixAPI.DeviceAccess mainDA;
+                ZenmeTro.DeviceAccess mainDA;
 
                 List<ThreadID> toRemove = new List<ThreadID>();
-                foreach (KeyValuePair<APIFormDA_ID, Dictionary<ThreadID, LanviNixAPI.DeviceAccess>> dict in m_ThreadDeviceAccess)
+                foreach (KeyValuePair<APIFormDA_ID, Dictionary<ThreadID, ZenmeTro.DeviceAccess>> dict in m_ThreadDeviceAccess)
                 {
                     mainDA = dict.Key.DeviceAccess;
                     if (mainDA == null || mainDA.IsDisposed)
@@ -936,7 +936,7 @@ namespace SylaTec
                     }
                     toRemove.Clear();
 
-                    foreach (KeyValuePair<ThreadID, LanviNixAPI.DeviceAccess> kvp in dict.Value)
+                    foreach (KeyValuePair<ThreadID, ZenmeTro.DeviceAccess> kvp in dict.Value)
                     {
                         if (!kvp.Value.Equals(mainDA))
                         {
@@ -1089,7 +1089,7 @@ namespace SylaTec
         {
             lock (AsyncObject)
             {
-                foreach (LanviNixAPI.DiagramRootID id in e.RootIDs)
+                foreach (ZenmeTro.DiagramRootID id in e.RootIDs)
                 {
                     DTN_PortDoc pDoc = (DTN_PortDoc)FindDocument(new TreeNodeID(id.DeviceAccess, id.Port), ((IDriveTreeLocation)this).Document);
                     if (pDoc == null)

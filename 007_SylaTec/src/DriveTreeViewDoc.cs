@@ -32,7 +32,7 @@ namespace SylaTec
     public event System.EventHandler<System.EventArgs> Initialized;
     protected void OnChildrenAdded(SylaTec.ChildAddedEventArgs e)
     {
-      SylaTec.ThreadInvoker.InvokeEvent(this.ChildrenAdded, this, e);
+      ZenmeTro.ThreadInvoker.InvokeEvent(this.ChildrenAdded, this, e);
     }
     /// <summary>
     /// SortedList.Add throws on a duplicate TreeNodeID, so callers check Children first.

@@ -3234,18 +3234,29 @@ namespace SylaTec
         /// </summary>
         protected void ActionControl_UpdateImage(int step, int line)
         {
-            if ((step != this.m_CurrentStep) && (step >= 0))
+            // Mono raises the control's Invalidated (ActionControl_Invalidate) while it is shown and drawn: no re-entry.
+            if ((step != this.m_CurrentStep) && (step >= 0) && !this.m_bUpdatingImage)
             {
-                Control control = (Control) ((StepInformation) this.m_AllStepInfo[step]).OrganizedControls[line];
-                control.Visible = true;
-                Bitmap bitmap = ((StepInformation) this.m_AllStepInfo[step]).OrganizedControlsImages[line];
-                // The bitmap size must match the control. UpdateActionBox makes a new bitmap
-                // whenever the width changes.
-                control.DrawToBitmap(bitmap, new Rectangle(0, 0, bitmap.Width, bitmap.Height));
-                control.Visible = false;
+                this.m_bUpdatingImage = true;
+                try
+                {
+                    Control control = (Control) ((StepInformation) this.m_AllStepInfo[step]).OrganizedControls[line];
+                    control.Visible = true;
+                    Bitmap bitmap = ((StepInformation) this.m_AllStepInfo[step]).OrganizedControlsImages[line];
+                    // The bitmap size must match the control. UpdateActionBox makes a new bitmap
+                    // whenever the width changes.
+                    control.DrawToBitmap(bitmap, new Rectangle(0, 0, bitmap.Width, bitmap.Height));
+                    control.Visible = false;
+                }
+                finally
+                {
+                    this.m_bUpdatingImage = false;
+                }
                 base.Invalidate();
             }
         }
+
+        private bool m_bUpdatingImage;
 
         protected void ActionControl_UpdateParams(int step)
         {

@@ -1,6 +1,6 @@
 namespace SylaTec
 {
-    using LanviNixWizardAPI;
+    using SylaTec;
   
     /// <summary>
     /// Lets a form exchange its device context string with the wizard.

@@ -3,7 +3,7 @@ namespace SylaTec
     using System.Collections;
     using System.Collections.Generic;
 
-    using LanviNixWizardAPI;
+    using SylaTec;
 
     /// <summary>
     /// Contract for a control that edits device parameters; the wizard validates, writes and
@@ -27,7 +27,7 @@ namespace SylaTec
         /// Returns false when the control could not be set up.
         /// </summary>
         bool Initialize();
-        LanviNixWizardAPI.WriteResult WriteToParameter();
+        SylaTec.WriteResult WriteToParameter();
         bool IsValid();
         void DeviceContextSet();
         ArrayList GetPendingChanges();

@@ -6,7 +6,7 @@ using SylaTec;
 using System.ComponentModel;
 using System.IO;
 using System.Reflection;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace SylaTec
 {
@@ -36,9 +36,9 @@ namespace SylaTec
                 return base.TabStop;
             }
         }
-        private LanviNixAPIForm apiForm;
+        private RADrvAPIForm apiForm;
         [Browsable(false)]
-        public LanviNixAPIForm SDKForm
+        public RADrvAPIForm SDKForm
         {
             get
             {
@@ -47,7 +47,7 @@ namespace SylaTec
                 if (apiForm == null)
                 {
                     WizardPage p;
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out p);
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out p);
                 }
                 return apiForm;
             }
@@ -61,7 +61,7 @@ namespace SylaTec
             base.TabStop = false;
         }
 
-        LanviNixAPI.IRAAcquisitionUpdate m_Update;
+        ZenmeTro.IRAAcquisitionUpdate m_Update;
         bool m_avi_backwards = false;
         bool m_comm_lost = false;
         bool m_FileLoadSucceeded = false;
@@ -141,7 +141,7 @@ namespace SylaTec
         {
             // Only a full loss counts as disconnected; any other loss type is treated as being
             // back online.
-            if (e.CommLossType == CommLostTypes.FullCommLostEvent)
+            if (e.CommLossType == CommLostTypes.Lost)
             {
                 m_comm_lost = true;
                 timer1.Stop();

@@ -1,11 +1,13 @@
 namespace SylaTec
 {
     /// <summary>
-    /// Tells whether a sub control page was added or removed.
+    /// Tells whether a sub control page was added or removed, or a wizard page left or written to the drive.
     /// </summary>
     public enum PageChange
     {
         Added,
-        Removed
+        Removed,
+        Unshown,
+        UPLOADED_ACROSS_ALL
     }
 }

@@ -596,9 +596,9 @@ namespace SylaTec
             if (!cp.pi.descriptorAttributes.bParameterEnhancedBitEnumType 
                 && !cp.pi.descriptorAttributes.bParameterEnhancedEnumType
                 && !cp.pi.descriptorAttributes.bParameterEnumTextType
-            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.IA5String
-            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.RestrictedString
-            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.AsyncStatus
+            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.eRADrvASCIIString
+            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.eRADrvASCIIString
+            && cp.pi.descriptorAttributes.nParameterDataType != eRADrvDataType.eRADrvASCIIString
             )
                 return (false);
             // A negative minimum is treated as not suitable for a list of choices, as Initialize

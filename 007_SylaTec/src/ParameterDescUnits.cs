@@ -35,7 +35,7 @@ namespace SylaTec
 		protected bool keepFocusWhenInvalid = false;
 		protected bool checkingIfValid = false;
 
-		protected LanviNixAPIForm apiForm;
+		protected RADrvAPIForm apiForm;
 		protected WizardPage wizardPage;
 
 		///<summary>the vertical alignment of the description and units</summary>
@@ -133,7 +133,7 @@ namespace SylaTec
 						// A cached parameter is only looked up for a positive number, a resolved
 						// port and a set type; otherwise the description falls back to an empty
 						// string.
-						if(SDKForm != null && ParameterID.Number > 0 && ParameterID.Port >= 0 && ParameterID.Type != ParameterType.NOTYPE)
+						if(SDKForm != null && ParameterID.Number > 0 && ParameterID.Port >= 0 && ParameterID.Type != ParameterType.Undefined)
 						{
 							cachedparameter = SDKForm.GetCachedParameter(ParameterID);
 						}
@@ -183,7 +183,7 @@ namespace SylaTec
 					{
 						m_Override_Units = false;
 						CachedParameter cachedparameter = null;
-						if(SDKForm != null && ParameterID.Number > 0 && ParameterID.Port >= 0 && ParameterID.Type != ParameterType.NOTYPE)
+						if(SDKForm != null && ParameterID.Number > 0 && ParameterID.Port >= 0 && ParameterID.Type != ParameterType.Undefined)
 						{
 							cachedparameter = SDKForm.GetCachedParameter(ParameterID);
 						}
@@ -450,6 +450,7 @@ namespace SylaTec
 				m_Description = m_Description.Insert(startIndex,"&");
 				startIndex = m_Description.IndexOf("&",startIndex+2);
 			}
+			m_DescriptionLabel.Text = m_Description;
 		}
 		#region IParameterControl Members
 
@@ -546,7 +547,7 @@ namespace SylaTec
 		{
 			if(SDKForm == null)
 			{
-				Trace.WriteLine("Called IsValid() on ParameterTextBox that was not associated with a LanviNixAPIForm!");
+				Trace.WriteLine("Called IsValid() on ParameterTextBox that was not associated with a RADrvAPIForm!");
 				return false;
 			}
 
@@ -635,7 +636,7 @@ namespace SylaTec
 				return false;
 			}
 			// The default ID (number 0, port 0, type HEALTH) is left out of the designer file.
-			if(m_ParameterID.Number == 0 && m_ParameterID.Port == 0 && m_ParameterID.Type == ParameterType.HEALTH)
+			if(m_ParameterID.Number == 0 && m_ParameterID.Port == 0 && m_ParameterID.Type == ParameterType.RealParameter)
 			{
 				return false;
 			}
@@ -694,7 +695,7 @@ namespace SylaTec
 		}
 
 		[Browsable(false)]
-		private LanviNixAPIForm SDKForm
+		private RADrvAPIForm SDKForm
 		{
 			get
 			{
@@ -702,7 +703,7 @@ namespace SylaTec
 				{
 					// Both the form and the page are looked up together and cached; the lookup is
 					// repeated only while the form is still null.
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
 				}
 				return apiForm;
 			}
@@ -715,7 +716,7 @@ namespace SylaTec
 			{
 				if(wizardPage == null)
 				{
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
 				}
 				return wizardPage;
 			}
@@ -769,7 +770,12 @@ namespace SylaTec
 			// With the label and one input control already present, a third child is removed at
 			// once, so the panel holds at most one input control. A copy of the list is iterated
 			// because Controls cannot change during its own enumeration.
-			if(Controls.Count > 2)
+			// Mono's error provider puts its icon beside the control in this panel; the icon stays.
+			if(e.Control != null && e.Control.GetType().DeclaringType == typeof(ErrorProvider))
+			{
+				base.OnControlAdded(e);
+			}
+			else if(Controls.Count > 2)
 			{
 				List<Control> NewControlsOrder = new List<Control>(Controls.Count);
 				foreach(Control control in Controls)
@@ -779,7 +785,7 @@ namespace SylaTec
 
 				foreach(Control control in NewControlsOrder)
 				{
-					if(!ReferenceEquals(control, m_DescriptionLabel) && !ReferenceEquals(control, m_control))
+					if(!ReferenceEquals(control, m_DescriptionLabel) && !ReferenceEquals(control, m_control) && control.GetType().DeclaringType != typeof(ErrorProvider))
 					{
 						Controls.Remove(control);
 					}

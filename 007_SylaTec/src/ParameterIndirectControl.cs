@@ -47,9 +47,9 @@ namespace SylaTec
 
         #region ParameterID
         /// <summary>
-        /// Gets or sets the RADrvAPI.ParameterID this control's being used to edit.
+        /// Gets or sets the ZenmeTro.ParameterID this control's being used to edit.
         /// </summary>
-        /// <value>RADrvAPI.ParameterID this control's being used to edit.</value>
+        /// <value>ZenmeTro.ParameterID this control's being used to edit.</value>
         [DescriptionAttribute("The parameter that this ParameterIndirectControl is for.")]
         public ParameterID ParameterID
         {

@@ -310,7 +310,7 @@ public class ParameterIndirectLinkTextBox : TextBox, IParameterControl
 			return;
 		}
 
-		foreach(ZenmeTro.ParameterValue_ID info in e.ParameterInfo)
+		foreach(DataEngineering.ParameterValue_ID info in e.ParameterInfo)
 		{
 			// Parameters are matched by hash code, so the update list may hold parameters that
 			// belong to other controls.
@@ -378,7 +378,7 @@ public class ParameterIndirectLinkTextBox : TextBox, IParameterControl
 		if(m_Indirect != null && m_Indirect.ParameterLinkID != null)
 			extra = "ParamID = " + m_Indirect.ParameterLinkID.Port + ":" + m_Indirect.ParameterLinkID.Number;
 
-		if(e.CommLossType == CommLostTypes.CommLost)
+		if(e.CommLossType == CommLostTypes.Lost)
 		{
 			m_totalUpdates++;
 			// A loss counts toward both totals. Regaining communication resets only the

@@ -1,8 +1,9 @@
 using System;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace SylaTec
 {
+    public delegate void ParameterLinkEventHandler(object sender, ParameterLinkEventArgs e);
     /// <summary>
     /// Event data naming the parameter that a link refers to; the ID is set once in the
     /// constructor.

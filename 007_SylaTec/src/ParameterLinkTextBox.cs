@@ -1,6 +1,6 @@
 using System;
 using System.Windows.Forms;
-using LanviNixAPI;
+using ZenmeTro;
 using System.ComponentModel;
 using System.ComponentModel.Design;
 using System.Collections;
@@ -12,7 +12,7 @@ namespace SylaTec
 {
 	/// <summary>
 	/// This control is a TextBox that reads and writes the value of a device parameter that accepts a link.
-	/// It must be added to the design surface for the hosting LanviNixAPIForm.
+	/// It must be added to the design surface for the hosting RADrvAPIForm.
 	/// </summary>
 	[DefaultProperty("ParameterID")]
 	[System.Drawing.ToolboxBitmap(typeof(SylaTec.ParameterComboBox), "ParameterLinkTextBox.bmp")]
@@ -20,7 +20,7 @@ namespace SylaTec
 	{
 		#region Fields and Properties
 		private ParameterID						m_parameterID				= new ParameterID();
-		protected LanviNixAPIForm				apiForm;
+		protected RADrvAPIForm				apiForm;
 		protected WizardPage				wizardPage;
 		protected string						lastText					= "";
 		protected bool							keepFocusWhenInvalid;
@@ -203,7 +203,7 @@ namespace SylaTec
 			} 
 		} 
 		[Browsable(false)]
-		public LanviNixAPIForm SDKForm
+		public RADrvAPIForm SDKForm
 		{
 			get
 			{
@@ -211,7 +211,7 @@ namespace SylaTec
 				{
 					// Resolves and caches the form and the page together on first use. The
 					// WizardPage getter fills the same fields.
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
 				} 		
 				return this.apiForm;
 			} 
@@ -223,7 +223,7 @@ namespace SylaTec
 			{
 				if (this.wizardPage == null)
 				{
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
 				} 		
 				return this.wizardPage;
 			} 
@@ -258,7 +258,7 @@ namespace SylaTec
 			} 		
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from LanviNixAPIForm");
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm");
 				return false;
 			} 		
 			// A port of -1 means "use the hosting form's port". It is replaced before the range
@@ -359,7 +359,7 @@ namespace SylaTec
 		{
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from LanviNixAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
 				return false;
 			} 
 			if (this.SDKForm.DeviceAccessObj == null)
@@ -379,7 +379,7 @@ namespace SylaTec
 				Debug.WriteLine("set the ParameterNumber property to a value greater than 0");
 				return false;
 			} 		
-			LanviNixAPIForm.LinkLegalReasons legal;
+			RADrvAPIForm.LinkLegalReasons legal;
 			if ( ! this.Enabled)
 			{
 				this.SetError("");
@@ -388,7 +388,7 @@ namespace SylaTec
 			legal = this.SDKForm.IsParameterLinkLegal(this.m_nLinkValue, this.m_parameterID);
 			if (this.SDKForm.WizardErrorProvider != null)
 			{
-				if (legal == LanviNixAPIForm.LinkLegalReasons.LegalLink)
+				if (legal == RADrvAPIForm.LinkLegalReasons.IsValid)
 				{
 					this.SetError("");
 				}
@@ -396,16 +396,16 @@ namespace SylaTec
 				{
 					switch(legal)
 					{
-					case LanviNixAPIForm.LinkLegalReasons.LinkCycle:
+					case RADrvAPIForm.LinkLegalReasons.LinkCycle:
 							this.SetError(string.Format(My.Resources.WizardControlsResource.illegal_link_cycle, this.m_nLinkValue));
 							break;
-					case LanviNixAPIForm.LinkLegalReasons.LinkToItself:
+					case RADrvAPIForm.LinkLegalReasons.LinkToItself:
 							this.SetError(My.Resources.WizardControlsResource.illegal_link_self);
 							break;
-					case LanviNixAPIForm.LinkLegalReasons.SinkCannotLink:
+					case RADrvAPIForm.LinkLegalReasons.SinkCannotLink:
 							this.SetError(My.Resources.WizardControlsResource.illegal_link_sink);
 							break;
-					case LanviNixAPIForm.LinkLegalReasons.SourceCannotBeLinkedTo:
+					case RADrvAPIForm.LinkLegalReasons.SourceCannotBeLinkedTo:
 							this.SetError(string.Format(My.Resources.WizardControlsResource.illegal_link_source, this.m_nLinkValue));
 							break;
 					default:
@@ -416,7 +416,7 @@ namespace SylaTec
 			} 
 			// Also fails when an earlier write error set in WriteToParameter is still stored,
 			// until a later IsValid call clears it.
-			return (legal == LanviNixAPIForm.LinkLegalReasons.LegalLink) && string.IsNullOrEmpty(m_Error);
+			return (legal == RADrvAPIForm.LinkLegalReasons.IsValid) && string.IsNullOrEmpty(m_Error);
 		} // end IsValid
 		/// <summary>
 		/// Writes the control's value to the device in the context of the hosting form.
@@ -432,7 +432,7 @@ namespace SylaTec
 			} 		
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from LanviNixAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
 				results.ResultType = WriteResult.WriteResultType.AtLeastOneMinorError;
 				return results;
 			} 
@@ -513,7 +513,7 @@ namespace SylaTec
 			} 		
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from LanviNixAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
 				return;
 			} 
 			if (this.m_parameterID.Number < 1)
@@ -575,7 +575,7 @@ namespace SylaTec
 			} 		
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from LanviNixAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
 				return;
 			} 
 			if (this.SDKForm.DeviceAccessObj == null)

@@ -660,16 +660,16 @@ namespace SylaTec
         {
             switch (cp.pi.enumTypeParameter)
             {
-                case eRADrvDataType.logic8:
-                case eRADrvDataType.Unsigned8:
+                case eRADrvDataType.eRADrvBitEnum8_default:
+                case eRADrvDataType.eRADrvUint8:
                     return 8;
 
-                case eRADrvDataType.logic16:
-                case eRADrvDataType.Unsigned16:
+                case eRADrvDataType.eRADrvBitEnum16:
+                case eRADrvDataType.eRADrvUint16:
                     return 16;
 
-                case eRADrvDataType.logic32:
-                case eRADrvDataType.Unsigned32:
+                case eRADrvDataType.eRADrvBitEnum32:
+                case eRADrvDataType.eRADrvUint32:
                     return 32;
             }
 
@@ -794,18 +794,18 @@ namespace SylaTec
 
             switch (cp.pi.enumTypeParameter)
             {
-                case eRADrvDataType.logic8:
-                case eRADrvDataType.Unsigned8:
-                case eRADrvDataType.logic16:
-                case eRADrvDataType.Unsigned16:
-                case eRADrvDataType.logic32:
-                case eRADrvDataType.Unsigned32:
+                case eRADrvDataType.eRADrvBitEnum8_default:
+                case eRADrvDataType.eRADrvUint8:
+                case eRADrvDataType.eRADrvBitEnum16:
+                case eRADrvDataType.eRADrvUint16:
+                case eRADrvDataType.eRADrvBitEnum32:
+                case eRADrvDataType.eRADrvUint32:
                     m_bBitEnumerated = true;
                     break;
 
-                case eRADrvDataType.enum8:
-                case eRADrvDataType.enum16:
-                case eRADrvDataType.enum32:
+                case eRADrvDataType.eRADrvInt8:
+                case eRADrvDataType.eRADrvInt16:
+                case eRADrvDataType.eRADrvInt32:
                     m_bBitEnumerated = false;
                     break;
 

@@ -44,7 +44,7 @@ namespace SylaTec
         /// <summary>
         /// Both fields are filled together, on first use, by the SDKForm or WizardPage getter.
         /// </summary>
-        protected LanviNixAPIForm apiForm;
+        protected RADrvAPIForm apiForm;
         protected WizardPage wizardPage;
         protected bool bIsInitialized = false;
 
@@ -208,7 +208,7 @@ namespace SylaTec
                     this.SDKForm.DeviceAccessObj != null)
                 {
                     if (this.m_parameterID.Port >= 0 && 
-                        this.m_parameterID.Port < LanviNixAPI.DeviceAccess.PortCount)
+                        this.m_parameterID.Port < ZenmeTro.DeviceAccess.PortCount)
                     {
                         CachedParameter cp = this.SDKForm.GetExistingCachedParameter (this.m_parameterID);
 
@@ -476,13 +476,13 @@ namespace SylaTec
             }
         }
         [Browsable (false)]
-        public LanviNixAPIForm SDKForm
+        public RADrvAPIForm SDKForm
         {
             get
             {
                 if (apiForm == null)
                 {
-                    LanviNixAPIForm.GetWizardAPIFormAndPage ( this, out apiForm, out wizardPage);
+                    RADrvAPIForm.GetWizardAPIFormAndPage ( this, out apiForm, out wizardPage);
                 }
                 return apiForm;
             }
@@ -494,7 +494,7 @@ namespace SylaTec
             {
                 if (wizardPage == null)
                 {
-                    LanviNixAPIForm.GetWizardAPIFormAndPage ( this, out apiForm, out wizardPage);
+                    RADrvAPIForm.GetWizardAPIFormAndPage ( this, out apiForm, out wizardPage);
                 }
                 return wizardPage;
             }
@@ -667,7 +667,7 @@ namespace SylaTec
 
                                     // check port number
 
-                                    if (this.m_parameterID.Port >= 0 && this.m_parameterID.Port < LanviNixAPI.DeviceAccess.PortCount)
+                                    if (this.m_parameterID.Port >= 0 && this.m_parameterID.Port < ZenmeTro.DeviceAccess.PortCount)
                                     {
                                         CachedParameter cp = 
                                           this.SDKForm.GetCachedParameter ( this.m_parameterID);
@@ -757,7 +757,7 @@ namespace SylaTec
                                             bIsInitialized = true;
                                             bRetVal = true;
                                         }  // if (cp != null)
-                                    }  // if (this.m_parameterID.Port >= 0 && this.m_parameterID.Port < LanviNixAPI.DeviceAccess.PortCount)
+                                    }  // if (this.m_parameterID.Port >= 0 && this.m_parameterID.Port < ZenmeTro.DeviceAccess.PortCount)
                                 }// if (this.SDKForm.DeviceAccessObj != null)
                             }
                         }
@@ -797,7 +797,7 @@ namespace SylaTec
                     this.SDKForm.DeviceAccessObj != null)
                 {
                     if (this.m_parameterID.Port >= 0 && 
-                        this.m_parameterID.Port < LanviNixAPI.DeviceAccess.PortCount)
+                        this.m_parameterID.Port < ZenmeTro.DeviceAccess.PortCount)
                     {
                         CachedParameter cp = 
                             this.SDKForm.GetExistingCachedParameter ( this.m_parameterID);
@@ -864,7 +864,7 @@ namespace SylaTec
                 return bWriteOkay;
             }
 
-            if (this.m_parameterID.Port < 0 || this.m_parameterID.Port >= LanviNixAPI.DeviceAccess.PortCount)
+            if (this.m_parameterID.Port < 0 || this.m_parameterID.Port >= ZenmeTro.DeviceAccess.PortCount)
             {
                 bWriteOkay.ResultType = WriteResult.WriteResultType.AtLeastOneMinorError;
                 return bWriteOkay;
@@ -926,7 +926,7 @@ namespace SylaTec
             // still reported invalid.
             if (this.SDKForm == null)
             {
-                System.Diagnostics.Trace.WriteLine ("Called IsValid() on ParameterRadioButton that was not associated with a LanviNixAPIForm!");
+                System.Diagnostics.Trace.WriteLine ("Called IsValid() on ParameterRadioButton that was not associated with a RADrvAPIForm!");
                 return false;
             }
 

@@ -944,7 +944,7 @@ namespace SylaTec
                         continue;
                     }
                     HighestUserLevelParam = null;
-                    this.SDKForm.DeviceAccessObj.GetLastParameterNumber(port, ParameterType.DiagnosticParameter, out HighestUserLevelParam);
+                    this.SDKForm.DeviceAccessObj.GetLastParameterNumber(port, ParameterType.RealDiagnostic, out HighestUserLevelParam);
                     if (HighestUserLevelParam == null || HighestUserLevelParam.Number <= 0)
                     {
                         continue;

@@ -6,7 +6,7 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Runtime.CompilerServices;
 using System.Windows.Forms;
-using LanviNixAPI;
+using ZenmeTro;
 using SylaTec.My.Resources;
 namespace SylaTec {
     [
@@ -40,7 +40,7 @@ namespace SylaTec {
         private IndirectValue_2 m_CurrentValue = new IndirectValue_2(false, -1, -1, -1);
         protected bool bHasWrittenValue;
         protected bool initializing = false;
-        protected LanviNixAPIForm apiForm;
+        protected RADrvAPIForm apiForm;
         protected WizardPage wizardPage;
 
         private ParameterLinkEventHandler m_ParameterLinkChangeEvent;
@@ -375,11 +375,11 @@ namespace SylaTec {
             bIsInitialized = false;
         }
         [Browsable(false)]
-        public LanviNixAPIForm SDKForm {
+        public RADrvAPIForm SDKForm {
             get {
                 if(apiForm == null) {
                     // Resolves both the form and the page in one lookup, and the result is cached.
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
                 }
                 return apiForm;
             }
@@ -389,7 +389,7 @@ namespace SylaTec {
         public WizardPage WizardPage {
             get {
                 if(wizardPage == null) {
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
                 }
                 return wizardPage;
             }
@@ -491,7 +491,7 @@ namespace SylaTec {
             // lookup, and a disabled control is always valid and its error is cleared.
             if(this.Enabled && !m_parameterID.IsValid) { return false; }
             if(SDKForm == null) {
-                Trace.WriteLine("Called IsValid() on ParameterTextBox that was not associated with a LanviNixAPIForm!");
+                Trace.WriteLine("Called IsValid() on ParameterTextBox that was not associated with a RADrvAPIForm!");
                 return false;
             }
             if(!this.Enabled) {
@@ -893,7 +893,7 @@ namespace SylaTec {
             set {
                 // A null ID, a number below 1, or an unknown type disables the link instead of
                 // storing a reference.
-                if(value == null || value.Number < 1 || value.Type == ParameterType.Unknown) {
+                if(value == null || value.Number < 1 || value.Type == ParameterType.Undefined) {
                     IsDisabled = true;
                     return;
                 }

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 
 using System.Diagnostics.CodeAnalysis;
-using RADrvApiProxy.DMCProgram;
 using System.Collections;
 using System.Diagnostics;
 using System.ComponentModel;
@@ -383,7 +382,7 @@ namespace SylaTec
                     // Nodes without a port, of unknown type, or a file without a group hold no
                     // parameters, so the selection becomes null.
                     if (node.Port < 0
-                     || node.Type == ParameterType.Unknown
+                     || node.Type == ParameterType.Undefined
                      || (node.File > 0 && node.Group < 0))
                     {
                         m_CurrentlySelectedParameter = null;
@@ -571,7 +570,7 @@ namespace SylaTec
                 // A null ID, number 0 or unknown type means no selection.
                 if (m_ToSelectParameter == null
                  || m_ToSelectParameter.Number == 0
-                 || m_ToSelectParameter.Type == ParameterType.Unknown)
+                 || m_ToSelectParameter.Type == ParameterType.Undefined)
                 {
                     //deselect it
                     ParameterList.SelectedItems.Clear();

@@ -6,7 +6,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using System.Drawing.Design;
 
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace SylaTec
 {
@@ -21,7 +21,7 @@ namespace SylaTec
         protected bool keepFocusWhenInvalid = false;                // Prevent loss of focus when validation fails.
         protected bool disgardIllegalCharacters = true;             // Prevents illegal characters from being typed.
         protected bool checkingIfValid = false;                     // When checking if valid, don't try to access unavailable fields.
-        protected LanviNixAPIForm apiForm = null;              // The api form this text box is on.
+        protected RADrvAPIForm apiForm = null;              // The api form this text box is on.
         protected WizardPage wizardPage = null;             // The wizard Page this text box is on (if any).
         protected bool overrideParameterBounds = false;     // Causes the control to use manually set parameter bounds.
         protected string lastText = "";                     // Causes the control to ignore events to which the text has not changed.
@@ -58,7 +58,7 @@ namespace SylaTec
             if (nParameterNumber < 1)
                 return;
 
-            m_parameterID = new ParameterID(m_parameterID.Port, nParameterNumber, ParameterType.Setting);
+            m_parameterID = new ParameterID(m_parameterID.Port, nParameterNumber, ParameterType.RealParameter);
         }
 
         /// <summary>
@@ -71,7 +71,7 @@ namespace SylaTec
         {
             if (nParameterNumber < 1)
                 return;
-            m_parameterID = new ParameterID(nPortNumber, nParameterNumber, ParameterType.Setting);
+            m_parameterID = new ParameterID(nPortNumber, nParameterNumber, ParameterType.RealParameter);
         }
 
 
@@ -92,7 +92,7 @@ namespace SylaTec
 
                 if (SDKForm == null ||
                     m_parameterID.Number < 1 ||
-                    SDKForm.DeviceAccessObj == (LanviNixAPI.DeviceAccess)null)
+                    SDKForm.DeviceAccessObj == (ZenmeTro.DeviceAccess)null)
                     return;
 
                 if (m_parameterID.Port < 0 ||
@@ -285,12 +285,12 @@ namespace SylaTec
         /// The API form this parameter text box is on.
         /// </summary>
         [Browsable(false)]
-        public LanviNixAPIForm SDKForm
+        public RADrvAPIForm SDKForm
         {
             get
             {
-                if (apiForm == (LanviNixAPIForm)null)
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+                if (apiForm == (RADrvAPIForm)null)
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
 
                 return (apiForm);
             }
@@ -306,7 +306,7 @@ namespace SylaTec
             get
             {
                 if (this.wizardPage == (WizardPage)null)
-                    LanviNixAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
+                    RADrvAPIForm.GetWizardAPIFormAndPage(this, out this.apiForm, out this.wizardPage);
 
                 return (wizardPage);
             }
@@ -580,7 +580,7 @@ namespace SylaTec
             if (m_parameterID.Number < 1)
                 return (false);
 
-            if (SDKForm.DeviceAccessObj == (LanviNixAPI.DeviceAccess)null)
+            if (SDKForm.DeviceAccessObj == (ZenmeTro.DeviceAccess)null)
                 bRet = false;
 
             if (bRet)
@@ -656,7 +656,7 @@ namespace SylaTec
 
             if (SDKForm == null ||
                 m_parameterID.Number < 1 ||
-                SDKForm.DeviceAccessObj == (LanviNixAPI.DeviceAccess)null)
+                SDKForm.DeviceAccessObj == (ZenmeTro.DeviceAccess)null)
                 return;
 
             if (m_parameterID.Port < 0 ||
@@ -704,7 +704,7 @@ namespace SylaTec
                 return result;
             }
 
-            if (SDKForm.DeviceAccessObj == (LanviNixAPI.DeviceAccess)null)
+            if (SDKForm.DeviceAccessObj == (ZenmeTro.DeviceAccess)null)
             {
                 result.ResultType = WriteResult.WriteResultType.AtLeastOneMinorError;
                 return result;
@@ -954,12 +954,12 @@ namespace SylaTec
         /// <summary>
         /// apply precision according to hardware setting..
         /// </summary>
-        private string ApplyPrecision(eLanviNixDataType DataType, string ParameterValue, int Precision, int FP_Precision)
+        private string ApplyPrecision(eRADrvDataType DataType, string ParameterValue, int Precision, int FP_Precision)
         {
             double temp;
             long exponent;
             decimal pminprec, value;
-            if (DataType == eLanviNixDataType.RADRVTYPE_FLOAT)
+            if (DataType == eRADrvDataType.eRADrvFloat32)
             {
                 if (double.TryParse(ParameterValue, System.Globalization.NumberStyles.Any, System.Globalization.NumberFormatInfo.CurrentInfo, out temp))
                 {
@@ -991,8 +991,8 @@ namespace SylaTec
                         ParameterValue = ((double)value).ToString();
                 }
             }
-            else if ((DataType == eLanviNixDataType.RADRVTYPE_INT8) || (DataType == eLanviNixDataType.RADRVTYPE_INT16) || (DataType == eLanviNixDataType.RADRVTYPE_INT32)
-                || (DataType == eLanviNixDataType.RADRVTYPE_UINT8) || (DataType == eLanviNixDataType.RADRVTYPE_UINT16) || (DataType == eLanviNixDataType.RADRVTYPE_UINT32))
+            else if ((DataType == eRADrvDataType.eRADrvInt8) || (DataType == eRADrvDataType.eRADrvInt16) || (DataType == eRADrvDataType.eRADrvInt32)
+                || (DataType == eRADrvDataType.eRADrvUint8) || (DataType == eRADrvDataType.eRADrvUint16) || (DataType == eRADrvDataType.eRADrvUint32))
             {
                 // Integer types are reformatted only when a decimal separator is inside the text,
                 // not trailing, so a value still being typed like "12." is left alone. "f" with

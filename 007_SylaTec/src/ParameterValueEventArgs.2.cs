@@ -2,7 +2,7 @@ namespace SylaTec
 {
     using System;
 
-    using LanviNixWizardAPI;
+    using SylaTec;
 
     public delegate void ParameterValueEventHandler( object sender, ParameterValueEventArgs e );
 

@@ -2,6 +2,7 @@ using System;
 
 namespace SylaTec
 {
+	public delegate void ParameterValueEventHandler(object sender, ParameterValueEventArgs e);
 	/// <summary>
 	/// Immutable snapshot of one parameter's values. Parameter is the parameter number, not an
 	/// index in a list.

@@ -2,7 +2,7 @@ namespace SylaTec
 {
     using System;
 
-    using LanviNixWizardAPI;
+    using SylaTec;
 
     public delegate void ParameterValue_IDChangeEventHandler( object sender, ParameterValue_IDChangeEventArgs e );
 

@@ -2,6 +2,7 @@ using System;
 
 namespace SylaTec
 {
+	public delegate void ParameterValue_IDChangeEventHandler(object sender, ParameterValue_IDChangeEventArgs e);
 	/// <summary>
 	/// Wraps one ParameterValue_ID. Its link field holds the source number as a ParameterID.
 	/// </summary>

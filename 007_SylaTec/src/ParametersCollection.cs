@@ -5,7 +5,7 @@ namespace SylaTec
 {
 
     /// <summary>
-    /// this class is intended to make it posable to maintian a collection of RADrvAPI.ParameterID 
+    /// this class is intended to make it posable to maintian a collection of ZenmeTro.ParameterID 
     /// values that may be test for uniqueness after adding is attempted. the functions use the
     /// parameter numbor then port number as the key to the hash. it is used inside controls when
     /// more than one reference to a parameter is allowed and we handle uniqueness.

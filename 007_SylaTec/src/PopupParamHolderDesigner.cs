@@ -2,11 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms.Design;
 using System.Windows.Forms;
-using SylaTec.Support;
-using SylaTec.Support.PopupDesigner;
-using SylaTec.widgets.support;
 using System.Drawing;
-using SylaTec.widgets.support.PopupDesigner;
 
 namespace SylaTec
 {

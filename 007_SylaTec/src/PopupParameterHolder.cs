@@ -5,7 +5,6 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.Windows.Forms.Design;
 using System.Windows.Forms.Design.Behavior;
-using SylaTec.Support.Parameter;
 
 namespace SylaTec
 {
@@ -18,7 +17,7 @@ namespace SylaTec
 	{
 		private PopupParameterForm m_PopupForm;
 		private ICollapsibleControl m_CollapsibleControl;
-		protected LanviNixAPIForm apiForm;
+		protected RADrvAPIForm apiForm;
 		protected WizardPage wizardPage;
 
 		private System.Windows.Forms.Control m_OldTopParent = null;
@@ -167,7 +166,7 @@ namespace SylaTec
 			}
 		}
 		[Browsable(false)]
-		public LanviNixAPIForm SDKForm
+		public RADrvAPIForm SDKForm
 		{
 			get
 			{
@@ -175,7 +174,7 @@ namespace SylaTec
 				// yet when it is constructed.
 				if (apiForm == null)
 				{
-					LanviNixAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
+					RADrvAPIForm.GetWizardAPIFormAndPage(this, out apiForm, out wizardPage);
 				}
 				return apiForm;
 			}

@@ -526,7 +526,7 @@ namespace SylaTec
                 diagResult = DialogResult.None;
                 int paramLink;
                 //determine if parameter is linked (shared)
-                if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameterNumber, out paramLink) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameterNumber, out paramLink) != DpiErrors.Okay)
                 {
                     result.ResultType = WriteResult.WriteResultType.MajorError;
                     return result;
@@ -553,7 +553,7 @@ namespace SylaTec
                 // By this point the link is already removed. Abort and Ignore leave it removed,
                 // and a successful unlink has already set m_AtLeastOneWriteCompleted even if the
                 // value itself is then refused.
-                if (this.DeviceAccessObj.SetParameterValue(nPortNumber, nParameterNumber, nNewValue) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.SetParameterValue(nPortNumber, nParameterNumber, nNewValue) != DpiErrors.Okay)
                 {
                     diagResult = System.Windows.Forms.MessageBox.Show(this.DeviceAccessObj.LastError,
                         global::SylaTec.My.Resources.WizardControlsResource.fail_write_val,
@@ -669,7 +669,7 @@ namespace SylaTec
                 diagResult = DialogResult.None;
                 int paramLink;
                 //determine if parameter is linked (shared)
-                if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != DpiErrors.Okay)
                 {
                     result.ResultType = WriteResult.WriteResultType.MajorError;
                     return result;
@@ -690,7 +690,7 @@ namespace SylaTec
                 // value is sent.
                 if (result.HasMajorErrors)
                     return result;
-                if (this.DeviceAccessObj.SetParameterValue(parameterID, nNewValue) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.SetParameterValue(parameterID, nNewValue) != DpiErrors.Okay)
                 {
                     diagResult = System.Windows.Forms.MessageBox.Show(this.DeviceAccessObj.LastError,
                         global::SylaTec.My.Resources.WizardControlsResource.fail_write_val,
@@ -756,7 +756,7 @@ namespace SylaTec
         /// <param name="bSetBit">Whether to set the bit indicated by uBitNumber in the parameter value.</param>
         /// <param name="uBitNumber">The bit in the parameter value that we want to change [0..31]</param>
         /// <param name="nParameterNumber">The parameter number within the drive whose value we want to change.</param>
-        /// <param name="nPortNumber">The internal port number within the drive (should be between 0 and RADrvAPI.DeviceAccess.PortCount-1).</param>
+        /// <param name="nPortNumber">The internal port number within the drive (should be between 0 and ZenmeTro.DeviceAccess.PortCount-1).</param>
         /// <returns>Whether there was an error when changing the parameter value.</returns>
         public virtual WriteResult WriteBitValueToParameter(Boolean bSetBit, UInt32 uBitNumber, int nParameterNumber, int nPortNumber)
         {
@@ -787,7 +787,7 @@ namespace SylaTec
         /// <param name="bSetBit">Whether to set the bit indicated by uBitNumber in the parameter value.</param>
         /// <param name="uBitNumber">The bit in the parameter value that we want to change [0..31]</param>
         /// <param name="nParameterNumber">The parameter number within the drive whose value we want to change.</param>
-        /// <param name="nPortNumber">The internal port number within the drive (should be between 0 and RADrvAPI.DeviceAccess.PortCount-1).</param>
+        /// <param name="nPortNumber">The internal port number within the drive (should be between 0 and ZenmeTro.DeviceAccess.PortCount-1).</param>
         /// <param name="bFailValueWriteIfLinked">Normally IPC control paradigm is to automatically remove link which is generally expected, some users however
         /// might not understand that behavior and want the operation to stop here instead of removing the link automatically, so thats the purpose
         /// of this parameter.
@@ -1058,7 +1058,7 @@ namespace SylaTec
         /// </summary>
         /// <param name="sParameterNewValue">The edit values that should be checked against the device's value.</param>
         /// <param name="nParameterNumber">The parameter number we are checking in the drive to see if there is a difference to the value.</param>
-        /// <param name="nPortNumber">The internal port number to look up the parameter in the drive within (see RADrvAPI.DeviceAccess.PortCount)</param>
+        /// <param name="nPortNumber">The internal port number to look up the parameter in the drive within (see ZenmeTro.DeviceAccess.PortCount)</param>
         /// <returns>Whether the local string edit value is different than the value of the parameter saved at the device</returns>
         public virtual bool HasParameterChanged(string sParameterNewValue, int nParameterNumber, int nPortNumber)
         {
@@ -1080,7 +1080,7 @@ namespace SylaTec
             // first see if the parameter is a special string value, if so we will need to adjust the 
             // method by which we do the comparison so we dont get an exception when trying to convert
             // the string from its current value into a double for comparison.
-            bool bIsNumeric = true;
+            bool bIsNumeric = !cParam.pi.descriptorAttributes.bParameterEnumTextType; // an enumerated value reads as its text
             switch (cParam.pi.enumTypeParameter)
             {
                 case eRADrvDataType.eRADrvProgRefNoPCandSoftLimits:
@@ -1162,7 +1162,7 @@ namespace SylaTec
             // first see if the parameter is a special string value, if so we will need to adjust the 
             // method by which we do the comparison so we dont get an exception when trying to convert
             // the string from its current value into a double for comparison.
-            bool bIsNumeric = true;
+            bool bIsNumeric = !cParam.pi.descriptorAttributes.bParameterEnumTextType; // an enumerated value reads as its text
             // Same type split as the port/number overload: listed string types compare as text,
             // everything else is parsed as a number.
             switch (cParam.pi.enumTypeParameter)
@@ -1256,7 +1256,7 @@ namespace SylaTec
                         diagResult = DialogResult.None;
                         int paramLink;
                         //determine if parameter is linked (shared)
-                        if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameterNumber, out paramLink) != (int)CallResult.OK)
+                        if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameterNumber, out paramLink) != DpiErrors.Okay)
                         {
                             result.ResultType = WriteResult.WriteResultType.MajorError;
                             return result;
@@ -1275,7 +1275,7 @@ namespace SylaTec
                             return result;
                         // The text goes to the drive as an engineering value and the drive does
                         // the conversion; no local int conversion happens here.
-                        if (this.DeviceAccessObj.SetParameterEngineerValueString(nPortNumber, nParameterNumber, sParameterNewValue) != (int)CallResult.OK)
+                        if (this.DeviceAccessObj.SetParameterEngineerValueString(nPortNumber, nParameterNumber, sParameterNewValue) != DpiErrors.Okay)
                         {
                             diagResult = System.Windows.Forms.MessageBox.Show(this.DeviceAccessObj.LastError,
                                 global::SylaTec.My.Resources.WizardControlsResource.fail_write_val,
@@ -1354,7 +1354,7 @@ namespace SylaTec
                         diagResult = DialogResult.None;
                         int paramLink;
                         //determine if parameter is linked (shared)
-                        if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != (int)CallResult.OK)
+                        if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != DpiErrors.Okay)
                         {
                             result.ResultType = WriteResult.WriteResultType.MajorError;
                             return result;
@@ -1372,7 +1372,7 @@ namespace SylaTec
                         if (result.HasMajorErrors)
                             return result;
                         // The drive converts the engineering text itself.
-                        if (this.DeviceAccessObj.SetParameterEngineerValueString(parameterID, sParameterNewValue) != (int)CallResult.OK)
+                        if (this.DeviceAccessObj.SetParameterEngineerValueString(parameterID, sParameterNewValue) != DpiErrors.Okay)
                         {
                             diagResult = System.Windows.Forms.MessageBox.Show(this.DeviceAccessObj.LastError,
                                 global::SylaTec.My.Resources.WizardControlsResource.fail_write_val,
@@ -1473,7 +1473,7 @@ namespace SylaTec
             int linkValue;
             // The live link is read from the drive, not from the cache, before deciding whether to
             // write.
-            if (DeviceAccessObj.GetParameterLinkValue(nPortNumber, nLinkSinkParameteNumber, out linkValue) != (int)CallResult.OK)
+            if (DeviceAccessObj.GetParameterLinkValue(nPortNumber, nLinkSinkParameteNumber, out linkValue) != DpiErrors.Okay)
             {
                 result.ResultType = WriteResult.WriteResultType.MajorError;
                 return result;
@@ -1483,7 +1483,7 @@ namespace SylaTec
             if (linkValue != nLinkSourceParameterNumber)
             {
                 if (this.DeviceAccessObj.SetParameterLinkValue(nPortNumber, nLinkSinkParameteNumber, nLinkSourceParameterNumber)
-                    != (int)CallResult.OK)
+                    != DpiErrors.Okay)
                 {
                     result.ResultType = WriteResult.WriteResultType.MajorError;
                     return result;
@@ -1535,7 +1535,7 @@ namespace SylaTec
             int linkValue;
             // As in the other overload, the live link is read first and the drive is written only
             // if it differs.
-            if (DeviceAccessObj.GetParameterLinkValue(sinkParameterID, out linkValue) != (int)CallResult.OK)
+            if (DeviceAccessObj.GetParameterLinkValue(sinkParameterID, out linkValue) != DpiErrors.Okay)
             {
                 result.ResultType = WriteResult.WriteResultType.MajorError;
                 return result;
@@ -1543,7 +1543,7 @@ namespace SylaTec
             if (linkValue != nLinkSourceParameterNumber)
             {
                 if (this.DeviceAccessObj.SetParameterLinkValue(sinkParameterID, nLinkSourceParameterNumber)
-                    != (int)CallResult.OK)
+                    != DpiErrors.Okay)
                 {
                     result.ResultType = WriteResult.WriteResultType.MajorError;
                     return result;
@@ -1577,7 +1577,7 @@ namespace SylaTec
                 return -1;
             int paramLink;
             //determine if parameter is linked (shared)
-            if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameteNumber, out paramLink) != (int)CallResult.OK)
+            if (this.DeviceAccessObj.GetParameterLinkValue(nPortNumber, nParameteNumber, out paramLink) != DpiErrors.Okay)
                 return -1;
             return paramLink;
         }
@@ -1598,7 +1598,7 @@ namespace SylaTec
                 return -1;
             int paramLink;
             //determine if parameter is linked (shared)
-            if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != (int)CallResult.OK)
+            if (this.DeviceAccessObj.GetParameterLinkValue(parameterID, out paramLink) != DpiErrors.Okay)
                 return -1;
             return paramLink;
         }
@@ -1794,7 +1794,7 @@ namespace SylaTec
         #region compatibility methods
         /// <summary>
         /// This method tests to see if the <emph>signed</emph> value Value is inside the uint32 range the parameter
-        /// currently has with regard to what is currently in the drive.  This method will call RADrvAPI.DeviceAccess.GetParameterValue
+        /// currently has with regard to what is currently in the drive.  This method will call ZenmeTro.DeviceAccess.GetParameterValue
         /// to determine if this value is inside a legal range and will return false if the value is not.  This feature
         /// might be useful when trying to determine if the user is placing a value larger than the bit-field range (e.g. 
         /// 4 when a 3-bit bit-select is required, or >255 when a 8-bit bit-enum is required).  For example a number like -1 is a number that will
@@ -1831,7 +1831,7 @@ namespace SylaTec
         }
         /// <summary>
         /// This method tests to see if the <emph>signed</emph> value Value is inside the uint32 range the parameter
-        /// currently has with regard to what is currently in the drive.  This method will call RADrvAPI.DeviceAccess.GetParameterValue
+        /// currently has with regard to what is currently in the drive.  This method will call ZenmeTro.DeviceAccess.GetParameterValue
         /// to determine if this value is inside a legal range and will return false if the value is not.  This feature
         /// might be useful when trying to determine if the user is placing a value larger than the bit-field range (e.g. 
         /// 4 when a 3-bit bit-select is required, or >255 when a 8-bit bit-enum is required).  For example a number like -1 is a number that will
@@ -1883,7 +1883,7 @@ namespace SylaTec
             int lastParamNumber = 0;
             // Source numbers above the last parameter on this port are rejected here. No lower
             // bound is checked at this point.
-            if (deviceAccessObj.GetLastParameterNumber(nPortNumber, out lastParamNumber) != (int)CallResult.OK)
+            if (deviceAccessObj.GetLastParameterNumber(nPortNumber, out lastParamNumber) != DpiErrors.Okay)
                 return LinkLegalReasons.OtherError;
             if (nSourceParameter > lastParamNumber)
                 return LinkLegalReasons.OtherError;
@@ -1970,7 +1970,7 @@ namespace SylaTec
                 return LinkLegalReasons.LinkToItself;
             ParameterID lastParamID;
             // The last parameter number is looked up for the sink's own port and type.
-            if (deviceAccessObj.GetLastParameterNumber(sinkParameterID.Port, sinkParameterID.Type, out lastParamID) != (int)CallResult.OK)
+            if (deviceAccessObj.GetLastParameterNumber(sinkParameterID.Port, sinkParameterID.Type, out lastParamID) != DpiErrors.Okay)
                 return LinkLegalReasons.OtherError;
             if (nSourceParameter > lastParamID.Number)
                 return LinkLegalReasons.OtherError;
@@ -2225,7 +2225,7 @@ namespace SylaTec
                 // which is then compared, signed and inclusive, against the internal bounds. The
                 // engineering bounds are not used on this path, and a failed conversion counts as
                 // illegal.
-                if (this.DeviceAccessObj.ConvertParameterEngineerValueStringToInternal(nPortNumber, nParameterNumber, sParameterValue, out paramValueInt) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.ConvertParameterEngineerValueStringToInternal(nPortNumber, nParameterNumber, sParameterValue, out paramValueInt) != DpiErrors.Okay)
                     return false;
                 if (paramValueInt < nInternalMinValue || paramValueInt > nInternalMaxValue)
                 {
@@ -2369,7 +2369,7 @@ namespace SylaTec
                 int paramValueInt;
                 // The drive converts the text using the full ID, so the parameter's type is part
                 // of the lookup.
-                if (this.DeviceAccessObj.ConvertParameterEngineerValueStringToInternal(parameterID, sParameterValue, out paramValueInt) != (int)CallResult.OK)
+                if (this.DeviceAccessObj.ConvertParameterEngineerValueStringToInternal(parameterID, sParameterValue, out paramValueInt) != DpiErrors.Okay)
                     return false;
                 if (paramValueInt < nInternalMinValue || paramValueInt > nInternalMaxValue)
                 {
@@ -2736,7 +2736,7 @@ namespace SylaTec
             Boolean bDualPort = false;
             // If the dual-port query fails, the port is treated as single-port, which selects the
             // plain message instead of the virtual-parameter one.
-            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                 bDualPort = false;
             String sParamname = "";
             if (cp.LinkValueWasWritten)
@@ -2868,7 +2868,7 @@ namespace SylaTec
             }
             // A failed query falls back to single-port wording, as in the link-only overload.
             Boolean bDualPort = false;
-            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                 bDualPort = false;
             String sParamname = "";
             if (cp.LinkValueWasWritten)
@@ -3060,7 +3060,7 @@ namespace SylaTec
                 }
                 Boolean bDualPort = false;
                 // A failed query falls back to single-port wording.
-                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                     bDualPort = false;
                 String sChangedMsg = "";
                 // Diagnostic IDs never get a link-removal message, whatever their link value.
@@ -3184,7 +3184,7 @@ namespace SylaTec
             if (cp.DriveLinkValue != pendingLinkValue)
             {
                 Boolean bDualPort = false;
-                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                     bDualPort = false;
                 if (!parameterID.Diagnostic)
                 {
@@ -3273,7 +3273,7 @@ namespace SylaTec
             int val = 0;
             // The current value is read from the drive on every call; the cache entry only
             // supplies the parameter name. A failed read gives an empty list.
-            if (deviceAccessObj.GetParameterValue(nPortNumber, nParameterNumber, out val) != (int)CallResult.OK)
+            if (deviceAccessObj.GetParameterValue(nPortNumber, nParameterNumber, out val) != DpiErrors.Okay)
             {
                 return result;
             }
@@ -3328,12 +3328,12 @@ namespace SylaTec
             int val = 0;
             // As in the port/number overload, the drive is read directly and a failed read gives
             // an empty list.
-            if (deviceAccessObj.GetParameterValue(parameterID, out val) != (int)CallResult.OK)
+            if (deviceAccessObj.GetParameterValue(parameterID, out val) != DpiErrors.Okay)
             {
                 return result;
             }
             Boolean bDualPort = false;
-            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                 bDualPort = false;
             if (nPendingValue != val)
             {
@@ -3479,7 +3479,7 @@ namespace SylaTec
                 return result;
             }
             int drivePendingValue = 0;
-            if (deviceAccessObj.GetParameterValue(parameterID, out drivePendingValue) != (int)CallResult.OK)
+            if (deviceAccessObj.GetParameterValue(parameterID, out drivePendingValue) != DpiErrors.Okay)
             {
                 return result;
             }
@@ -3494,7 +3494,7 @@ namespace SylaTec
                     return result;
                 }
                 Boolean bDualPort = false;
-                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+                if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                     bDualPort = false;
                 // The link check, when asked for, comes before the bit message and can empty the
                 // list if the link read fails.
@@ -3582,7 +3582,7 @@ namespace SylaTec
             }
             int drivePendingValue = 0;
             // The bit is tested against a fresh drive read, not the cache.
-            if (deviceAccessObj.GetParameterValue(nPortNumber, nParameterNumber, out drivePendingValue) != (int)CallResult.OK)
+            if (deviceAccessObj.GetParameterValue(nPortNumber, nParameterNumber, out drivePendingValue) != DpiErrors.Okay)
             {
                 return result;
             }
@@ -3777,7 +3777,7 @@ namespace SylaTec
         {
             // Port/number lookups always build a CONTROL-type ID, so entries cached under other
             // types are not found this way.
-            return GetExistingCachedParameter(new ParameterID(portNumber, parameterNumber, ParameterType.CONTROL));
+            return GetExistingCachedParameter(new ParameterID(portNumber, parameterNumber, ParameterType.RealParameter));
         }
 
         /// <summary>
@@ -3868,7 +3868,7 @@ namespace SylaTec
         /// <returns>A reference for the cached parameter object</returns>
         public CachedParameter GetCachedParameter(int portNumber, int parameterNumber)
         {
-            return GetCachedParameter(new ParameterID(portNumber, parameterNumber, ParameterType.CONTROL));
+            return GetCachedParameter(new ParameterID(portNumber, parameterNumber, ParameterType.RealParameter));
         }
 
         /// <summary>
@@ -3903,7 +3903,7 @@ namespace SylaTec
                         if (cp == null)
                         {
                             Boolean bDualPort = false;
-                            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != (int)CallResult.OK)
+                            if (DeviceAccessObj.PortIsDualPort(parameterID.Port, out bDualPort) != DpiErrors.Okay)
                                 bDualPort = false;   
                             if(parameterID.Diagnostic)
                                 throw new Exception(String.Format(global::SylaTec.My.Resources.WizardControlsResource.fail_create_cp_port_param_AsDiag,

@@ -1,5 +1,5 @@
 using System;
-using LanviNixAPI;
+using ZenmeTro;
 
 namespace SylaTec
 {

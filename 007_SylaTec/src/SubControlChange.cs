@@ -3,6 +3,7 @@ using System.Windows.Forms;
 
 namespace SylaTec
 {
+    public delegate void SubControlEventHandler(object sender, SubControlChange e);
     /// <summary>
     /// Event data that forwards an event raised by a child control, tagged with its step and line.
     /// </summary>

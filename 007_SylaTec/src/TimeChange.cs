@@ -3,6 +3,27 @@ using System.Windows.Forms;
 
 namespace SylaTec
 {
+    public delegate void TimeChangeEventHandler(object sender, TimeChange e);
+
+    [System.Runtime.InteropServices.StructLayout(System.Runtime.InteropServices.LayoutKind.Sequential)]
+    public struct RA_TIME_ZONE_DATA
+    {
+        public Int16 StandardBias;
+        public byte StandardMonth;
+        public byte StandardDayOfWeek;
+        public byte StandardWeek;
+        public byte StandardHour;
+        public byte StandardMinute;
+        public byte StandardSecond;
+        public Int16 DaylightBias;
+        public byte DaylightMonth;
+        public byte DaylightDayOfWeek;
+        public byte DaylightWeek;
+        public byte DaylightHour;
+        public byte DaylightMinute;
+        public byte DaylightSecond;
+    }
+
     /// <summary>
     /// Event data for a time value change on one step, with the value before the drag began.
     /// </summary>

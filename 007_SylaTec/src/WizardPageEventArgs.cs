@@ -2,7 +2,7 @@ namespace SylaTec
 {
     using System;
 
-    using LanviNixWizardAPI;
+    using SylaTec;
 
     /// <summary>
     /// Raised with the wizard page the event concerns.
@@ -20,9 +20,16 @@ namespace SylaTec
             }
         }
 
+        public PageChange Change { get; private set; }
+
         public WizardPageEventArgs( WizardPage page )
         {
             m_page = page;
+        }
+
+        public WizardPageEventArgs( WizardPage page, PageChange change ) : this( page )
+        {
+            Change = change;
         }
     }
 }

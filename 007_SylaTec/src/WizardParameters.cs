@@ -238,7 +238,7 @@ namespace SylaTec
                                 {
                                     //we can also skip the lock...we are doubling the locking here by adding these locks
                                     if (tempSelector.m_AllParameterInfo.ParameterInfo[par].Hidden)
-                                        nextPar = tempInfo.nNextParameterNumber;
+                                        nextPar = (short)tempInfo.nNextParameterNumber;
                                     else
                                         nextPar = (short)(temp.Value.Number);
 
@@ -254,7 +254,7 @@ namespace SylaTec
                                             removedItems.Add(spot.Value);
 
                                         tempSelector.UnreadItems.Remove(spot);
-                                        tempSelector.m_AllParameterInfo.ParameterInfo[spot.Value] = new SylaTec.ParameterInfo(spot.Value, tempInfo.nPreviousParameterNumber, nextPar);
+                                        tempSelector.m_AllParameterInfo.ParameterInfo[spot.Value] = new SylaTec.ParameterInfo(spot.Value, (short)tempInfo.nPreviousParameterNumber, nextPar);
                                         spot = next;
                                     }
                                 }
@@ -268,7 +268,7 @@ namespace SylaTec
                                             removedItems.Add(temp.Value);
 
                                         tempSelector.UnreadItems.Remove(temp);
-                                        tempSelector.m_AllParameterInfo.ParameterInfo[temp.Value] = new SylaTec.ParameterInfo(temp.Value, (short)par.Number, tempInfo.nNextParameterNumber);
+                                        tempSelector.m_AllParameterInfo.ParameterInfo[temp.Value] = new SylaTec.ParameterInfo(temp.Value, (short)par.Number, (short)tempInfo.nNextParameterNumber);
                                         temp = next;
                                     }
 

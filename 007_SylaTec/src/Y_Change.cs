@@ -3,6 +3,7 @@ using System.Windows.Forms;
 
 namespace SylaTec
 {
+    public delegate void Y_ChangeEventHandler(object sender, Y_Change e);
     /// <summary>
     /// Event data carrying a new Y value for one step; both fields are set once and read-only
     /// after.

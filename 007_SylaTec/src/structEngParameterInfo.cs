@@ -2,7 +2,7 @@ namespace SylaTec
 {
     using System;
 
-    using LanviNixWizardAPI;
+    using SylaTec;
 
     /// <summary>
     /// Engineering value, limits and default, all held as strings.

@@ -1,8 +1,10 @@
-<Global.RADrvAPI.WizardType(ZenmeTro.WizardTypes.Startup), _
- Global.RADrvAPI.SupportedClientLevels(ZenmeTro.ClientLevelFlags.FactoryAll), _
- Global.RADrvAPI.SupportedProtocols(ZenmeTro.ProtocolFlags.MasterSlave Or ZenmeTro.ProtocolFlags.CANDrive), _
- Global.RADrvAPI.WizardDescTip("PF523StartupWizard.Resources", GetType(PF523Startup)), _
- Global.RADrvAPI.SupportedClientVersion("5.02,-1,-1,3.00"), _
+<ZenmeTro.WizardType(ZenmeTro.WizardTypes.Startup), _
+ ZenmeTro.SupportedClientLevels(ZenmeTro.ClientLevelFlags.SupportsLevel1 Or ZenmeTro.ClientLevelFlags.SupportsLevel2), _
+ ZenmeTro.SupportedProtocols(ZenmeTro.ProtocolFlags.Serial Or ZenmeTro.ProtocolFlags.DPI), _
+ ZenmeTro.WizardDescTip("PF523StartupWizard.Resources", GetType(PF523Startup)), _
+ ZenmeTro.SupportedClientVersion("5.02,-1,-1,3.00"), _
+ ZenmeTro.CompatibleDevices(ZenmeTro.BrandCodes.ALL_BRANDS, ZenmeTro.SupportedConnections.ON_OFF_LINE, _
+                            ZenmeTro.AccessModes.READ_WRITE, "8:1.0"), _
  Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PF523Startup
     Inherits SylaTec.TreeWizardForm

@@ -118,7 +118,7 @@ Partial Class PF523_DigitalIn_Page
         Me.digin5ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.digin5ComboBox, "digin5ComboBox")
         Me.digin5ComboBox.Name = "digin5ComboBox"
-        Me.digin5ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 65, ZenmeTro.ParameterType.ENUM)
+        Me.digin5ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 65, ParameterType.RealParameter)
         Me.digin5ComboBox.ParameterNumber = 65
         Me.digin5ComboBox.PortNumber = 0
         Me.digin5ComboBox.SelectedEnum = -1
@@ -149,7 +149,7 @@ Partial Class PF523_DigitalIn_Page
         Me.startSource3ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.startSource3ComboBox, "startSource3ComboBox")
         Me.startSource3ComboBox.Name = "startSource3ComboBox"
-        Me.startSource3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 50, ZenmeTro.ParameterType.ENUM)
+        Me.startSource3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 50, ParameterType.RealParameter)
         Me.startSource3ComboBox.ParameterNumber = 50
         Me.startSource3ComboBox.PortNumber = 0
         Me.startSource3ComboBox.SelectedEnum = -1
@@ -163,7 +163,7 @@ Partial Class PF523_DigitalIn_Page
         Me.startSource2ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.startSource2ComboBox, "startSource2ComboBox")
         Me.startSource2ComboBox.Name = "startSource2ComboBox"
-        Me.startSource2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 48, ZenmeTro.ParameterType.ENUM)
+        Me.startSource2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 48, ParameterType.RealParameter)
         Me.startSource2ComboBox.ParameterNumber = 48
         Me.startSource2ComboBox.PortNumber = 0
         Me.startSource2ComboBox.SelectedEnum = -1
@@ -177,7 +177,7 @@ Partial Class PF523_DigitalIn_Page
         Me.startSourceComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.startSourceComboBox, "startSourceComboBox")
         Me.startSourceComboBox.Name = "startSourceComboBox"
-        Me.startSourceComboBox.ParameterID = New ZenmeTro.ParameterID(0, 46, ZenmeTro.ParameterType.ENUM)
+        Me.startSourceComboBox.ParameterID = New ZenmeTro.ParameterID(0, 46, ParameterType.RealParameter)
         Me.startSourceComboBox.ParameterNumber = 46
         Me.startSourceComboBox.PortNumber = 0
         Me.startSourceComboBox.SelectedEnum = -1
@@ -206,7 +206,7 @@ Partial Class PF523_DigitalIn_Page
         Me.stopModeComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.stopModeComboBox, "stopModeComboBox")
         Me.stopModeComboBox.Name = "stopModeComboBox"
-        Me.stopModeComboBox.ParameterID = New ZenmeTro.ParameterID(0, 45, ZenmeTro.ParameterType.ENUM)
+        Me.stopModeComboBox.ParameterID = New ZenmeTro.ParameterID(0, 45, ParameterType.RealParameter)
         Me.stopModeComboBox.ParameterNumber = 45
         Me.stopModeComboBox.PortNumber = 0
         Me.stopModeComboBox.SelectedEnum = -1
@@ -232,7 +232,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset7TextBox, "preset7TextBox")
         Me.preset7TextBox.Name = "preset7TextBox"
         Me.preset7TextBox.OverrideParameterBounds = False
-        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(0, 417, ZenmeTro.ParameterType.ENUM)
+        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(0, 417, ParameterType.RealParameter)
         Me.preset7TextBox.ParameterNumber = 417
         Me.preset7TextBox.PortNumber = 0
         Me.preset7TextBox.UserEngMaxValue = "0"
@@ -256,7 +256,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset6TextBox, "preset6TextBox")
         Me.preset6TextBox.Name = "preset6TextBox"
         Me.preset6TextBox.OverrideParameterBounds = False
-        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(0, 416, ZenmeTro.ParameterType.ENUM)
+        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(0, 416, ParameterType.RealParameter)
         Me.preset6TextBox.ParameterNumber = 416
         Me.preset6TextBox.PortNumber = 0
         Me.preset6TextBox.UserEngMaxValue = "0"
@@ -280,7 +280,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset5TextBox, "preset5TextBox")
         Me.preset5TextBox.Name = "preset5TextBox"
         Me.preset5TextBox.OverrideParameterBounds = False
-        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(0, 415, ZenmeTro.ParameterType.ENUM)
+        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(0, 415, ParameterType.RealParameter)
         Me.preset5TextBox.ParameterNumber = 415
         Me.preset5TextBox.PortNumber = 0
         Me.preset5TextBox.UserEngMaxValue = "0"
@@ -304,7 +304,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset4TextBox, "preset4TextBox")
         Me.preset4TextBox.Name = "preset4TextBox"
         Me.preset4TextBox.OverrideParameterBounds = False
-        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(0, 414, ZenmeTro.ParameterType.ENUM)
+        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(0, 414, ParameterType.RealParameter)
         Me.preset4TextBox.ParameterNumber = 414
         Me.preset4TextBox.PortNumber = 0
         Me.preset4TextBox.UserEngMaxValue = "0"
@@ -320,7 +320,7 @@ Partial Class PF523_DigitalIn_Page
         Me.digin6ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.digin6ComboBox, "digin6ComboBox")
         Me.digin6ComboBox.Name = "digin6ComboBox"
-        Me.digin6ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 66, ZenmeTro.ParameterType.ENUM)
+        Me.digin6ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 66, ParameterType.RealParameter)
         Me.digin6ComboBox.ParameterNumber = 66
         Me.digin6ComboBox.PortNumber = 0
         Me.digin6ComboBox.SelectedEnum = -1
@@ -333,7 +333,7 @@ Partial Class PF523_DigitalIn_Page
         Me.digin3ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.digin3ComboBox, "digin3ComboBox")
         Me.digin3ComboBox.Name = "digin3ComboBox"
-        Me.digin3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 63, ZenmeTro.ParameterType.ENUM)
+        Me.digin3ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 63, ParameterType.RealParameter)
         Me.digin3ComboBox.ParameterNumber = 63
         Me.digin3ComboBox.PortNumber = 0
         Me.digin3ComboBox.SelectedEnum = -1
@@ -346,7 +346,7 @@ Partial Class PF523_DigitalIn_Page
         Me.digin2ComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.digin2ComboBox, "digin2ComboBox")
         Me.digin2ComboBox.Name = "digin2ComboBox"
-        Me.digin2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 62, ZenmeTro.ParameterType.ENUM)
+        Me.digin2ComboBox.ParameterID = New ZenmeTro.ParameterID(0, 62, ParameterType.RealParameter)
         Me.digin2ComboBox.ParameterNumber = 62
         Me.digin2ComboBox.PortNumber = 0
         Me.digin2ComboBox.SelectedEnum = -1
@@ -398,7 +398,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset3TextBox, "preset3TextBox")
         Me.preset3TextBox.Name = "preset3TextBox"
         Me.preset3TextBox.OverrideParameterBounds = False
-        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(0, 413, ZenmeTro.ParameterType.ENUM)
+        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(0, 413, ParameterType.RealParameter)
         Me.preset3TextBox.ParameterNumber = 413
         Me.preset3TextBox.PortNumber = 0
         Me.preset3TextBox.UserEngMaxValue = "0"
@@ -422,7 +422,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset2TextBox, "preset2TextBox")
         Me.preset2TextBox.Name = "preset2TextBox"
         Me.preset2TextBox.OverrideParameterBounds = False
-        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(0, 412, ZenmeTro.ParameterType.ENUM)
+        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(0, 412, ParameterType.RealParameter)
         Me.preset2TextBox.ParameterNumber = 412
         Me.preset2TextBox.PortNumber = 0
         Me.preset2TextBox.UserEngMaxValue = "0"
@@ -446,7 +446,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset1TextBox, "preset1TextBox")
         Me.preset1TextBox.Name = "preset1TextBox"
         Me.preset1TextBox.OverrideParameterBounds = False
-        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(0, 411, ZenmeTro.ParameterType.ENUM)
+        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(0, 411, ParameterType.RealParameter)
         Me.preset1TextBox.ParameterNumber = 411
         Me.preset1TextBox.PortNumber = 0
         Me.preset1TextBox.UserEngMaxValue = "0"
@@ -475,7 +475,7 @@ Partial Class PF523_DigitalIn_Page
         resources.ApplyResources(Me.preset0TextBox, "preset0TextBox")
         Me.preset0TextBox.Name = "preset0TextBox"
         Me.preset0TextBox.OverrideParameterBounds = False
-        Me.preset0TextBox.ParameterID = New ZenmeTro.ParameterID(0, 410, ZenmeTro.ParameterType.ENUM)
+        Me.preset0TextBox.ParameterID = New ZenmeTro.ParameterID(0, 410, ParameterType.RealParameter)
         Me.preset0TextBox.ParameterNumber = 410
         Me.preset0TextBox.PortNumber = 0
         Me.preset0TextBox.UserEngMaxValue = "0"

@@ -96,7 +96,7 @@ Public Class PF523_DigitalIn_Page
 
             ' Or, not OrElse, so both reads always run. The loop goes on if either succeeds and
             ' stops only when both fail.
-            If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 13, isIn2Active) = RET_CODE.RET_SUCCESS Or DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 14, isIn3Active) = RET_CODE.RET_SUCCESS Then
+            If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 13, isIn2Active) = DpiErrors.Okay Or DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 14, isIn3Active) = DpiErrors.Okay Then
                 ' digital in 2
                 If isIn2Active(isIn2Active.Length - 2) = "0" Then 'PA12 index 13
                     SetBackColorPicBox(Me.DigIn2Indicator, Color.Silver)

@@ -75,7 +75,7 @@ Partial Class PF523_RelayOut_Page
         resources.ApplyResources(Me.txtOffTime, "txtOffTime")
         Me.txtOffTime.Name = "txtOffTime"
         Me.txtOffTime.OverrideParameterBounds = False
-        Me.txtOffTime.ParameterID = New ParameterID(0, 80, ParameterType.Standard)
+        Me.txtOffTime.ParameterID = New ParameterID(0, 80, ParameterType.RealParameter)
         Me.txtOffTime.ParameterNumber = 80
         Me.txtOffTime.PortNumber = 0
         Me.txtOffTime.UserEngMaxValue = "0"
@@ -89,7 +89,7 @@ Partial Class PF523_RelayOut_Page
         resources.ApplyResources(Me.txtOnTime, "txtOnTime")
         Me.txtOnTime.Name = "txtOnTime"
         Me.txtOnTime.OverrideParameterBounds = False
-        Me.txtOnTime.ParameterID = New ParameterID(0, 79, ParameterType.Standard)
+        Me.txtOnTime.ParameterID = New ParameterID(0, 79, ParameterType.RealParameter)
         Me.txtOnTime.ParameterNumber = 79
         Me.txtOnTime.PortNumber = 0
         Me.txtOnTime.UserEngMaxValue = "0"
@@ -103,7 +103,7 @@ Partial Class PF523_RelayOut_Page
         resources.ApplyResources(Me.txtLevel, "txtLevel")
         Me.txtLevel.Name = "txtLevel"
         Me.txtLevel.OverrideParameterBounds = False
-        Me.txtLevel.ParameterID = New ParameterID(0, 77, ParameterType.Standard)
+        Me.txtLevel.ParameterID = New ParameterID(0, 77, ParameterType.RealParameter)
         Me.txtLevel.ParameterNumber = 77
         Me.txtLevel.PortNumber = 0
         Me.txtLevel.UserEngMaxValue = "0"
@@ -120,7 +120,7 @@ Partial Class PF523_RelayOut_Page
         Me.cmbFunction.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbFunction, "cmbFunction")
         Me.cmbFunction.Name = "cmbFunction"
-        Me.cmbFunction.ParameterID = New ParameterID(0, 76, ParameterType.Standard)
+        Me.cmbFunction.ParameterID = New ParameterID(0, 76, ParameterType.RealParameter)
         Me.cmbFunction.ParameterNumber = 76
         Me.cmbFunction.PortNumber = 0
         Me.cmbFunction.SelectedEnum = -1

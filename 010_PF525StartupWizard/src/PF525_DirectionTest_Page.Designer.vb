@@ -75,7 +75,7 @@ Partial Class PF525_DirectionTest_Page
         Me.speedReferenceComboBox.HideReserved = True
         Me.speedReferenceComboBox.KeepFocusWhenInvalid = False
         Me.speedReferenceComboBox.Name = "speedReferenceComboBox"
-        Me.speedReferenceComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), CType(47, Short), CType(1, ZenmeTro.ParameterType))
+        Me.speedReferenceComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), CType(47, Short), ParameterType.RealParameter)
         Me.speedReferenceComboBox.ParameterNumber = CType(47, Short)
         Me.speedReferenceComboBox.PortNumber = CType(0, Short)
         Me.speedReferenceComboBox.SelectedEnum = -1
@@ -209,7 +209,7 @@ Partial Class PF525_DirectionTest_Page
         Me.jogRefTextBox.KeepFocusWhenInvalid = False
         Me.jogRefTextBox.Name = "jogRefTextBox"
         Me.jogRefTextBox.OverrideParameterBounds = False
-        Me.jogRefTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), CType(431, Short), CType(1, ZenmeTro.ParameterType))
+        Me.jogRefTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), CType(431, Short), ParameterType.RealParameter)
         Me.jogRefTextBox.ParameterNumber = CType(431, Short)
         Me.jogRefTextBox.PortNumber = CType(0, Short)
         Me.jogRefTextBox.UserEngMaxValue = "0"

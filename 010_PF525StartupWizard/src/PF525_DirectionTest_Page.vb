@@ -542,7 +542,7 @@ Public Class PF525_DirectionTest_Page
         End If
     End Sub
 
-    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As LostControlEventArgs) Handles driveControl.ReceivedErrorMessage
+    Protected Sub driveControl_ReceivedErrorMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles driveControl.ReceivedErrorMessage
         MessageBox.Show(My.Resources.PF525_DirectionTest_Page2.CommLossMessage, My.Resources.PF525_DirectionTest_Page2.CommLossTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         DisableDriveControl()
     End Sub

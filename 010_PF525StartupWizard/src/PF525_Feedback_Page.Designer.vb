@@ -70,7 +70,7 @@ Partial Class PF525_Feedback_Page
         Me.cmbMotorFdbkType.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbMotorFdbkType, "cmbMotorFdbkType")
         Me.cmbMotorFdbkType.Name = "cmbMotorFdbkType"
-        Me.cmbMotorFdbkType.ParameterID = New SylaTec.ParameterID(0, 535, SylaTec.ParameterType.Enumerated)
+        Me.cmbMotorFdbkType.ParameterID = New ParameterID(0, 535, ParameterType.RealParameter)
         Me.cmbMotorFdbkType.ParameterNumber = 535
         Me.cmbMotorFdbkType.PortNumber = 0
         Me.cmbMotorFdbkType.SelectedEnum = -1
@@ -81,7 +81,7 @@ Partial Class PF525_Feedback_Page
         Me.txtEncoderPPR.KeepFocusWhenInvalid = False
         Me.txtEncoderPPR.Name = "txtEncoderPPR"
         Me.txtEncoderPPR.OverrideParameterBounds = False
-        Me.txtEncoderPPR.ParameterID = New SylaTec.ParameterID(0, 536, SylaTec.ParameterType.Enumerated)
+        Me.txtEncoderPPR.ParameterID = New ParameterID(0, 536, ParameterType.RealParameter)
         Me.txtEncoderPPR.ParameterNumber = 536
         Me.txtEncoderPPR.PortNumber = 0
         Me.txtEncoderPPR.UserEngMaxValue = "0"
@@ -95,7 +95,7 @@ Partial Class PF525_Feedback_Page
         Me.txtPulseInScale.KeepFocusWhenInvalid = False
         Me.txtPulseInScale.Name = "txtPulseInScale"
         Me.txtPulseInScale.OverrideParameterBounds = False
-        Me.txtPulseInScale.ParameterID = New SylaTec.ParameterID(0, 537, SylaTec.ParameterType.Enumerated)
+        Me.txtPulseInScale.ParameterID = New ParameterID(0, 537, ParameterType.RealParameter)
         Me.txtPulseInScale.ParameterNumber = 537
         Me.txtPulseInScale.PortNumber = 0
         Me.txtPulseInScale.UserEngMaxValue = "0"
@@ -109,7 +109,7 @@ Partial Class PF525_Feedback_Page
         Me.txtKiSpeedLoop.KeepFocusWhenInvalid = False
         Me.txtKiSpeedLoop.Name = "txtKiSpeedLoop"
         Me.txtKiSpeedLoop.OverrideParameterBounds = False
-        Me.txtKiSpeedLoop.ParameterID = New SylaTec.ParameterID(0, 538, SylaTec.ParameterType.Enumerated)
+        Me.txtKiSpeedLoop.ParameterID = New ParameterID(0, 538, ParameterType.RealParameter)
         Me.txtKiSpeedLoop.ParameterNumber = 538
         Me.txtKiSpeedLoop.PortNumber = 0
         Me.txtKiSpeedLoop.UserEngMaxValue = "0"
@@ -123,7 +123,7 @@ Partial Class PF525_Feedback_Page
         Me.txtKpSpeedLoop.KeepFocusWhenInvalid = False
         Me.txtKpSpeedLoop.Name = "txtKpSpeedLoop"
         Me.txtKpSpeedLoop.OverrideParameterBounds = False
-        Me.txtKpSpeedLoop.ParameterID = New SylaTec.ParameterID(0, 539, SylaTec.ParameterType.Enumerated)
+        Me.txtKpSpeedLoop.ParameterID = New ParameterID(0, 539, ParameterType.RealParameter)
         Me.txtKpSpeedLoop.ParameterNumber = 539
         Me.txtKpSpeedLoop.PortNumber = 0
         Me.txtKpSpeedLoop.UserEngMaxValue = "0"

@@ -58,7 +58,7 @@ Partial Class PF525_Language_Page
         Me.cmbLanguage.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbLanguage, "cmbLanguage")
         Me.cmbLanguage.Name = "cmbLanguage"
-        Me.cmbLanguage.ParameterID = New SylaTec.ParameterID(0, 30, SylaTec.ParameterType.Enumerated)
+        Me.cmbLanguage.ParameterID = New ParameterID(0, 30, ParameterType.RealParameter)
         Me.cmbLanguage.ParameterNumber = 30
         Me.cmbLanguage.PortNumber = 0
         Me.cmbLanguage.SelectedEnum = -1

@@ -98,7 +98,7 @@ Partial Class PF525_MotorControl_Page
         Me.torqperfmodeComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.torqperfmodeComboBox, "torqperfmodeComboBox")
         Me.torqperfmodeComboBox.Name = "torqperfmodeComboBox"
-        Me.torqperfmodeComboBox.ParameterID = New ParameterID(CType(0, Short), 39, ParameterType.DINT)
+        Me.torqperfmodeComboBox.ParameterID = New ParameterID(CType(0, Short), 39, ParameterType.RealParameter)
         Me.torqperfmodeComboBox.ParameterNumber = 39
         Me.torqperfmodeComboBox.PortNumber = CType(0, Short)
         Me.torqperfmodeComboBox.SelectedEnum = -1
@@ -124,7 +124,7 @@ Partial Class PF525_MotorControl_Page
         resources.ApplyResources(Me.startboostTextBox, "startboostTextBox")
         Me.startboostTextBox.Name = "startboostTextBox"
         Me.startboostTextBox.OverrideParameterBounds = False
-        Me.startboostTextBox.ParameterID = New ParameterID(CType(0, Short), 531, ParameterType.DINT)
+        Me.startboostTextBox.ParameterID = New ParameterID(CType(0, Short), 531, ParameterType.RealParameter)
         Me.startboostTextBox.ParameterNumber = 531
         Me.startboostTextBox.PortNumber = CType(0, Short)
         Me.startboostTextBox.UserEngMaxValue = "0"
@@ -138,7 +138,7 @@ Partial Class PF525_MotorControl_Page
         resources.ApplyResources(Me.breakvoltageTextBox, "breakvoltageTextBox")
         Me.breakvoltageTextBox.Name = "breakvoltageTextBox"
         Me.breakvoltageTextBox.OverrideParameterBounds = False
-        Me.breakvoltageTextBox.ParameterID = New ParameterID(CType(0, Short), 532, ParameterType.DINT)
+        Me.breakvoltageTextBox.ParameterID = New ParameterID(CType(0, Short), 532, ParameterType.RealParameter)
         Me.breakvoltageTextBox.ParameterNumber = 532
         Me.breakvoltageTextBox.PortNumber = CType(0, Short)
         Me.breakvoltageTextBox.UserEngMaxValue = "0"
@@ -152,7 +152,7 @@ Partial Class PF525_MotorControl_Page
         resources.ApplyResources(Me.breakfrequencyTextBox, "breakfrequencyTextBox")
         Me.breakfrequencyTextBox.Name = "breakfrequencyTextBox"
         Me.breakfrequencyTextBox.OverrideParameterBounds = False
-        Me.breakfrequencyTextBox.ParameterID = New ParameterID(CType(0, Short), 533, ParameterType.DINT)
+        Me.breakfrequencyTextBox.ParameterID = New ParameterID(CType(0, Short), 533, ParameterType.RealParameter)
         Me.breakfrequencyTextBox.ParameterNumber = 533
         Me.breakfrequencyTextBox.PortNumber = CType(0, Short)
         Me.breakfrequencyTextBox.UserEngMaxValue = "0"
@@ -166,7 +166,7 @@ Partial Class PF525_MotorControl_Page
         resources.ApplyResources(Me.maxvoltageTextBox, "maxvoltageTextBox")
         Me.maxvoltageTextBox.Name = "maxvoltageTextBox"
         Me.maxvoltageTextBox.OverrideParameterBounds = False
-        Me.maxvoltageTextBox.ParameterID = New ParameterID(CType(0, Short), 534, ParameterType.DINT)
+        Me.maxvoltageTextBox.ParameterID = New ParameterID(CType(0, Short), 534, ParameterType.RealParameter)
         Me.maxvoltageTextBox.ParameterNumber = 534
         Me.maxvoltageTextBox.PortNumber = CType(0, Short)
         Me.maxvoltageTextBox.UserEngMaxValue = "0"
@@ -235,7 +235,7 @@ Partial Class PF525_MotorControl_Page
         resources.ApplyResources(Me.encoderPulseBox, "encoderPulseBox")
         Me.encoderPulseBox.Name = "encoderPulseBox"
         Me.encoderPulseBox.OverrideParameterBounds = False
-        Me.encoderPulseBox.ParameterID = New ParameterID(CType(0, Short), 536, ParameterType.DINT)
+        Me.encoderPulseBox.ParameterID = New ParameterID(CType(0, Short), 536, ParameterType.RealParameter)
         Me.encoderPulseBox.ParameterNumber = 536
         Me.encoderPulseBox.PortNumber = CType(0, Short)
         Me.encoderPulseBox.UserEngMaxValue = "0"
@@ -252,7 +252,7 @@ Partial Class PF525_MotorControl_Page
         Me.motorFeedbackComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.motorFeedbackComboBox, "motorFeedbackComboBox")
         Me.motorFeedbackComboBox.Name = "motorFeedbackComboBox"
-        Me.motorFeedbackComboBox.ParameterID = New ParameterID(CType(0, Short), 535, ParameterType.DINT)
+        Me.motorFeedbackComboBox.ParameterID = New ParameterID(CType(0, Short), 535, ParameterType.RealParameter)
         Me.motorFeedbackComboBox.ParameterNumber = 535
         Me.motorFeedbackComboBox.PortNumber = CType(0, Short)
         Me.motorFeedbackComboBox.SelectedEnum = -1
@@ -266,7 +266,7 @@ Partial Class PF525_MotorControl_Page
         Me.boostselectComboBox.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.boostselectComboBox, "boostselectComboBox")
         Me.boostselectComboBox.Name = "boostselectComboBox"
-        Me.boostselectComboBox.ParameterID = New ParameterID(CType(0, Short), 530, ParameterType.DINT)
+        Me.boostselectComboBox.ParameterID = New ParameterID(CType(0, Short), 530, ParameterType.RealParameter)
         Me.boostselectComboBox.ParameterNumber = 530
         Me.boostselectComboBox.PortNumber = CType(0, Short)
         Me.boostselectComboBox.SelectedEnum = -1

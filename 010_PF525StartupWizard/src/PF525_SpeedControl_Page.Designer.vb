@@ -316,7 +316,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbSpeedReference.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbSpeedReference, "cmbSpeedReference")
         Me.cmbSpeedReference.Name = "cmbSpeedReference"
-        Me.cmbSpeedReference.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 47, ZenmeTro.ParameterType.[Enum])
+        Me.cmbSpeedReference.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 47, ParameterType.RealParameter)
         Me.cmbSpeedReference.ParameterNumber = 47
         Me.cmbSpeedReference.PortNumber = 0
         Me.cmbSpeedReference.SelectedEnum = -1
@@ -335,7 +335,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbSpeedReference2.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbSpeedReference2, "cmbSpeedReference2")
         Me.cmbSpeedReference2.Name = "cmbSpeedReference2"
-        Me.cmbSpeedReference2.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 49, ZenmeTro.ParameterType.[Enum])
+        Me.cmbSpeedReference2.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 49, ParameterType.RealParameter)
         Me.cmbSpeedReference2.ParameterNumber = 49
         Me.cmbSpeedReference2.PortNumber = 0
         Me.cmbSpeedReference2.SelectedEnum = -1
@@ -354,7 +354,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbSpeedReference3.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbSpeedReference3, "cmbSpeedReference3")
         Me.cmbSpeedReference3.Name = "cmbSpeedReference3"
-        Me.cmbSpeedReference3.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 51, ZenmeTro.ParameterType.[Enum])
+        Me.cmbSpeedReference3.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 51, ParameterType.RealParameter)
         Me.cmbSpeedReference3.ParameterNumber = 51
         Me.cmbSpeedReference3.PortNumber = 0
         Me.cmbSpeedReference3.SelectedEnum = -1
@@ -426,7 +426,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbBiPolar.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbBiPolar, "cmbBiPolar")
         Me.cmbBiPolar.Name = "cmbBiPolar"
-        Me.cmbBiPolar.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 93, ZenmeTro.ParameterType.[Enum])
+        Me.cmbBiPolar.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 93, ParameterType.RealParameter)
         Me.cmbBiPolar.ParameterNumber = 93
         Me.cmbBiPolar.PortNumber = 0
         Me.cmbBiPolar.SelectedEnum = -1
@@ -442,7 +442,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtMinFreq, "txtMinFreq")
         Me.txtMinFreq.Name = "txtMinFreq"
         Me.txtMinFreq.OverrideParameterBounds = False
-        Me.txtMinFreq.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 43, ZenmeTro.ParameterType.[Enum])
+        Me.txtMinFreq.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 43, ParameterType.RealParameter)
         Me.txtMinFreq.ParameterNumber = 43
         Me.txtMinFreq.PortNumber = 0
         Me.txtMinFreq.UserEngMaxValue = "0"
@@ -456,7 +456,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtMaxFreq, "txtMaxFreq")
         Me.txtMaxFreq.Name = "txtMaxFreq"
         Me.txtMaxFreq.OverrideParameterBounds = False
-        Me.txtMaxFreq.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 44, ZenmeTro.ParameterType.[Enum])
+        Me.txtMaxFreq.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 44, ParameterType.RealParameter)
         Me.txtMaxFreq.ParameterNumber = 44
         Me.txtMaxFreq.PortNumber = 0
         Me.txtMaxFreq.UserEngMaxValue = "0"
@@ -511,7 +511,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtLineLow, "txtLineLow")
         Me.txtLineLow.Name = "txtLineLow"
         Me.txtLineLow.OverrideParameterBounds = False
-        Me.txtLineLow.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 91, ZenmeTro.ParameterType.[Enum])
+        Me.txtLineLow.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 91, ParameterType.RealParameter)
         Me.txtLineLow.ParameterNumber = 91
         Me.txtLineLow.PortNumber = 0
         Me.txtLineLow.UserEngMaxValue = "0"
@@ -525,7 +525,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtLineHigh, "txtLineHigh")
         Me.txtLineHigh.Name = "txtLineHigh"
         Me.txtLineHigh.OverrideParameterBounds = False
-        Me.txtLineHigh.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 92, ZenmeTro.ParameterType.[Enum])
+        Me.txtLineHigh.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 92, ParameterType.RealParameter)
         Me.txtLineHigh.ParameterNumber = 92
         Me.txtLineHigh.PortNumber = 0
         Me.txtLineHigh.UserEngMaxValue = "0"
@@ -539,7 +539,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox5, "ParameterTextBox5")
         Me.ParameterTextBox5.Name = "ParameterTextBox5"
         Me.ParameterTextBox5.OverrideParameterBounds = False
-        Me.ParameterTextBox5.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 111, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox5.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 111, ParameterType.RealParameter)
         Me.ParameterTextBox5.ParameterNumber = 111
         Me.ParameterTextBox5.PortNumber = 0
         Me.ParameterTextBox5.UserEngMaxValue = "0"
@@ -553,7 +553,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox6, "ParameterTextBox6")
         Me.ParameterTextBox6.Name = "ParameterTextBox6"
         Me.ParameterTextBox6.OverrideParameterBounds = False
-        Me.ParameterTextBox6.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 110, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox6.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 110, ParameterType.RealParameter)
         Me.ParameterTextBox6.ParameterNumber = 110
         Me.ParameterTextBox6.PortNumber = 0
         Me.ParameterTextBox6.UserEngMaxValue = "0"
@@ -574,7 +574,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbanaloginloss.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbanaloginloss, "cmbanaloginloss")
         Me.cmbanaloginloss.Name = "cmbanaloginloss"
-        Me.cmbanaloginloss.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 94, ZenmeTro.ParameterType.[Enum])
+        Me.cmbanaloginloss.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 94, ParameterType.RealParameter)
         Me.cmbanaloginloss.ParameterNumber = 94
         Me.cmbanaloginloss.PortNumber = 0
         Me.cmbanaloginloss.SelectedEnum = -1
@@ -679,7 +679,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset15TextBox, "preset15TextBox")
         Me.preset15TextBox.Name = "preset15TextBox"
         Me.preset15TextBox.OverrideParameterBounds = False
-        Me.preset15TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 425, ZenmeTro.ParameterType.[Enum])
+        Me.preset15TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 425, ParameterType.RealParameter)
         Me.preset15TextBox.ParameterNumber = 425
         Me.preset15TextBox.PortNumber = 0
         Me.preset15TextBox.UserEngMaxValue = "0"
@@ -703,7 +703,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset14TextBox, "preset14TextBox")
         Me.preset14TextBox.Name = "preset14TextBox"
         Me.preset14TextBox.OverrideParameterBounds = False
-        Me.preset14TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 424, ZenmeTro.ParameterType.[Enum])
+        Me.preset14TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 424, ParameterType.RealParameter)
         Me.preset14TextBox.ParameterNumber = 424
         Me.preset14TextBox.PortNumber = 0
         Me.preset14TextBox.UserEngMaxValue = "0"
@@ -727,7 +727,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset13TextBox, "preset13TextBox")
         Me.preset13TextBox.Name = "preset13TextBox"
         Me.preset13TextBox.OverrideParameterBounds = False
-        Me.preset13TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 423, ZenmeTro.ParameterType.[Enum])
+        Me.preset13TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 423, ParameterType.RealParameter)
         Me.preset13TextBox.ParameterNumber = 423
         Me.preset13TextBox.PortNumber = 0
         Me.preset13TextBox.UserEngMaxValue = "0"
@@ -751,7 +751,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset12TextBox, "preset12TextBox")
         Me.preset12TextBox.Name = "preset12TextBox"
         Me.preset12TextBox.OverrideParameterBounds = False
-        Me.preset12TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 422, ZenmeTro.ParameterType.[Enum])
+        Me.preset12TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 422, ParameterType.RealParameter)
         Me.preset12TextBox.ParameterNumber = 422
         Me.preset12TextBox.PortNumber = 0
         Me.preset12TextBox.UserEngMaxValue = "0"
@@ -775,7 +775,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset11TextBox, "preset11TextBox")
         Me.preset11TextBox.Name = "preset11TextBox"
         Me.preset11TextBox.OverrideParameterBounds = False
-        Me.preset11TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 421, ZenmeTro.ParameterType.[Enum])
+        Me.preset11TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 421, ParameterType.RealParameter)
         Me.preset11TextBox.ParameterNumber = 421
         Me.preset11TextBox.PortNumber = 0
         Me.preset11TextBox.UserEngMaxValue = "0"
@@ -799,7 +799,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset10TextBox, "preset10TextBox")
         Me.preset10TextBox.Name = "preset10TextBox"
         Me.preset10TextBox.OverrideParameterBounds = False
-        Me.preset10TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 420, ZenmeTro.ParameterType.[Enum])
+        Me.preset10TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 420, ParameterType.RealParameter)
         Me.preset10TextBox.ParameterNumber = 420
         Me.preset10TextBox.PortNumber = 0
         Me.preset10TextBox.UserEngMaxValue = "0"
@@ -823,7 +823,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset9TextBox, "preset9TextBox")
         Me.preset9TextBox.Name = "preset9TextBox"
         Me.preset9TextBox.OverrideParameterBounds = False
-        Me.preset9TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 419, ZenmeTro.ParameterType.[Enum])
+        Me.preset9TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 419, ParameterType.RealParameter)
         Me.preset9TextBox.ParameterNumber = 419
         Me.preset9TextBox.PortNumber = 0
         Me.preset9TextBox.UserEngMaxValue = "0"
@@ -847,7 +847,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset8TextBox, "preset8TextBox")
         Me.preset8TextBox.Name = "preset8TextBox"
         Me.preset8TextBox.OverrideParameterBounds = False
-        Me.preset8TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 418, ZenmeTro.ParameterType.[Enum])
+        Me.preset8TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 418, ParameterType.RealParameter)
         Me.preset8TextBox.ParameterNumber = 418
         Me.preset8TextBox.PortNumber = 0
         Me.preset8TextBox.UserEngMaxValue = "0"
@@ -871,7 +871,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset7TextBox, "preset7TextBox")
         Me.preset7TextBox.Name = "preset7TextBox"
         Me.preset7TextBox.OverrideParameterBounds = False
-        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 417, ZenmeTro.ParameterType.[Enum])
+        Me.preset7TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 417, ParameterType.RealParameter)
         Me.preset7TextBox.ParameterNumber = 417
         Me.preset7TextBox.PortNumber = 0
         Me.preset7TextBox.UserEngMaxValue = "0"
@@ -895,7 +895,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset6TextBox, "preset6TextBox")
         Me.preset6TextBox.Name = "preset6TextBox"
         Me.preset6TextBox.OverrideParameterBounds = False
-        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 416, ZenmeTro.ParameterType.[Enum])
+        Me.preset6TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 416, ParameterType.RealParameter)
         Me.preset6TextBox.ParameterNumber = 416
         Me.preset6TextBox.PortNumber = 0
         Me.preset6TextBox.UserEngMaxValue = "0"
@@ -919,7 +919,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset5TextBox, "preset5TextBox")
         Me.preset5TextBox.Name = "preset5TextBox"
         Me.preset5TextBox.OverrideParameterBounds = False
-        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 415, ZenmeTro.ParameterType.[Enum])
+        Me.preset5TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 415, ParameterType.RealParameter)
         Me.preset5TextBox.ParameterNumber = 415
         Me.preset5TextBox.PortNumber = 0
         Me.preset5TextBox.UserEngMaxValue = "0"
@@ -943,7 +943,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset4TextBox, "preset4TextBox")
         Me.preset4TextBox.Name = "preset4TextBox"
         Me.preset4TextBox.OverrideParameterBounds = False
-        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 414, ZenmeTro.ParameterType.[Enum])
+        Me.preset4TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 414, ParameterType.RealParameter)
         Me.preset4TextBox.ParameterNumber = 414
         Me.preset4TextBox.PortNumber = 0
         Me.preset4TextBox.UserEngMaxValue = "0"
@@ -967,7 +967,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset3TextBox, "preset3TextBox")
         Me.preset3TextBox.Name = "preset3TextBox"
         Me.preset3TextBox.OverrideParameterBounds = False
-        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 413, ZenmeTro.ParameterType.[Enum])
+        Me.preset3TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 413, ParameterType.RealParameter)
         Me.preset3TextBox.ParameterNumber = 413
         Me.preset3TextBox.PortNumber = 0
         Me.preset3TextBox.UserEngMaxValue = "0"
@@ -991,7 +991,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset2TextBox, "preset2TextBox")
         Me.preset2TextBox.Name = "preset2TextBox"
         Me.preset2TextBox.OverrideParameterBounds = False
-        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 412, ZenmeTro.ParameterType.[Enum])
+        Me.preset2TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 412, ParameterType.RealParameter)
         Me.preset2TextBox.ParameterNumber = 412
         Me.preset2TextBox.PortNumber = 0
         Me.preset2TextBox.UserEngMaxValue = "0"
@@ -1015,7 +1015,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset1TextBox, "preset1TextBox")
         Me.preset1TextBox.Name = "preset1TextBox"
         Me.preset1TextBox.OverrideParameterBounds = False
-        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 411, ZenmeTro.ParameterType.[Enum])
+        Me.preset1TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 411, ParameterType.RealParameter)
         Me.preset1TextBox.ParameterNumber = 411
         Me.preset1TextBox.PortNumber = 0
         Me.preset1TextBox.UserEngMaxValue = "0"
@@ -1044,7 +1044,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.preset0TextBox, "preset0TextBox")
         Me.preset0TextBox.Name = "preset0TextBox"
         Me.preset0TextBox.OverrideParameterBounds = False
-        Me.preset0TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 410, ZenmeTro.ParameterType.[Enum])
+        Me.preset0TextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 410, ParameterType.RealParameter)
         Me.preset0TextBox.ParameterNumber = 410
         Me.preset0TextBox.PortNumber = 0
         Me.preset0TextBox.UserEngMaxValue = "0"
@@ -1213,7 +1213,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDSetpoint, "txtPIDSetpoint")
         Me.txtPIDSetpoint.Name = "txtPIDSetpoint"
         Me.txtPIDSetpoint.OverrideParameterBounds = False
-        Me.txtPIDSetpoint.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 464, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDSetpoint.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 464, ParameterType.RealParameter)
         Me.txtPIDSetpoint.ParameterNumber = 464
         Me.txtPIDSetpoint.PortNumber = 0
         Me.txtPIDSetpoint.UserEngMaxValue = "0"
@@ -1230,7 +1230,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPIDInvertErr.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPIDInvertErr, "cmbPIDInvertErr")
         Me.cmbPIDInvertErr.Name = "cmbPIDInvertErr"
-        Me.cmbPIDInvertErr.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 467, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPIDInvertErr.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 467, ParameterType.RealParameter)
         Me.cmbPIDInvertErr.ParameterNumber = 467
         Me.cmbPIDInvertErr.PortNumber = 0
         Me.cmbPIDInvertErr.SelectedEnum = -1
@@ -1251,7 +1251,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDPreload, "txtPIDPreload")
         Me.txtPIDPreload.Name = "txtPIDPreload"
         Me.txtPIDPreload.OverrideParameterBounds = False
-        Me.txtPIDPreload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 466, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDPreload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 466, ParameterType.RealParameter)
         Me.txtPIDPreload.ParameterNumber = 466
         Me.txtPIDPreload.PortNumber = 0
         Me.txtPIDPreload.UserEngMaxValue = "0"
@@ -1270,7 +1270,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDDeadband, "txtPIDDeadband")
         Me.txtPIDDeadband.Name = "txtPIDDeadband"
         Me.txtPIDDeadband.OverrideParameterBounds = False
-        Me.txtPIDDeadband.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 465, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDDeadband.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 465, ParameterType.RealParameter)
         Me.txtPIDDeadband.ParameterNumber = 465
         Me.txtPIDDeadband.PortNumber = 0
         Me.txtPIDDeadband.UserEngMaxValue = "0"
@@ -1289,7 +1289,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDDiffRate, "txtPIDDiffRate")
         Me.txtPIDDiffRate.Name = "txtPIDDiffRate"
         Me.txtPIDDiffRate.OverrideParameterBounds = False
-        Me.txtPIDDiffRate.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 463, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDDiffRate.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 463, ParameterType.RealParameter)
         Me.txtPIDDiffRate.ParameterNumber = 463
         Me.txtPIDDiffRate.PortNumber = 0
         Me.txtPIDDiffRate.UserEngMaxValue = "0"
@@ -1318,7 +1318,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDIntegTime, "txtPIDIntegTime")
         Me.txtPIDIntegTime.Name = "txtPIDIntegTime"
         Me.txtPIDIntegTime.OverrideParameterBounds = False
-        Me.txtPIDIntegTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 462, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDIntegTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 462, ParameterType.RealParameter)
         Me.txtPIDIntegTime.ParameterNumber = 462
         Me.txtPIDIntegTime.PortNumber = 0
         Me.txtPIDIntegTime.UserEngMaxValue = "0"
@@ -1337,7 +1337,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDPropGain, "txtPIDPropGain")
         Me.txtPIDPropGain.Name = "txtPIDPropGain"
         Me.txtPIDPropGain.OverrideParameterBounds = False
-        Me.txtPIDPropGain.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 461, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDPropGain.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 461, ParameterType.RealParameter)
         Me.txtPIDPropGain.ParameterNumber = 461
         Me.txtPIDPropGain.PortNumber = 0
         Me.txtPIDPropGain.UserEngMaxValue = "0"
@@ -1361,7 +1361,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDTrimLo, "txtPIDTrimLo")
         Me.txtPIDTrimLo.Name = "txtPIDTrimLo"
         Me.txtPIDTrimLo.OverrideParameterBounds = False
-        Me.txtPIDTrimLo.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 457, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDTrimLo.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 457, ParameterType.RealParameter)
         Me.txtPIDTrimLo.ParameterNumber = 457
         Me.txtPIDTrimLo.PortNumber = 0
         Me.txtPIDTrimLo.UserEngMaxValue = "0"
@@ -1383,7 +1383,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPIDFdbackSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPIDFdbackSel, "cmbPIDFdbackSel")
         Me.cmbPIDFdbackSel.Name = "cmbPIDFdbackSel"
-        Me.cmbPIDFdbackSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 460, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPIDFdbackSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 460, ParameterType.RealParameter)
         Me.cmbPIDFdbackSel.ParameterNumber = 460
         Me.cmbPIDFdbackSel.PortNumber = 0
         Me.cmbPIDFdbackSel.SelectedEnum = -1
@@ -1404,7 +1404,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPIDTrimHi, "txtPIDTrimHi")
         Me.txtPIDTrimHi.Name = "txtPIDTrimHi"
         Me.txtPIDTrimHi.OverrideParameterBounds = False
-        Me.txtPIDTrimHi.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 456, ZenmeTro.ParameterType.[Enum])
+        Me.txtPIDTrimHi.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 456, ParameterType.RealParameter)
         Me.txtPIDTrimHi.ParameterNumber = 456
         Me.txtPIDTrimHi.PortNumber = 0
         Me.txtPIDTrimHi.UserEngMaxValue = "0"
@@ -1421,7 +1421,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPIDTrimSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPIDTrimSel, "cmbPIDTrimSel")
         Me.cmbPIDTrimSel.Name = "cmbPIDTrimSel"
-        Me.cmbPIDTrimSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 458, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPIDTrimSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 458, ParameterType.RealParameter)
         Me.cmbPIDTrimSel.ParameterNumber = 458
         Me.cmbPIDTrimSel.PortNumber = 0
         Me.cmbPIDTrimSel.SelectedEnum = -1
@@ -1440,7 +1440,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPIDRefSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPIDRefSel, "cmbPIDRefSel")
         Me.cmbPIDRefSel.Name = "cmbPIDRefSel"
-        Me.cmbPIDRefSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 459, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPIDRefSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 459, ParameterType.RealParameter)
         Me.cmbPIDRefSel.ParameterNumber = 459
         Me.cmbPIDRefSel.PortNumber = 0
         Me.cmbPIDRefSel.SelectedEnum = -1
@@ -1470,7 +1470,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbMOPResetSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbMOPResetSel, "cmbMOPResetSel")
         Me.cmbMOPResetSel.Name = "cmbMOPResetSel"
-        Me.cmbMOPResetSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 428, ZenmeTro.ParameterType.[Enum])
+        Me.cmbMOPResetSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 428, ParameterType.RealParameter)
         Me.cmbMOPResetSel.ParameterNumber = 428
         Me.cmbMOPResetSel.PortNumber = 0
         Me.cmbMOPResetSel.SelectedEnum = -1
@@ -1488,7 +1488,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbMOPPreload.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbMOPPreload, "cmbMOPPreload")
         Me.cmbMOPPreload.Name = "cmbMOPPreload"
-        Me.cmbMOPPreload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 429, ZenmeTro.ParameterType.[Enum])
+        Me.cmbMOPPreload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 429, ParameterType.RealParameter)
         Me.cmbMOPPreload.ParameterNumber = 429
         Me.cmbMOPPreload.PortNumber = 0
         Me.cmbMOPPreload.SelectedEnum = -1
@@ -1504,7 +1504,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtMOPTime, "txtMOPTime")
         Me.txtMOPTime.Name = "txtMOPTime"
         Me.txtMOPTime.OverrideParameterBounds = False
-        Me.txtMOPTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 430, ZenmeTro.ParameterType.[Enum])
+        Me.txtMOPTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 430, ParameterType.RealParameter)
         Me.txtMOPTime.ParameterNumber = 430
         Me.txtMOPTime.PortNumber = 0
         Me.txtMOPTime.UserEngMaxValue = "0"
@@ -1531,7 +1531,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPulse, "txtPulse")
         Me.txtPulse.Name = "txtPulse"
         Me.txtPulse.OverrideParameterBounds = False
-        Me.txtPulse.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 537, ZenmeTro.ParameterType.[Enum])
+        Me.txtPulse.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 537, ParameterType.RealParameter)
         Me.txtPulse.ParameterNumber = 537
         Me.txtPulse.PortNumber = 0
         Me.txtPulse.UserEngMaxValue = "0"
@@ -1620,7 +1620,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtEncoderPPR, "txtEncoderPPR")
         Me.txtEncoderPPR.Name = "txtEncoderPPR"
         Me.txtEncoderPPR.OverrideParameterBounds = False
-        Me.txtEncoderPPR.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 527, ZenmeTro.ParameterType.[Enum])
+        Me.txtEncoderPPR.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 527, ParameterType.RealParameter)
         Me.txtEncoderPPR.ParameterNumber = 527
         Me.txtEncoderPPR.PortNumber = 0
         Me.txtEncoderPPR.UserEngMaxValue = "0"
@@ -1725,7 +1725,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPID2InvertErr.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPID2InvertErr, "cmbPID2InvertErr")
         Me.cmbPID2InvertErr.Name = "cmbPID2InvertErr"
-        Me.cmbPID2InvertErr.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 479, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPID2InvertErr.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 479, ParameterType.RealParameter)
         Me.cmbPID2InvertErr.ParameterNumber = 479
         Me.cmbPID2InvertErr.PortNumber = 0
         Me.cmbPID2InvertErr.SelectedEnum = -1
@@ -1736,7 +1736,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2Setpoint, "txtPID2Setpoint")
         Me.txtPID2Setpoint.Name = "txtPID2Setpoint"
         Me.txtPID2Setpoint.OverrideParameterBounds = False
-        Me.txtPID2Setpoint.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 476, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2Setpoint.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 476, ParameterType.RealParameter)
         Me.txtPID2Setpoint.ParameterNumber = 476
         Me.txtPID2Setpoint.PortNumber = 0
         Me.txtPID2Setpoint.UserEngMaxValue = "0"
@@ -1760,7 +1760,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2Preload, "txtPID2Preload")
         Me.txtPID2Preload.Name = "txtPID2Preload"
         Me.txtPID2Preload.OverrideParameterBounds = False
-        Me.txtPID2Preload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 478, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2Preload.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 478, ParameterType.RealParameter)
         Me.txtPID2Preload.ParameterNumber = 478
         Me.txtPID2Preload.PortNumber = 0
         Me.txtPID2Preload.UserEngMaxValue = "0"
@@ -1779,7 +1779,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2Deadband, "txtPID2Deadband")
         Me.txtPID2Deadband.Name = "txtPID2Deadband"
         Me.txtPID2Deadband.OverrideParameterBounds = False
-        Me.txtPID2Deadband.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 477, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2Deadband.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 477, ParameterType.RealParameter)
         Me.txtPID2Deadband.ParameterNumber = 477
         Me.txtPID2Deadband.PortNumber = 0
         Me.txtPID2Deadband.UserEngMaxValue = "0"
@@ -1798,7 +1798,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2DiffRate, "txtPID2DiffRate")
         Me.txtPID2DiffRate.Name = "txtPID2DiffRate"
         Me.txtPID2DiffRate.OverrideParameterBounds = False
-        Me.txtPID2DiffRate.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 475, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2DiffRate.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 475, ParameterType.RealParameter)
         Me.txtPID2DiffRate.ParameterNumber = 475
         Me.txtPID2DiffRate.PortNumber = 0
         Me.txtPID2DiffRate.UserEngMaxValue = "0"
@@ -1827,7 +1827,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2IntegTime, "txtPID2IntegTime")
         Me.txtPID2IntegTime.Name = "txtPID2IntegTime"
         Me.txtPID2IntegTime.OverrideParameterBounds = False
-        Me.txtPID2IntegTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 474, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2IntegTime.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 474, ParameterType.RealParameter)
         Me.txtPID2IntegTime.ParameterNumber = 474
         Me.txtPID2IntegTime.PortNumber = 0
         Me.txtPID2IntegTime.UserEngMaxValue = "0"
@@ -1846,7 +1846,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2PropGain, "txtPID2PropGain")
         Me.txtPID2PropGain.Name = "txtPID2PropGain"
         Me.txtPID2PropGain.OverrideParameterBounds = False
-        Me.txtPID2PropGain.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 473, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2PropGain.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 473, ParameterType.RealParameter)
         Me.txtPID2PropGain.ParameterNumber = 473
         Me.txtPID2PropGain.PortNumber = 0
         Me.txtPID2PropGain.UserEngMaxValue = "0"
@@ -1870,7 +1870,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2TrimLo, "txtPID2TrimLo")
         Me.txtPID2TrimLo.Name = "txtPID2TrimLo"
         Me.txtPID2TrimLo.OverrideParameterBounds = False
-        Me.txtPID2TrimLo.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 469, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2TrimLo.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 469, ParameterType.RealParameter)
         Me.txtPID2TrimLo.ParameterNumber = 469
         Me.txtPID2TrimLo.PortNumber = 0
         Me.txtPID2TrimLo.UserEngMaxValue = "0"
@@ -1892,7 +1892,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPID2FdbckSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPID2FdbckSel, "cmbPID2FdbckSel")
         Me.cmbPID2FdbckSel.Name = "cmbPID2FdbckSel"
-        Me.cmbPID2FdbckSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 472, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPID2FdbckSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 472, ParameterType.RealParameter)
         Me.cmbPID2FdbckSel.ParameterNumber = 472
         Me.cmbPID2FdbckSel.PortNumber = 0
         Me.cmbPID2FdbckSel.SelectedEnum = -1
@@ -1913,7 +1913,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtPID2TrimHi, "txtPID2TrimHi")
         Me.txtPID2TrimHi.Name = "txtPID2TrimHi"
         Me.txtPID2TrimHi.OverrideParameterBounds = False
-        Me.txtPID2TrimHi.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 468, ZenmeTro.ParameterType.[Enum])
+        Me.txtPID2TrimHi.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 468, ParameterType.RealParameter)
         Me.txtPID2TrimHi.ParameterNumber = 468
         Me.txtPID2TrimHi.PortNumber = 0
         Me.txtPID2TrimHi.UserEngMaxValue = "0"
@@ -1930,7 +1930,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPID2TrimSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPID2TrimSel, "cmbPID2TrimSel")
         Me.cmbPID2TrimSel.Name = "cmbPID2TrimSel"
-        Me.cmbPID2TrimSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 470, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPID2TrimSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 470, ParameterType.RealParameter)
         Me.cmbPID2TrimSel.ParameterNumber = 470
         Me.cmbPID2TrimSel.PortNumber = 0
         Me.cmbPID2TrimSel.SelectedEnum = -1
@@ -1949,7 +1949,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbPID2RefSel.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbPID2RefSel, "cmbPID2RefSel")
         Me.cmbPID2RefSel.Name = "cmbPID2RefSel"
-        Me.cmbPID2RefSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 471, ZenmeTro.ParameterType.[Enum])
+        Me.cmbPID2RefSel.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 471, ParameterType.RealParameter)
         Me.cmbPID2RefSel.ParameterNumber = 471
         Me.cmbPID2RefSel.PortNumber = 0
         Me.cmbPID2RefSel.SelectedEnum = -1
@@ -1989,7 +1989,7 @@ Partial Class PF525_SpeedControl_Page
         Me.cmbAnalogALoss.KeepFocusWhenInvalid = False
         resources.ApplyResources(Me.cmbAnalogALoss, "cmbAnalogALoss")
         Me.cmbAnalogALoss.Name = "cmbAnalogALoss"
-        Me.cmbAnalogALoss.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 94, ZenmeTro.ParameterType.[Enum])
+        Me.cmbAnalogALoss.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 94, ParameterType.RealParameter)
         Me.cmbAnalogALoss.ParameterNumber = 94
         Me.cmbAnalogALoss.PortNumber = 0
         Me.cmbAnalogALoss.SelectedEnum = -1
@@ -2019,7 +2019,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox1, "ParameterTextBox1")
         Me.ParameterTextBox1.Name = "ParameterTextBox1"
         Me.ParameterTextBox1.OverrideParameterBounds = False
-        Me.ParameterTextBox1.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 43, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox1.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 43, ParameterType.RealParameter)
         Me.ParameterTextBox1.ParameterNumber = 43
         Me.ParameterTextBox1.PortNumber = 0
         Me.ParameterTextBox1.UserEngMaxValue = "0"
@@ -2033,7 +2033,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox2, "ParameterTextBox2")
         Me.ParameterTextBox2.Name = "ParameterTextBox2"
         Me.ParameterTextBox2.OverrideParameterBounds = False
-        Me.ParameterTextBox2.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 44, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox2.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 44, ParameterType.RealParameter)
         Me.ParameterTextBox2.ParameterNumber = 44
         Me.ParameterTextBox2.PortNumber = 0
         Me.ParameterTextBox2.UserEngMaxValue = "0"
@@ -2088,7 +2088,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtLineLowA, "txtLineLowA")
         Me.txtLineLowA.Name = "txtLineLowA"
         Me.txtLineLowA.OverrideParameterBounds = False
-        Me.txtLineLowA.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 91, ZenmeTro.ParameterType.[Enum])
+        Me.txtLineLowA.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 91, ParameterType.RealParameter)
         Me.txtLineLowA.ParameterNumber = 91
         Me.txtLineLowA.PortNumber = 0
         Me.txtLineLowA.UserEngMaxValue = "0"
@@ -2102,7 +2102,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.txtLineHighA, "txtLineHighA")
         Me.txtLineHighA.Name = "txtLineHighA"
         Me.txtLineHighA.OverrideParameterBounds = False
-        Me.txtLineHighA.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 92, ZenmeTro.ParameterType.[Enum])
+        Me.txtLineHighA.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 92, ParameterType.RealParameter)
         Me.txtLineHighA.ParameterNumber = 92
         Me.txtLineHighA.PortNumber = 0
         Me.txtLineHighA.UserEngMaxValue = "0"
@@ -2116,7 +2116,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox7, "ParameterTextBox7")
         Me.ParameterTextBox7.Name = "ParameterTextBox7"
         Me.ParameterTextBox7.OverrideParameterBounds = False
-        Me.ParameterTextBox7.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 111, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox7.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 111, ParameterType.RealParameter)
         Me.ParameterTextBox7.ParameterNumber = 111
         Me.ParameterTextBox7.PortNumber = 0
         Me.ParameterTextBox7.UserEngMaxValue = "0"
@@ -2130,7 +2130,7 @@ Partial Class PF525_SpeedControl_Page
         resources.ApplyResources(Me.ParameterTextBox8, "ParameterTextBox8")
         Me.ParameterTextBox8.Name = "ParameterTextBox8"
         Me.ParameterTextBox8.OverrideParameterBounds = False
-        Me.ParameterTextBox8.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 110, ZenmeTro.ParameterType.[Enum])
+        Me.ParameterTextBox8.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 110, ParameterType.RealParameter)
         Me.ParameterTextBox8.ParameterNumber = 110
         Me.ParameterTextBox8.PortNumber = 0
         Me.ParameterTextBox8.UserEngMaxValue = "0"

@@ -4,7 +4,6 @@ namespace PF753_StartupWizard {
     using System.ComponentModel;
     using System.Windows.Forms;
     using System.Resources;
-    using PF755_StartupWizard;
     using ZenmeTro;
     using SylaTec;
 
@@ -94,7 +93,7 @@ namespace PF753_StartupWizard {
             // Parameter 308 decides the jog layout: 1 offers separate forward and reverse jog
             // inputs, any other value offers the single jog input. It is re-read on every page
             // show, so a change made on an earlier page takes effect here.
-            CachedParameter cp1 = ((RADrvAPIForm)Wizard).GetCachedParameter(new ParameterID(0, 308, ParameterType.DataLink));
+            CachedParameter cp1 = ((RADrvAPIForm)Wizard).GetCachedParameter(new ParameterID(0, 308, ParameterType.RealParameter));
 
             // Only the exact value 1 selects forward/reverse jog; every other value, including 2
             // or higher, falls through to the single-jog branch.
@@ -103,7 +102,7 @@ namespace PF753_StartupWizard {
                 // The unused jog input is cleared to "0" as well as disabled, so a value picked
                 // earlier cannot stay assigned to a function that no longer applies.
                 Jog1DescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 166, ParameterType.DataLink), "0");
+                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 166, ParameterType.RealParameter), "0");
 
                 Jog1ForwardDescUnits.Enabled = true;
                 Jog1ReverseDescUnits.Enabled = true;
@@ -116,10 +115,10 @@ namespace PF753_StartupWizard {
                 Jog1DescUnits.Enabled = true;
                 
                 Jog1ForwardDescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 167, ParameterType.DataLink), "0");
+                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 167, ParameterType.RealParameter), "0");
                 
                 Jog1ReverseDescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 168, ParameterType.DataLink), "0");
+                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 168, ParameterType.RealParameter), "0");
             }
             
         }
@@ -205,7 +204,7 @@ namespace PF753_StartupWizard {
             this.Jog1ParamIndir.HideReserved = true;
             this.Jog1ParamIndir.KeepFocusWhenInvalid = false;
             this.Jog1ParamIndir.Name = "Jog1ParamIndir";
-            this.Jog1ParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 166, ZenmeTro.ParameterType.DataLink);
+            this.Jog1ParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 166, ParameterType.RealParameter);
             this.Jog1ParamIndir.TabStop = false;
             // 
             // ClearFaultParamHolder
@@ -228,7 +227,7 @@ namespace PF753_StartupWizard {
             this.ClearFaultParamIndir.HideReserved = true;
             this.ClearFaultParamIndir.KeepFocusWhenInvalid = false;
             this.ClearFaultParamIndir.Name = "ClearFaultParamIndir";
-            this.ClearFaultParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 156, ZenmeTro.ParameterType.DataLink);
+            this.ClearFaultParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 156, ParameterType.RealParameter);
             this.ClearFaultParamIndir.TabStop = false;
             // 
             // Jog1DescUnits
@@ -240,7 +239,7 @@ namespace PF753_StartupWizard {
             this.Jog1DescUnits.Controls.Add(this.Jog1ParamHolder);
             this.Jog1DescUnits.Font = null;
             this.Jog1DescUnits.Name = "Jog1DescUnits";
-            this.Jog1DescUnits.ParameterID = new ZenmeTro.ParameterID(0, 166, ZenmeTro.ParameterType.DataLink);
+            this.Jog1DescUnits.ParameterID = new ZenmeTro.ParameterID(0, 166, ParameterType.RealParameter);
             // 
             // PrechargeDescUnits
             // 
@@ -251,7 +250,7 @@ namespace PF753_StartupWizard {
             this.PrechargeDescUnits.Controls.Add(this.PrechargeParamHolder);
             this.PrechargeDescUnits.Font = null;
             this.PrechargeDescUnits.Name = "PrechargeDescUnits";
-            this.PrechargeDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 189, ZenmeTro.ParameterType.DataLink);
+            this.PrechargeDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 189, ParameterType.RealParameter);
             // 
             // PrechargeParamHolder
             // 
@@ -273,7 +272,7 @@ namespace PF753_StartupWizard {
             this.PrechargeParamIndir.HideReserved = true;
             this.PrechargeParamIndir.KeepFocusWhenInvalid = false;
             this.PrechargeParamIndir.Name = "PrechargeParamIndir";
-            this.PrechargeParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 189, ZenmeTro.ParameterType.DataLink);
+            this.PrechargeParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 189, ParameterType.RealParameter);
             this.PrechargeParamIndir.TabStop = false;
             // 
             // AuxFaultDescUnits
@@ -285,7 +284,7 @@ namespace PF753_StartupWizard {
             this.AuxFaultDescUnits.Controls.Add(this.AuxFaultParamHolder);
             this.AuxFaultDescUnits.Font = null;
             this.AuxFaultDescUnits.Name = "AuxFaultDescUnits";
-            this.AuxFaultDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 157, ZenmeTro.ParameterType.DataLink);
+            this.AuxFaultDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 157, ParameterType.RealParameter);
             // 
             // AuxFaultParamHolder
             // 
@@ -307,7 +306,7 @@ namespace PF753_StartupWizard {
             this.AuxFaultParamIndir.HideReserved = true;
             this.AuxFaultParamIndir.KeepFocusWhenInvalid = false;
             this.AuxFaultParamIndir.Name = "AuxFaultParamIndir";
-            this.AuxFaultParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 157, ZenmeTro.ParameterType.DataLink);
+            this.AuxFaultParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 157, ParameterType.RealParameter);
             this.AuxFaultParamIndir.TabStop = false;
             // 
             // EnableParamHolder
@@ -330,7 +329,7 @@ namespace PF753_StartupWizard {
             this.EnableParamIndir.HideReserved = true;
             this.EnableParamIndir.KeepFocusWhenInvalid = false;
             this.EnableParamIndir.Name = "EnableParamIndir";
-            this.EnableParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 155, ZenmeTro.ParameterType.DataLink);
+            this.EnableParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 155, ParameterType.RealParameter);
             this.EnableParamIndir.TabStop = false;
             // 
             // ClearFaultDescUnits
@@ -342,7 +341,7 @@ namespace PF753_StartupWizard {
             this.ClearFaultDescUnits.Controls.Add(this.ClearFaultParamHolder);
             this.ClearFaultDescUnits.Font = null;
             this.ClearFaultDescUnits.Name = "ClearFaultDescUnits";
-            this.ClearFaultDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 156, ZenmeTro.ParameterType.DataLink);
+            this.ClearFaultDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 156, ParameterType.RealParameter);
             // 
             // EnableDescUnits
             // 
@@ -353,7 +352,7 @@ namespace PF753_StartupWizard {
             this.EnableDescUnits.Controls.Add(this.EnableParamHolder);
             this.EnableDescUnits.Font = null;
             this.EnableDescUnits.Name = "EnableDescUnits";
-            this.EnableDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 155, ZenmeTro.ParameterType.DataLink);
+            this.EnableDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 155, ParameterType.RealParameter);
             // 
             // TitleLabel
             // 
@@ -371,7 +370,7 @@ namespace PF753_StartupWizard {
             this.Jog1ReverseDescUnits.Controls.Add(this.Jog1ReverseParamHolder);
             this.Jog1ReverseDescUnits.Font = null;
             this.Jog1ReverseDescUnits.Name = "Jog1ReverseDescUnits";
-            this.Jog1ReverseDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 168, ZenmeTro.ParameterType.DataLink);
+            this.Jog1ReverseDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 168, ParameterType.RealParameter);
             // 
             // Jog1ReverseParamHolder
             // 
@@ -393,7 +392,7 @@ namespace PF753_StartupWizard {
             this.Jog1ReversePaqramIndir.HideReserved = true;
             this.Jog1ReversePaqramIndir.KeepFocusWhenInvalid = false;
             this.Jog1ReversePaqramIndir.Name = "Jog1ReversePaqramIndir";
-            this.Jog1ReversePaqramIndir.ParameterID = new ZenmeTro.ParameterID(0, 168, ZenmeTro.ParameterType.DataLink);
+            this.Jog1ReversePaqramIndir.ParameterID = new ZenmeTro.ParameterID(0, 168, ParameterType.RealParameter);
             this.Jog1ReversePaqramIndir.TabStop = false;
             // 
             // Jog1ForwardDescUnits
@@ -405,7 +404,7 @@ namespace PF753_StartupWizard {
             this.Jog1ForwardDescUnits.Controls.Add(this.Jog1ForwardParamHolder);
             this.Jog1ForwardDescUnits.Font = null;
             this.Jog1ForwardDescUnits.Name = "Jog1ForwardDescUnits";
-            this.Jog1ForwardDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 167, ZenmeTro.ParameterType.DataLink);
+            this.Jog1ForwardDescUnits.ParameterID = new ZenmeTro.ParameterID(0, 167, ParameterType.RealParameter);
             // 
             // Jog1ForwardParamHolder
             // 
@@ -427,7 +426,7 @@ namespace PF753_StartupWizard {
             this.Jog1ForwardParamIndir.HideReserved = true;
             this.Jog1ForwardParamIndir.KeepFocusWhenInvalid = false;
             this.Jog1ForwardParamIndir.Name = "Jog1ForwardParamIndir";
-            this.Jog1ForwardParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 167, ZenmeTro.ParameterType.DataLink);
+            this.Jog1ForwardParamIndir.ParameterID = new ZenmeTro.ParameterID(0, 167, ParameterType.RealParameter);
             this.Jog1ForwardParamIndir.TabStop = false;
             // 
             // PF753_DIOther

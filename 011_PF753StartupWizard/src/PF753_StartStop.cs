@@ -76,7 +76,7 @@ namespace PF753_StartupWizard
             this.StartDescUnits.Controls.Add(this.StartParamHolder);
             this.StartDescUnits.Font = null;
             this.StartDescUnits.Name = "StartDescUnits";
-            this.StartDescUnits.ParameterID = new ParameterID(0, 161, ParameterType.ControlParameter);
+            this.StartDescUnits.ParameterID = new ParameterID(0, 161, ParameterType.RealParameter);
             this.StartParamHolder.AccessibleDescription = null;
             this.StartParamHolder.AccessibleName = null;
             resources.ApplyResources(this.StartParamHolder, "StartParamHolder");
@@ -92,7 +92,7 @@ namespace PF753_StartupWizard
             this.StartParamIndir.HideReserved = true;
             this.StartParamIndir.KeepFocusWhenInvalid = false;
             this.StartParamIndir.Name = "StartParamIndir";
-            this.StartParamIndir.ParameterID = new ParameterID(0, 161, ParameterType.ControlParameter);
+            this.StartParamIndir.ParameterID = new ParameterID(0, 161, ParameterType.RealParameter);
             this.StopDescUnits.AccessibleDescription = null;
             this.StopDescUnits.AccessibleName = null;
             resources.ApplyResources(this.StopDescUnits, "StopDescUnits");
@@ -100,7 +100,7 @@ namespace PF753_StartupWizard
             this.StopDescUnits.Controls.Add(this.StopParamHolder);
             this.StopDescUnits.Font = null;
             this.StopDescUnits.Name = "StopDescUnits";
-            this.StopDescUnits.ParameterID = new ParameterID(0, 158, ParameterType.ControlParameter);
+            this.StopDescUnits.ParameterID = new ParameterID(0, 158, ParameterType.RealParameter);
             this.StopParamHolder.AccessibleDescription = null;
             this.StopParamHolder.AccessibleName = null;
             resources.ApplyResources(this.StopParamHolder, "StopParamHolder");
@@ -116,7 +116,7 @@ namespace PF753_StartupWizard
             this.StopParamIndir.HideReserved = true;
             this.StopParamIndir.KeepFocusWhenInvalid = false;
             this.StopParamIndir.Name = "StopParamIndir";
-            this.StopParamIndir.ParameterID = new ParameterID(0, 158, ParameterType.ControlParameter);
+            this.StopParamIndir.ParameterID = new ParameterID(0, 158, ParameterType.RealParameter);
             this.ForwardReverseDescUnits.AccessibleDescription = null;
             this.ForwardReverseDescUnits.AccessibleName = null;
             resources.ApplyResources(this.ForwardReverseDescUnits, "ForwardReverseDescUnits");
@@ -124,7 +124,7 @@ namespace PF753_StartupWizard
             this.ForwardReverseDescUnits.Controls.Add(this.ForwardReverseParamHolder);
             this.ForwardReverseDescUnits.Font = null;
             this.ForwardReverseDescUnits.Name = "ForwardReverseDescUnits";
-            this.ForwardReverseDescUnits.ParameterID = new ParameterID(0, 162, ParameterType.ControlParameter);
+            this.ForwardReverseDescUnits.ParameterID = new ParameterID(0, 162, ParameterType.RealParameter);
             this.ForwardReverseParamHolder.AccessibleDescription = null;
             this.ForwardReverseParamHolder.AccessibleName = null;
             resources.ApplyResources(this.ForwardReverseParamHolder, "ForwardReverseParamHolder");
@@ -140,7 +140,7 @@ namespace PF753_StartupWizard
             this.ForwardReverseParamIndir.HideReserved = true;
             this.ForwardReverseParamIndir.KeepFocusWhenInvalid = false;
             this.ForwardReverseParamIndir.Name = "ForwardReverseParamIndir";
-            this.ForwardReverseParamIndir.ParameterID = new ParameterID(0, 162, ParameterType.ControlParameter);
+            this.ForwardReverseParamIndir.ParameterID = new ParameterID(0, 162, ParameterType.RealParameter);
             this.RunForwardDescUnits.AccessibleDescription = null;
             this.RunForwardDescUnits.AccessibleName = null;
             resources.ApplyResources(this.RunForwardDescUnits, "RunForwardDescUnits");
@@ -148,7 +148,7 @@ namespace PF753_StartupWizard
             this.RunForwardDescUnits.Controls.Add(this.RunForwardParamHolder);
             this.RunForwardDescUnits.Font = null;
             this.RunForwardDescUnits.Name = "RunForwardDescUnits";
-            this.RunForwardDescUnits.ParameterID = new ParameterID(0, 164, ParameterType.ControlParameter);
+            this.RunForwardDescUnits.ParameterID = new ParameterID(0, 164, ParameterType.RealParameter);
             this.RunForwardParamHolder.AccessibleDescription = null;
             this.RunForwardParamHolder.AccessibleName = null;
             resources.ApplyResources(this.RunForwardParamHolder, "RunForwardParamHolder");
@@ -164,7 +164,7 @@ namespace PF753_StartupWizard
             this.RunForwardParamIndir.HideReserved = true;
             this.RunForwardParamIndir.KeepFocusWhenInvalid = false;
             this.RunForwardParamIndir.Name = "RunForwardParamIndir";
-            this.RunForwardParamIndir.ParameterID = new ParameterID(0, 164, ParameterType.ControlParameter);
+            this.RunForwardParamIndir.ParameterID = new ParameterID(0, 164, ParameterType.RealParameter);
             this.RunReverseDescUnits.AccessibleDescription = null;
             this.RunReverseDescUnits.AccessibleName = null;
             resources.ApplyResources(this.RunReverseDescUnits, "RunReverseDescUnits");
@@ -172,7 +172,7 @@ namespace PF753_StartupWizard
             this.RunReverseDescUnits.Controls.Add(this.RunReverseParamHolder);
             this.RunReverseDescUnits.Font = null;
             this.RunReverseDescUnits.Name = "RunReverseDescUnits";
-            this.RunReverseDescUnits.ParameterID = new ParameterID(0, 165, ParameterType.ControlParameter);
+            this.RunReverseDescUnits.ParameterID = new ParameterID(0, 165, ParameterType.RealParameter);
             this.RunReverseParamHolder.AccessibleDescription = null;
             this.RunReverseParamHolder.AccessibleName = null;
             resources.ApplyResources(this.RunReverseParamHolder, "RunReverseParamHolder");
@@ -188,7 +188,7 @@ namespace PF753_StartupWizard
             this.RunReverseParamIndir.HideReserved = true;
             this.RunReverseParamIndir.KeepFocusWhenInvalid = false;
             this.RunReverseParamIndir.Name = "RunReverseParamIndir";
-            this.RunReverseParamIndir.ParameterID = new ParameterID(0, 165, ParameterType.ControlParameter);
+            this.RunReverseParamIndir.ParameterID = new ParameterID(0, 165, ParameterType.RealParameter);
             this.parameterDescUnits5.AccessibleDescription = null;
             this.parameterDescUnits5.AccessibleName = null;
             resources.ApplyResources(this.parameterDescUnits5, "parameterDescUnits5");
@@ -196,7 +196,7 @@ namespace PF753_StartupWizard
             this.parameterDescUnits5.Controls.Add(this.RunParamHolder);
             this.parameterDescUnits5.Font = null;
             this.parameterDescUnits5.Name = "parameterDescUnits5";
-            this.parameterDescUnits5.ParameterID = new ParameterID(0, 163, ParameterType.ControlParameter);
+            this.parameterDescUnits5.ParameterID = new ParameterID(0, 163, ParameterType.RealParameter);
             this.RunParamHolder.AccessibleDescription = null;
             this.RunParamHolder.AccessibleName = null;
             resources.ApplyResources(this.RunParamHolder, "RunParamHolder");
@@ -212,7 +212,7 @@ namespace PF753_StartupWizard
             this.RunParamIndir.HideReserved = true;
             this.RunParamIndir.KeepFocusWhenInvalid = false;
             this.RunParamIndir.Name = "RunParamIndir";
-            this.RunParamIndir.ParameterID = new ParameterID(0, 163, ParameterType.ControlParameter);
+            this.RunParamIndir.ParameterID = new ParameterID(0, 163, ParameterType.RealParameter);
             this.label2.AccessibleDescription = null;
             this.label2.AccessibleName = null;
             resources.ApplyResources(this.label2, "label2");

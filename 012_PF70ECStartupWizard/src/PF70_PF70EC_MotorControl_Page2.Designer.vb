@@ -117,7 +117,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.motorcontrolComboBox.HideReserved = true
         Me.motorcontrolComboBox.KeepFocusWhenInvalid = false
         Me.motorcontrolComboBox.Name = "motorcontrolComboBox"
-        Me.motorcontrolComboBox.ParameterID = New ZenmeTro.ParameterID(0, 53, ZenmeTro.ParameterType.RAP_UINT)
+        Me.motorcontrolComboBox.ParameterID = New ZenmeTro.ParameterID(0, 53, ParameterType.RealParameter)
         Me.motorcontrolComboBox.ParameterNumber = 53
         Me.motorcontrolComboBox.PortNumber = 0
         Me.motorcontrolComboBox.SelectedEnum = -1
@@ -130,7 +130,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.slipcompComboBox.HideReserved = true
         Me.slipcompComboBox.KeepFocusWhenInvalid = false
         Me.slipcompComboBox.Name = "slipcompComboBox"
-        Me.slipcompComboBox.ParameterID = New ZenmeTro.ParameterID(0, 80, ZenmeTro.ParameterType.RAP_UINT)
+        Me.slipcompComboBox.ParameterID = New ZenmeTro.ParameterID(0, 80, ParameterType.RealParameter)
         Me.slipcompComboBox.ParameterNumber = 80
         Me.slipcompComboBox.PortNumber = 0
         Me.slipcompComboBox.SelectedEnum = -1
@@ -156,7 +156,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.runboostTextBox.KeepFocusWhenInvalid = false
         Me.runboostTextBox.Name = "runboostTextBox"
         Me.runboostTextBox.OverrideParameterBounds = false
-        Me.runboostTextBox.ParameterID = New ZenmeTro.ParameterID(0, 70, ZenmeTro.ParameterType.RAP_UINT)
+        Me.runboostTextBox.ParameterID = New ZenmeTro.ParameterID(0, 70, ParameterType.RealParameter)
         Me.runboostTextBox.ParameterNumber = 70
         Me.runboostTextBox.PortNumber = 0
         Me.runboostTextBox.UserEngMaxValue = "0"
@@ -170,7 +170,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.startboostTextBox.KeepFocusWhenInvalid = false
         Me.startboostTextBox.Name = "startboostTextBox"
         Me.startboostTextBox.OverrideParameterBounds = false
-        Me.startboostTextBox.ParameterID = New ZenmeTro.ParameterID(0, 69, ZenmeTro.ParameterType.RAP_UINT)
+        Me.startboostTextBox.ParameterID = New ZenmeTro.ParameterID(0, 69, ParameterType.RealParameter)
         Me.startboostTextBox.ParameterNumber = 69
         Me.startboostTextBox.PortNumber = 0
         Me.startboostTextBox.UserEngMaxValue = "0"
@@ -184,7 +184,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.breakvoltageTextBox.KeepFocusWhenInvalid = false
         Me.breakvoltageTextBox.Name = "breakvoltageTextBox"
         Me.breakvoltageTextBox.OverrideParameterBounds = false
-        Me.breakvoltageTextBox.ParameterID = New ZenmeTro.ParameterID(0, 71, ZenmeTro.ParameterType.RAP_UINT)
+        Me.breakvoltageTextBox.ParameterID = New ZenmeTro.ParameterID(0, 71, ParameterType.RealParameter)
         Me.breakvoltageTextBox.ParameterNumber = 71
         Me.breakvoltageTextBox.PortNumber = 0
         Me.breakvoltageTextBox.UserEngMaxValue = "0"
@@ -198,7 +198,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.breakfrequencyTextBox.KeepFocusWhenInvalid = false
         Me.breakfrequencyTextBox.Name = "breakfrequencyTextBox"
         Me.breakfrequencyTextBox.OverrideParameterBounds = false
-        Me.breakfrequencyTextBox.ParameterID = New ZenmeTro.ParameterID(0, 72, ZenmeTro.ParameterType.RAP_UINT)
+        Me.breakfrequencyTextBox.ParameterID = New ZenmeTro.ParameterID(0, 72, ParameterType.RealParameter)
         Me.breakfrequencyTextBox.ParameterNumber = 72
         Me.breakfrequencyTextBox.PortNumber = 0
         Me.breakfrequencyTextBox.UserEngMaxValue = "0"
@@ -212,7 +212,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.maxvoltageTextBox.KeepFocusWhenInvalid = false
         Me.maxvoltageTextBox.Name = "maxvoltageTextBox"
         Me.maxvoltageTextBox.OverrideParameterBounds = false
-        Me.maxvoltageTextBox.ParameterID = New ZenmeTro.ParameterID(0, 54, ZenmeTro.ParameterType.RAP_UINT)
+        Me.maxvoltageTextBox.ParameterID = New ZenmeTro.ParameterID(0, 54, ParameterType.RealParameter)
         Me.maxvoltageTextBox.ParameterNumber = 54
         Me.maxvoltageTextBox.PortNumber = 0
         Me.maxvoltageTextBox.UserEngMaxValue = "0"
@@ -265,7 +265,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.regulationComboBox.HideReserved = true
         Me.regulationComboBox.KeepFocusWhenInvalid = false
         Me.regulationComboBox.Name = "regulationComboBox"
-        Me.regulationComboBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ZenmeTro.ParameterType.RAP_UINT)
+        Me.regulationComboBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ParameterType.RealParameter)
         Me.regulationComboBox.PortNumber = 0
         Me.regulationComboBox.SelectedEnum = -1
         '
@@ -313,7 +313,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.motorfeedbackComboBox.HideReserved = true
         Me.motorfeedbackComboBox.KeepFocusWhenInvalid = false
         Me.motorfeedbackComboBox.Name = "motorfeedbackComboBox"
-        Me.motorfeedbackComboBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ZenmeTro.ParameterType.RAP_UINT)
+        Me.motorfeedbackComboBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ParameterType.RealParameter)
         Me.motorfeedbackComboBox.PortNumber = 0
         Me.motorfeedbackComboBox.SelectedEnum = -1
         '
@@ -333,7 +333,7 @@ Partial Class PF70_PF70EC_MotorControl_Page
         Me.encoderPPRTextBox.KeepFocusWhenInvalid = false
         Me.encoderPPRTextBox.Name = "encoderPPRTextBox"
         Me.encoderPPRTextBox.OverrideParameterBounds = false
-        Me.encoderPPRTextBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ZenmeTro.ParameterType.RAP_UINT)
+        Me.encoderPPRTextBox.ParameterID = New ZenmeTro.ParameterID(0, 0, ParameterType.RealParameter)
         Me.encoderPPRTextBox.PortNumber = 0
         Me.encoderPPRTextBox.UserEngMaxValue = "0"
         Me.encoderPPRTextBox.UserEngMinValue = "0"

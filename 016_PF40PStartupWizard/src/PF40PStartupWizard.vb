@@ -6,11 +6,13 @@ Imports SylaTec
 ''' the attributes declare.
 ''' </summary>
 <ZenmeTro.WizardType(ZenmeTro.WizardTypes.Startup), _
- ZenmeTro.SupportedProtocolsAttribute(ZenmeTro.ProtocolFlags.RS232Flag Or ZenmeTro.ProtocolFlags.TCPIPFlag), _
+ ZenmeTro.SupportedProtocolsAttribute(ZenmeTro.ProtocolFlags.Serial Or ZenmeTro.ProtocolFlags.TCPIP), _
  ZenmeTro.SupportedClientVersionAttribute("5.02,-1,-1,1.00"), _
  ZenmeTro.WizardDescTip("PF40PStartupWizard.Resources", GetType(PF40PStartupWizard)), _
- ZenmeTro.SupportedClientLevels(ZenmeTro.ClientLevelFlags.OEM Or _
-                                ZenmeTro.ClientLevelFlags.Premier)> _
+ ZenmeTro.SupportedClientLevels(ZenmeTro.ClientLevelFlags.SupportsLevel1 Or _
+                                ZenmeTro.ClientLevelFlags.SupportsLevel2), _
+ ZenmeTro.CompatibleDevices(ZenmeTro.BrandCodes.ALL_BRANDS, ZenmeTro.SupportedConnections.ON_OFF_LINE, _
+                            ZenmeTro.AccessModes.READ_WRITE, "9:1.0")> _
 Public Class PF40PStartupWizard
    Inherits SylaTec.TreeWizardForm
 

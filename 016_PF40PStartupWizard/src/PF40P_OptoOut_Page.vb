@@ -170,7 +170,7 @@ Public Class PF40P_OptoOut_Page
             sEnum = strSeconds
             nMinValue = 0
             nMaxValue = 9999
-        ElseIf enumval = 16 Then
+        ElseIf enumval = 17 Then
             sEnum = strCount
             nMinValue = 1
             nMaxValue = 9999

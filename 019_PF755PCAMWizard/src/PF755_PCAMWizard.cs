@@ -3,15 +3,17 @@ using System.Windows.Forms;
 using ZenmeTro;
 using SylaTec;
 using PF755ProfileWizard;
+using PF755ProfileWizard.PF755_HomeCommonPage;
 using PF755_StartupWizard;
 
 namespace PF755_PCAMWizard
 {
     [SupportedClientVersion("5.02,-1,-1,2.00")]
     [WizardDescTip("PF755_PCAMWizard.Properties.Resources", typeof(PF755_PCAMWizard))]
-    [WizardType(WizardTypes.GlobalWizard)]
-    [SupportedProtocols(ProtocolFlags.PDRH)]
-    [SupportedClientLevels(ClientLevelFlags.Basic | ClientLevelFlags.Advanced)]
+    [WizardType(WizardTypes.Application)]
+    [SupportedProtocols(ProtocolFlags.DPI | ProtocolFlags.Serial | ProtocolFlags.TCPIP | ProtocolFlags.USB)]
+    [SupportedClientLevels(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2)]
+    [CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_OFF_LINE, AccessModes.READ_WRITE, "155:1.0")]
 
 
     public class PF755_PCAMWizard : TreeWizardForm
@@ -70,6 +72,13 @@ namespace PF755_PCAMWizard
 
                 // All Pages have been created by now. 
                 PF755_HomeCommon_Page HP = Pages[1] as PF755_HomeCommon_Page;
+                // A page loads when it is first shown: the cam pages write their points and the homing
+                // page hides these settings when they load, so every page is shown once here.
+                foreach (WizardPage page in Pages)
+                {
+                    SetCurrentPage(page);
+                }
+                SetCurrentPage(0);
 
                 // Show the Common stuff.
                 HP.ShowCommonSettings(true);  // The DLL Doesn't do this by itself

@@ -208,6 +208,8 @@ namespace PF755_StartupWizard
 
             //Hook up LoadFinished event handler
             myparent.OnLoadFinishedHandler += new EventHandler(OnLoadFinishedHandler);
+            // Closing the wizard does not unshow the page, so the clock thread is stopped here as well.
+            myparent.FormClosed += delegate { CloseThread(); };
         }
 
         #endregion Constructors and Destructors

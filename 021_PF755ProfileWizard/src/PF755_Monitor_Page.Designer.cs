@@ -108,7 +108,7 @@ namespace PF755ProfileWizard
             resources.ApplyResources(this.UnitsTraveledTextBox, "UnitsTraveledTextBox");
             this.UnitsTraveledTextBox.Name = "UnitsTraveledTextBox";
             this.UnitsTraveledTextBox.OverrideParameterBounds = false;
-            this.UnitsTraveledTextBox.ParameterID = new ParameterID(0, 1212, ParameterType.UInt32);
+            this.UnitsTraveledTextBox.ParameterID = new ParameterID(0, 1212, ParameterType.RealParameter);
             this.UnitsTraveledTextBox.ParameterNumber = 1212;
             this.UnitsTraveledTextBox.PortNumber = 0;
             this.UnitsTraveledTextBox.ReadOnly = true;
@@ -236,7 +236,7 @@ namespace PF755ProfileWizard
             resources.ApplyResources(this.SpeedFeedbackTextBox, "SpeedFeedbackTextBox");
             this.SpeedFeedbackTextBox.Name = "SpeedFeedbackTextBox";
             this.SpeedFeedbackTextBox.OverrideParameterBounds = false;
-            this.SpeedFeedbackTextBox.ParameterID = new ParameterID(0, 3, ParameterType.UInt32);
+            this.SpeedFeedbackTextBox.ParameterID = new ParameterID(0, 3, ParameterType.RealParameter);
             this.SpeedFeedbackTextBox.ParameterNumber = 3;
             this.SpeedFeedbackTextBox.PortNumber = 0;
             this.SpeedFeedbackTextBox.ReadOnly = true;

@@ -40,10 +40,10 @@ namespace PF755ProfileWizard
             // Lost-communication events are routed to LostCommEvent, which takes no action.
             m_AcqUpdate = DeviceAccessObj.GetNewAcquisitionUpdate(LostCommEvent);
             List<ParameterID> updateList = new List<ParameterID>();
-            updateList.Add(new ParameterID(portNumber, TrajectoryStatusParam, ParameterType.UInt32));
-            updateList.Add(new ParameterID(portNumber, UnitsTraveledParam, ParameterType.UInt32));
-            updateList.Add(new ParameterID(portNumber, FeedbackVelocityParam, ParameterType.UInt32));
-            updateList.Add(new ParameterID(portNumber, SystemStatusParam, ParameterType.UInt32));
+            updateList.Add(new ParameterID(portNumber, TrajectoryStatusParam, ParameterType.RealParameter));
+            updateList.Add(new ParameterID(portNumber, UnitsTraveledParam, ParameterType.RealParameter));
+            updateList.Add(new ParameterID(portNumber, FeedbackVelocityParam, ParameterType.RealParameter));
+            updateList.Add(new ParameterID(portNumber, SystemStatusParam, ParameterType.RealParameter));
             // Units traveled and feedback velocity are acquired here but not drawn by this page's
             // handler. Lines 51 and 52 pass them to the cached parameters that feed the bound text
             // boxes.
@@ -345,7 +345,7 @@ namespace PF755ProfileWizard
 
             // Updates run only while the page is shown, at a rate of 500 set here, and
             // OnPageUnshow stops them.
-            m_AcqUpdate.Parameters.StartUpdates(500, UpdatePriority.RunContinuous);
+            m_AcqUpdate.Parameters.StartUpdates(500, UpdatePriority.AtRate);
 
             base.OnPageShow();
         }

@@ -132,6 +132,10 @@ namespace RADrvAPIDE
             string s;
             if (p.Extras.TryGetValue("maxdecimals", out s)) info.extendedDescriptorAttributes.FloatingPointMaxDecimals = int.Parse(s);
             info.extendedDescriptorAttributes.UseZeroText = p.Extras.ContainsKey("zerotext");
+            object ext = info.extendedDescriptorAttributes;
+            if (p.Extras.TryGetValue("ext", out s))
+                foreach (string f in s.Split(',')) typeof(ExtendedDescriptorAttributes).GetField(f.Trim()).SetValue(ext, true);
+            info.extendedDescriptorAttributes = (ExtendedDescriptorAttributes)ext;
             return Drive.Ok;
         }
 

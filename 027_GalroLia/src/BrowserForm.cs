@@ -365,6 +365,9 @@ namespace GalroLia
 
             // 4 - Wizards were found so wait until the user selects one
 
+            // The chosen node is kept as the dialog closes: Mono's TreeView forgets its selection with its handle.
+            TreeNode tnChosen = null;
+            FormClosed += delegate { tnChosen = CompatibleWizardsTreeBox.SelectedNode; };
             dlgResult = ShowDialog(new WindowWrapper(hwnd));
 
             // 5 - When the user has selected a wizard launch that wizard
@@ -383,7 +386,7 @@ namespace GalroLia
                     if (this.compatibleWizardsListBox.Enabled)
                         selectedWizard = (CompatibleWizard)compatibleWizardsListBox.SelectedItem;
                     else
-                        selectedWizard = (CompatibleWizard)this.CompatibleWizardsTreeBox.SelectedNode.Tag;
+                        selectedWizard = (CompatibleWizard)tnChosen.Tag;
 
                     // On this path nothing is launched, and 0 is returned with nWizardReturn still
                     // holding the dialog's OK.
@@ -715,8 +718,8 @@ namespace GalroLia
                                                                             // not depend on which loaded copy of RADrvAPI the
                                                                             // wizard references. The trailing & is how
                                                                             // reflection names a ref parameter.
-                                                                            if ((pi[0].ParameterType.FullName == "RADrvAPI.DeviceAccess")
-                                                                             || (pi[0].ParameterType.FullName == "RADrvAPI.DeviceAccess&"))
+                                                                            if ((pi[0].ParameterType.FullName == "ZenmeTro.DeviceAccess")
+                                                                             || (pi[0].ParameterType.FullName == "ZenmeTro.DeviceAccess&"))
                                                                                    bHasDAConstructor = true;
                                                                         }
                                                                     }
@@ -1819,6 +1822,20 @@ namespace GalroLia
             {
                 if ( !IsAssembly(strAssembly) )
                     return false ;
+
+                // The trust prompt: a wizard file or publisher on the trust list goes on, any other asks the user first.
+                RADrvWizardTrustList trustedWizards = new RADrvWizardTrustList(RADrvWizardTrustList.TrustItemType.Wizard, 16);
+                RADrvWizardTrustList trustedPublishers = new RADrvWizardTrustList(RADrvWizardTrustList.TrustItemType.Publisher, 16);
+                AuthenticodeHelper authHelper = new AuthenticodeHelper();
+                bool bSigned = authHelper.CheckAuthenticode(strAssembly) == AuthenticationResult.Success;
+                if (trustedWizards.IsTrusted(strAssembly) || (bSigned && trustedPublishers.IsTrusted(authHelper.PublisherName)))
+                    return true;
+                RADrvWizardConfirm confirm = new RADrvWizardConfirm();
+                if (bSigned) confirm.SetSignedWizardInfo(strAssembly, authHelper); else confirm.SetUnsignedWizardInfo(strAssembly);
+                if (confirm.ShowDialog(new WindowWrapper(hwnd)) != DialogResult.OK)
+                    return false;
+                if (confirm.GetAlwaysTrustState())
+                    trustedPublishers.AddTrustedItem(authHelper.PublisherName);
             }
             catch ( System.Exception ex )
             {

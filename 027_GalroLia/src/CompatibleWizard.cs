@@ -175,8 +175,8 @@ namespace GalroLia {
 
         IntPtr IWin32Window.Handle {
             // Each read calls GetForegroundWindow, so two reads can give different windows. The
-            // result can be IntPtr.Zero when no window is in the foreground.
-            get { return GetForegroundWindow(); }
+            // result can be IntPtr.Zero when no window is in the foreground, or where user32 is absent (Mono).
+            get { try { return GetForegroundWindow(); } catch (TypeLoadException) { return IntPtr.Zero; } }
         }
 
         [DllImport("user32.dll")]

@@ -1,11 +1,12 @@
 Imports ZenmeTro
 Imports SylaTec
 
-<SupportedClientVersionAttribute("6.00,5.01,2.01,2.00"), _
- WizardTypeAttribute(WizardTypes.WizDrive), _
+<CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_OFF_LINE, AccessModes.READ_WRITE, "57"), _
+ SupportedClientVersionAttribute("6.00,5.01,2.01,2.00"), _
+ WizardType(WizardTypes.Startup), _
  WizardDescTipAttribute("SafeSpeedMonitorStartupWizard.Resources", GetType(SafeSpeedMonitorStartupWizard)), _
- SupportedClientLevelsAttribute(ClientLevelFlags.AdvancedClient Or ClientLevelFlags.StandardClient), _
- SupportedProtocolsAttribute(ProtocolFlags.RaUsbProtocol Or ProtocolFlags.RaSerialProtocol)> _
+ SupportedClientLevelsAttribute(ClientLevelFlags.SupportsLevel2 Or ClientLevelFlags.SupportsLevel1), _
+ SupportedProtocolsAttribute(ProtocolFlags.USB Or ProtocolFlags.Serial)> _
 Partial Public Class SafeSpeedMonitorStartupWizard
   Inherits TreeWizardForm
 
@@ -40,7 +41,7 @@ Partial Public Class SafeSpeedMonitorStartupWizard
     End If
 
     'Add any initialization after the InitializeComponent() call
-    AddPage(New SafeSpeedMonitor_Welcome_Page(Me))
+    AddPage(New MSR57_Welcome_Page())
     AddPage(New SafeSpeedMonitor_Safety_Mode_Page(Me))
     AddPage(New SafeSpeedMonitor_Reset_Settings_Page(Me))
     AddPage(New SafeSpeedMonitor_Feedback_Mode_Page(Me))

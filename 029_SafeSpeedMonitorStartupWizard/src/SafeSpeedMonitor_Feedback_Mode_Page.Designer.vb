@@ -77,7 +77,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackVoltageMonParameterDescUnits.Controls.Add(Me.FeedbackVoltageMonComboBox)
         Me.FeedbackVoltageMonParameterDescUnits.Font = Nothing
         Me.FeedbackVoltageMonParameterDescUnits.Name = "FeedbackVoltageMonParameterDescUnits"
-        Me.FeedbackVoltageMonParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), Param_1_FeedbackVoltageMonitoring, ZenmeTro.ParameterType.Int)
+        Me.FeedbackVoltageMonParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), Param_1_FeedbackVoltageMonitoring, ParameterType.RealParameter)
         '
         'FeedbackVoltageMonComboBox
         '
@@ -115,7 +115,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackPolarityParameterComboBox.HideReserved = True
         Me.FeedbackPolarityParameterComboBox.KeepFocusWhenInvalid = False
         Me.FeedbackPolarityParameterComboBox.Name = "FeedbackPolarityParameterComboBox"
-        Me.FeedbackPolarityParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 30, ZenmeTro.ParameterType.Int)
+        Me.FeedbackPolarityParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 30, ParameterType.RealParameter)
         Me.FeedbackPolarityParameterComboBox.ParameterNumber = 30
         Me.FeedbackPolarityParameterComboBox.PortNumber = Nothing
         Me.FeedbackPolarityParameterComboBox.SelectedEnum = -1
@@ -141,7 +141,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackResolutionParameterTextBox.KeepFocusWhenInvalid = False
         Me.FeedbackResolutionParameterTextBox.Name = "FeedbackResolutionParameterTextBox"
         Me.FeedbackResolutionParameterTextBox.OverrideParameterBounds = False
-        Me.FeedbackResolutionParameterTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 31, ZenmeTro.ParameterType.Int)
+        Me.FeedbackResolutionParameterTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 31, ParameterType.RealParameter)
         Me.FeedbackResolutionParameterTextBox.ParameterNumber = 31
         Me.FeedbackResolutionParameterTextBox.PortNumber = Nothing
         Me.FeedbackResolutionParameterTextBox.UserEngMaxValue = "0"
@@ -173,7 +173,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackUnitsParameterComboBox.HideReserved = True
         Me.FeedbackUnitsParameterComboBox.KeepFocusWhenInvalid = False
         Me.FeedbackUnitsParameterComboBox.Name = "FeedbackUnitsParameterComboBox"
-        Me.FeedbackUnitsParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 29, ZenmeTro.ParameterType.Int)
+        Me.FeedbackUnitsParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 29, ParameterType.RealParameter)
         Me.FeedbackUnitsParameterComboBox.ParameterNumber = 29
         Me.FeedbackUnitsParameterComboBox.PortNumber = Nothing
         Me.FeedbackUnitsParameterComboBox.SelectedEnum = -1
@@ -202,7 +202,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackTypeParameterComboBox.HideReserved = True
         Me.FeedbackTypeParameterComboBox.KeepFocusWhenInvalid = False
         Me.FeedbackTypeParameterComboBox.Name = "FeedbackTypeParameterComboBox"
-        Me.FeedbackTypeParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 28, ZenmeTro.ParameterType.Int)
+        Me.FeedbackTypeParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 28, ParameterType.RealParameter)
         Me.FeedbackTypeParameterComboBox.ParameterNumber = 28
         Me.FeedbackTypeParameterComboBox.PortNumber = Nothing
         Me.FeedbackTypeParameterComboBox.SelectedEnum = -1
@@ -231,7 +231,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.OverSpeed1ParameterComboBox.HideReserved = True
         Me.OverSpeed1ParameterComboBox.KeepFocusWhenInvalid = False
         Me.OverSpeed1ParameterComboBox.Name = "OverSpeed1ParameterComboBox"
-        Me.OverSpeed1ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 24, ZenmeTro.ParameterType.Int)
+        Me.OverSpeed1ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 24, ParameterType.RealParameter)
         Me.OverSpeed1ParameterComboBox.ParameterNumber = 24
         Me.OverSpeed1ParameterComboBox.PortNumber = Nothing
         Me.OverSpeed1ParameterComboBox.SelectedEnum = -1
@@ -306,7 +306,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackResolution2ParameterTextBox.KeepFocusWhenInvalid = False
         Me.FeedbackResolution2ParameterTextBox.Name = "FeedbackResolution2ParameterTextBox"
         Me.FeedbackResolution2ParameterTextBox.OverrideParameterBounds = False
-        Me.FeedbackResolution2ParameterTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 36, ZenmeTro.ParameterType.Int)
+        Me.FeedbackResolution2ParameterTextBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 36, ParameterType.RealParameter)
         Me.FeedbackResolution2ParameterTextBox.ParameterNumber = 36
         Me.FeedbackResolution2ParameterTextBox.PortNumber = Nothing
         Me.FeedbackResolution2ParameterTextBox.UserEngMaxValue = "0"
@@ -327,7 +327,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackUnits2ParameterComboBox.HideReserved = True
         Me.FeedbackUnits2ParameterComboBox.KeepFocusWhenInvalid = False
         Me.FeedbackUnits2ParameterComboBox.Name = "FeedbackUnits2ParameterComboBox"
-        Me.FeedbackUnits2ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 34, ZenmeTro.ParameterType.Int)
+        Me.FeedbackUnits2ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 34, ParameterType.RealParameter)
         Me.FeedbackUnits2ParameterComboBox.ParameterNumber = 34
         Me.FeedbackUnits2ParameterComboBox.PortNumber = Nothing
         Me.FeedbackUnits2ParameterComboBox.SelectedEnum = -1
@@ -345,7 +345,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackPolarity2ParameterComboBox.HideReserved = True
         Me.FeedbackPolarity2ParameterComboBox.KeepFocusWhenInvalid = False
         Me.FeedbackPolarity2ParameterComboBox.Name = "FeedbackPolarity2ParameterComboBox"
-        Me.FeedbackPolarity2ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 35, ZenmeTro.ParameterType.Int)
+        Me.FeedbackPolarity2ParameterComboBox.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), 35, ParameterType.RealParameter)
         Me.FeedbackPolarity2ParameterComboBox.ParameterNumber = 35
         Me.FeedbackPolarity2ParameterComboBox.PortNumber = Nothing
         Me.FeedbackPolarity2ParameterComboBox.SelectedEnum = -1
@@ -392,7 +392,7 @@ Partial Class SafeSpeedMonitor_Feedback_Mode_Page
         Me.FeedbackVoltageMon2ParameterDescUnits.Controls.Add(Me.FeedbackVoltageMon2ComboBox)
         Me.FeedbackVoltageMon2ParameterDescUnits.Font = Nothing
         Me.FeedbackVoltageMon2ParameterDescUnits.Name = "FeedbackVoltageMon2ParameterDescUnits"
-        Me.FeedbackVoltageMon2ParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), Param_2_FeedbackVoltageMonitoring, ZenmeTro.ParameterType.Int)
+        Me.FeedbackVoltageMon2ParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(CType(0, Short), Param_2_FeedbackVoltageMonitoring, ParameterType.RealParameter)
         '
         'FeedbackVoltageMon2ComboBox
         '

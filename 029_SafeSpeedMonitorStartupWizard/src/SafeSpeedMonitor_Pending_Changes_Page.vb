@@ -70,8 +70,8 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
         m_AcqUpdate = DeviceAccessObj.GetNewAcquisitionUpdate(AddressOf commLostEventHandler)
 
         Dim list As List(Of ParameterID) = New List(Of ParameterID)()
-        Dim LockStateParamID As ParameterID = New ParameterID(portNumber, Param_LockState, ParameterType.Custom)
-        Dim FaultInfoParamID As ParameterID = New ParameterID(portNumber, Param_FaultConfig, ParameterType.Custom)
+        Dim LockStateParamID As ParameterID = New ParameterID(portNumber, Param_LockState, ParameterType.RealParameter)
+        Dim FaultInfoParamID As ParameterID = New ParameterID(portNumber, Param_FaultConfig, ParameterType.RealParameter)
 
         list.Add(LockStateParamID)
         list.Add(FaultInfoParamID)
@@ -296,7 +296,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
 
     Private Sub ApplyButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ApplyButton.Click
         If Me.m_bLocked = False Then
-            Dim errors As ParameterChangeErrorContainer
+            Dim errors As SylaTec.WriteResult
 
             ' val starts nonzero, so the mode prompt runs unless the read yields 0.
             Dim val As Integer = 1
@@ -326,7 +326,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
 
             ' Major errors are reported, but the list is still refreshed and the run-mode prompt
             ' still shown.
-            errors = Wizard.ApplyChanges(True)
+            errors = Wizard.ApplyChanges()
 
             If errors.HasMajorErrors Then
                 Dim message4 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorWhileApplying

@@ -147,7 +147,7 @@
         Me.DirectionToleranceParameterTextBox.KeepFocusWhenInvalid = False
         Me.DirectionToleranceParameterTextBox.Name = "DirectionToleranceParameterTextBox"
         Me.DirectionToleranceParameterTextBox.OverrideParameterBounds = False
-        Me.DirectionToleranceParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 43, ZenmeTro.ParameterType.Int)
+        Me.DirectionToleranceParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 43, ParameterType.RealParameter)
         Me.DirectionToleranceParameterTextBox.ParameterNumber = 43
         Me.DirectionToleranceParameterTextBox.PortNumber = CType(0, UShort)
         Me.DirectionToleranceParameterTextBox.UserEngMaxValue = "0"

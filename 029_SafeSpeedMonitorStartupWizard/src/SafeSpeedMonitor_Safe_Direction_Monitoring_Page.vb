@@ -21,7 +21,7 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
         ' binds port 0, so the tolerance controls are rebound to the drive's port here, keeping
         ' the parameter number and type.
         MyBase.portNumber = CType(CType(parent, SafeSpeedMonitorStartupWizard), SylaTec.RADrvAPIForm).PortNumber
-        Me.DirectionToleranceParameterDescUnits.ParameterID = New SylaTec.ParameterID(portNumber, Me.DirectionToleranceParameterDescUnits.ParameterID.Number, Me.DirectionToleranceParameterDescUnits.ParameterID.Type)
+        Me.DirectionToleranceParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(portNumber, Me.DirectionToleranceParameterDescUnits.ParameterID.Number, Me.DirectionToleranceParameterDescUnits.ParameterID.Type)
         Me.DirectionToleranceParameterTextBox.PortNumber = portNumber
 
     End Sub

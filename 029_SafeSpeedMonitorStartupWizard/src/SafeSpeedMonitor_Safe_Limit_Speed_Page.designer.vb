@@ -167,7 +167,7 @@ Partial Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Me.SpeedHysteresisParameterTextBox.KeepFocusWhenInvalid = False
         Me.SpeedHysteresisParameterTextBox.Name = "SpeedHysteresisParameterTextBox"
         Me.SpeedHysteresisParameterTextBox.OverrideParameterBounds = False
-        Me.SpeedHysteresisParameterTextBox.ParameterID = New ParameterID(0, 56, ParameterType.Servo)
+        Me.SpeedHysteresisParameterTextBox.ParameterID = New ParameterID(0, 56, ParameterType.RealParameter)
         Me.SpeedHysteresisParameterTextBox.ParameterNumber = 56
         Me.SpeedHysteresisParameterTextBox.PortNumber = 0
         Me.SpeedHysteresisParameterTextBox.UserEngMaxValue = "0"
@@ -199,7 +199,7 @@ Partial Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Me.LimitSpeedInputParameterComboBox.HideReserved = True
         Me.LimitSpeedInputParameterComboBox.KeepFocusWhenInvalid = False
         Me.LimitSpeedInputParameterComboBox.Name = "LimitSpeedInputParameterComboBox"
-        Me.LimitSpeedInputParameterComboBox.ParameterID = New ParameterID(0, 52, ParameterType.Servo)
+        Me.LimitSpeedInputParameterComboBox.ParameterID = New ParameterID(0, 52, ParameterType.RealParameter)
         Me.LimitSpeedInputParameterComboBox.ParameterNumber = 52
         Me.LimitSpeedInputParameterComboBox.PortNumber = 0
         Me.LimitSpeedInputParameterComboBox.SelectedEnum = -1
@@ -225,7 +225,7 @@ Partial Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Me.SafeSpeedLimitParameterTextBox.KeepFocusWhenInvalid = False
         Me.SafeSpeedLimitParameterTextBox.Name = "SafeSpeedLimitParameterTextBox"
         Me.SafeSpeedLimitParameterTextBox.OverrideParameterBounds = False
-        Me.SafeSpeedLimitParameterTextBox.ParameterID = New ParameterID(0, 55, ParameterType.Servo)
+        Me.SafeSpeedLimitParameterTextBox.ParameterID = New ParameterID(0, 55, ParameterType.RealParameter)
         Me.SafeSpeedLimitParameterTextBox.ParameterNumber = 55
         Me.SafeSpeedLimitParameterTextBox.PortNumber = 0
         Me.SafeSpeedLimitParameterTextBox.UserEngMaxValue = "0"
@@ -254,7 +254,7 @@ Partial Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Me.LimitSpeedMonDelayParameterTextBox.KeepFocusWhenInvalid = False
         Me.LimitSpeedMonDelayParameterTextBox.Name = "LimitSpeedMonDelayParameterTextBox"
         Me.LimitSpeedMonDelayParameterTextBox.OverrideParameterBounds = False
-        Me.LimitSpeedMonDelayParameterTextBox.ParameterID = New ParameterID(0, 53, ParameterType.Servo)
+        Me.LimitSpeedMonDelayParameterTextBox.ParameterID = New ParameterID(0, 53, ParameterType.RealParameter)
         Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber = 53
         Me.LimitSpeedMonDelayParameterTextBox.PortNumber = 0
         Me.LimitSpeedMonDelayParameterTextBox.UserEngMaxValue = "0"

@@ -99,7 +99,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.SafeStopTypeParameterComboBox.HideReserved = True
         Me.SafeStopTypeParameterComboBox.KeepFocusWhenInvalid = False
         Me.SafeStopTypeParameterComboBox.Name = "SafeStopTypeParameterComboBox"
-        Me.SafeStopTypeParameterComboBox.ParameterID = New SylaTec.ParameterID(0, 45, SylaTec.ParameterType.FBTPARAMS)
+        Me.SafeStopTypeParameterComboBox.ParameterID = New ZenmeTro.ParameterID(0, 45, ParameterType.RealParameter)
         Me.SafeStopTypeParameterComboBox.ParameterNumber = 45
         Me.SafeStopTypeParameterComboBox.PortNumber = 0
         Me.SafeStopTypeParameterComboBox.SelectedEnum = -1
@@ -128,7 +128,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.SafeStopInputParameterComboBox.HideReserved = True
         Me.SafeStopInputParameterComboBox.KeepFocusWhenInvalid = False
         Me.SafeStopInputParameterComboBox.Name = "SafeStopInputParameterComboBox"
-        Me.SafeStopInputParameterComboBox.ParameterID = New SylaTec.ParameterID(0, 44, SylaTec.ParameterType.FBTPARAMS)
+        Me.SafeStopInputParameterComboBox.ParameterID = New ZenmeTro.ParameterID(0, 44, ParameterType.RealParameter)
         Me.SafeStopInputParameterComboBox.ParameterNumber = 44
         Me.SafeStopInputParameterComboBox.PortNumber = 0
         Me.SafeStopInputParameterComboBox.SelectedEnum = -1
@@ -154,7 +154,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.StandstillPositionParameterTextBox.KeepFocusWhenInvalid = False
         Me.StandstillPositionParameterTextBox.Name = "StandstillPositionParameterTextBox"
         Me.StandstillPositionParameterTextBox.OverrideParameterBounds = False
-        Me.StandstillPositionParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 49, SylaTec.ParameterType.FBTPARAMS)
+        Me.StandstillPositionParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 49, ParameterType.RealParameter)
         Me.StandstillPositionParameterTextBox.ParameterNumber = 49
         Me.StandstillPositionParameterTextBox.PortNumber = 0
         Me.StandstillPositionParameterTextBox.UserEngMaxValue = "0"
@@ -183,7 +183,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.StandstillSpeedParameterTextBox.KeepFocusWhenInvalid = False
         Me.StandstillSpeedParameterTextBox.Name = "StandstillSpeedParameterTextBox"
         Me.StandstillSpeedParameterTextBox.OverrideParameterBounds = False
-        Me.StandstillSpeedParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 48, SylaTec.ParameterType.FBTPARAMS)
+        Me.StandstillSpeedParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 48, ParameterType.RealParameter)
         Me.StandstillSpeedParameterTextBox.ParameterNumber = 48
         Me.StandstillSpeedParameterTextBox.PortNumber = 0
         Me.StandstillSpeedParameterTextBox.UserEngMaxValue = "0"
@@ -212,7 +212,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.StopDecelToleranceParameterTextBox.KeepFocusWhenInvalid = False
         Me.StopDecelToleranceParameterTextBox.Name = "StopDecelToleranceParameterTextBox"
         Me.StopDecelToleranceParameterTextBox.OverrideParameterBounds = False
-        Me.StopDecelToleranceParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 51, SylaTec.ParameterType.FBTPARAMS)
+        Me.StopDecelToleranceParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 51, ParameterType.RealParameter)
         Me.StopDecelToleranceParameterTextBox.ParameterNumber = 51
         Me.StopDecelToleranceParameterTextBox.PortNumber = 0
         Me.StopDecelToleranceParameterTextBox.UserEngMaxValue = "0"
@@ -241,7 +241,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.DecelReferenceSpeedParameterTextBox.KeepFocusWhenInvalid = False
         Me.DecelReferenceSpeedParameterTextBox.Name = "DecelReferenceSpeedParameterTextBox"
         Me.DecelReferenceSpeedParameterTextBox.OverrideParameterBounds = False
-        Me.DecelReferenceSpeedParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 50, SylaTec.ParameterType.FBTPARAMS)
+        Me.DecelReferenceSpeedParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 50, ParameterType.RealParameter)
         Me.DecelReferenceSpeedParameterTextBox.ParameterNumber = 50
         Me.DecelReferenceSpeedParameterTextBox.PortNumber = 0
         Me.DecelReferenceSpeedParameterTextBox.UserEngMaxValue = "0"
@@ -270,7 +270,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.MaxStopTimeParameterTextBox.KeepFocusWhenInvalid = False
         Me.MaxStopTimeParameterTextBox.Name = "MaxStopTimeParameterTextBox"
         Me.MaxStopTimeParameterTextBox.OverrideParameterBounds = False
-        Me.MaxStopTimeParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 47, SylaTec.ParameterType.FBTPARAMS)
+        Me.MaxStopTimeParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 47, ParameterType.RealParameter)
         Me.MaxStopTimeParameterTextBox.ParameterNumber = 47
         Me.MaxStopTimeParameterTextBox.PortNumber = 0
         Me.MaxStopTimeParameterTextBox.UserEngMaxValue = "0"
@@ -299,7 +299,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.StopMonitoringDelayParameterTextBox.KeepFocusWhenInvalid = False
         Me.StopMonitoringDelayParameterTextBox.Name = "StopMonitoringDelayParameterTextBox"
         Me.StopMonitoringDelayParameterTextBox.OverrideParameterBounds = False
-        Me.StopMonitoringDelayParameterTextBox.ParameterID = New SylaTec.ParameterID(0, 46, SylaTec.ParameterType.FBTPARAMS)
+        Me.StopMonitoringDelayParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 46, ParameterType.RealParameter)
         Me.StopMonitoringDelayParameterTextBox.ParameterNumber = 46
         Me.StopMonitoringDelayParameterTextBox.PortNumber = 0
         Me.StopMonitoringDelayParameterTextBox.UserEngMaxValue = "0"
@@ -319,10 +319,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Me.safestopCustomGraph.ShowGraph = True
         Me.safestopCustomGraph.XAxisColor = System.Drawing.Color.Black
         Me.safestopCustomGraph.XAxisRangeToZero = 0.0R
-        Me.safestopCustomGraph.XAxisRangeZeroTo = 0.0R
+        Me.safestopCustomGraph.XAxisRangeZeroTo = 75.0R
         Me.safestopCustomGraph.YAxisColor = System.Drawing.Color.Black
         Me.safestopCustomGraph.YAxisRangeToZero = 0.0R
-        Me.safestopCustomGraph.YAxisRangeZeroTo = 0.0R
+        Me.safestopCustomGraph.YAxisRangeZeroTo = 35.0R
         '
         'PulseGroupBox
         '

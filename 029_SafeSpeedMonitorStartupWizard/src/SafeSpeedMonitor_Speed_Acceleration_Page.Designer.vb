@@ -141,7 +141,7 @@ Partial Class SafeSpeedMonitor_Speed_Acceleration_Page
         Me.SafeMaxSpeedParameterTextBox.KeepFocusWhenInvalid = False
         Me.SafeMaxSpeedParameterTextBox.Name = "SafeMaxSpeedParameterTextBox"
         Me.SafeMaxSpeedParameterTextBox.OverrideParameterBounds = False
-        Me.SafeMaxSpeedParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 62, CType(1, ZenmeTro.ParameterType))
+        Me.SafeMaxSpeedParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 62, CType(1, ParameterType))
         Me.SafeMaxSpeedParameterTextBox.ParameterNumber = 62
         Me.SafeMaxSpeedParameterTextBox.PortNumber = 0
         Me.SafeMaxSpeedParameterTextBox.UserEngMaxValue = "0"
@@ -213,7 +213,7 @@ Partial Class SafeSpeedMonitor_Speed_Acceleration_Page
         Me.SafeAccelLimitParameterTextBox.KeepFocusWhenInvalid = False
         Me.SafeAccelLimitParameterTextBox.Name = "SafeAccelLimitParameterTextBox"
         Me.SafeAccelLimitParameterTextBox.OverrideParameterBounds = False
-        Me.SafeAccelLimitParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 65, CType(1, ZenmeTro.ParameterType))
+        Me.SafeAccelLimitParameterTextBox.ParameterID = New ZenmeTro.ParameterID(0, 65, CType(1, ParameterType))
         Me.SafeAccelLimitParameterTextBox.ParameterNumber = 65
         Me.SafeAccelLimitParameterTextBox.PortNumber = 0
         Me.SafeAccelLimitParameterTextBox.UserEngMaxValue = "0"

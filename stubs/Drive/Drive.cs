@@ -51,6 +51,8 @@ namespace DriveStub
         public static Drive ByPort(int port) { return All.FirstOrDefault(d => d.Ports.Contains(port)); }
         public static Drive ByInstance(int instance) { return All.FirstOrDefault(d => d.Instance == instance); }
         public static void Clear() { lock (s_drives) s_drives.Clear(); }
+        /// <summary>Takes the drive off (false) or puts it back (true) where ByPort and ByInstance look.</summary>
+        public void SetRegistered(bool on) { lock (s_drives) { s_drives.Remove(this); if (on) s_drives.Add(this); } }
 
         /// <summary>Loads a description (a path, or a family name in Folder) and registers the drive by its ports.</summary>
         public static Drive Load(string pathOrName)
@@ -241,13 +243,16 @@ namespace DriveStub
         }
 
         /// <summary>Generic message: service 0 (or 0x0E) reads, 1 (or 0x10) writes a device object attribute
-        /// held by the drive (identity: class 1 instance 1 attributes 1, 4, 6, 7; others seeded by "generic:"
+        /// held by the drive (identity: class 1 instance 1 attributes 1, 4, 6, 7; the clock, class 24, in DriveClock.cs; the trend, class 0x33, in DriveTrend.cs; others seeded by "generic:"
         /// lines or written before). Anything else is not supported.</summary>
         public int SendGeneric(int service, int cls, int instance, int attribute, ref byte[] data, ref int size)
         {
             string key = cls + "/" + instance + "/" + attribute;
             lock (m_lock)
             {
+                int clock = cls == 24 ? Clock(service, instance, attribute, ref data, ref size) : -1;
+                if (clock >= 0) return clock;
+                if (cls == 0x33) return Trend(service, instance, attribute, ref data, ref size);
                 if (service == 1 || service == 0x10)
                 {
                     if (!m_objects.ContainsKey(key)) return NotSupported;

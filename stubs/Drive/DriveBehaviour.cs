@@ -1,7 +1,7 @@
 // Stand-in for a real drive: the drive's own reactions that some wizards wait for, named by header lines of the
 // description: "runbit: P:B, ..." (bit B of parameter P follows the running status), "reset: P [Q:B]" (writing
 // a non-zero value to P restores every parameter's default, then P reads 0 and bit B of Q is set) and
-// "autotune: P R=S*F ..." (a start while P is non-zero tunes: each R becomes parameter S times F, then P reads 0).
+// "autotune: P R=S*F ...[; P2 ...]" (a start while P is non-zero tunes: each R becomes parameter S times F, then P reads 0).
 using System;
 using System.Linq;
 
@@ -32,16 +32,19 @@ namespace DriveStub
         {
             bool running = (Status & 2) != 0;
             foreach (string pb in this["runbit"].Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries)) SetBit(pb, running);
-            string[] tune = this["autotune"].Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
-            DriveParameter t = tune.Length > 0 ? Find(ParseInt(tune[0])) : null;
-            if (!running || t == null || t.Value == 0) return;
-            foreach (string r in tune.Skip(1))
+            foreach (string spec in this["autotune"].Split(';'))
             {
-                string[] f = r.Split('=', '*');
-                DriveParameter result = Find(ParseInt(f[0])), source = Find(ParseInt(f[1]));
-                Set(result, (int)Math.Round(source.Value * double.Parse(f[2], System.Globalization.CultureInfo.InvariantCulture)));
+                string[] tune = spec.Split(new[] { ' ' }, StringSplitOptions.RemoveEmptyEntries);
+                DriveParameter t = tune.Length > 0 ? Find(ParseInt(tune[0])) : null;
+                if (!running || t == null || t.Value == 0) continue;
+                foreach (string r in tune.Skip(1))
+                {
+                    string[] f = r.Split('=', '*');
+                    DriveParameter result = Find(ParseInt(f[0])), source = Find(ParseInt(f[1]));
+                    Set(result, (int)Math.Round(source.Value * double.Parse(f[2], System.Globalization.CultureInfo.InvariantCulture)));
+                }
+                Set(t, 0);
             }
-            Set(t, 0);
         }
     }
 }

@@ -69,10 +69,11 @@ namespace DriveStub
             return v >= Number_(Min) && v <= Number_(Max);
         }
 
-        /// <summary>Bit enums read as one 0/1 digit per bit, the lowest last. Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>
+        /// <summary>Bit enums read as one 0/1 digit per bit, the lowest last; enumerated values as their enum text. Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>
         public string ToEngineering(int raw, IFormatProvider format = null)
         {
             if (BitEnum) return Convert.ToString(raw, 2).PadLeft(Math.Max(EnumTexts.Length, 1), '0');
+            if (EnumText(raw) != null) return EnumText(raw);
             double v = Float ? Number_(raw) : (Number_(raw) + Offset) * Multiplier * Base / (Divisor * Math.Pow(10, Decimals));
             return v.ToString("F" + Decimals, format ?? CultureInfo.CurrentCulture);
         }

@@ -1,7 +1,7 @@
 using System;
 using System.Threading;
 using System.Windows.Forms;
-using RADrvAPI.cs;
+using ZenmeTro;
 using SylaTec;
 
 namespace PF700S_StartupWizard

@@ -1,6 +1,5 @@
 using System.Windows.Forms;
-using RADrvAPI.cs;
-using RADrvAPI.cs.VariableClasses;
+using ZenmeTro;
 using SylaTec;
 
 namespace PF700S_StartupWizard

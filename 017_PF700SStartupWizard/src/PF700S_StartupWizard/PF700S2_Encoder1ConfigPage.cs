@@ -88,7 +88,7 @@ namespace PF700S_StartupWizard
             resources.ApplyResources(this.encoder1SamplingModeParameterRadioButton, "encoder1SamplingModeParameterRadioButton");
             this.encoder1SamplingModeParameterRadioButton.KeepFocusWhenInvalid = false;
             this.encoder1SamplingModeParameterRadioButton.Name = "encoder1SamplingModeParameterRadioButton";
-            this.encoder1SamplingModeParameterRadioButton.ParameterID = new SylaTec.ParameterID(0, 233, SylaTec.ParameterType.ApplicationToDrive);
+            this.encoder1SamplingModeParameterRadioButton.ParameterID = new ZenmeTro.ParameterID(0, 233, ParameterType.RealParameter);
             this.encoder1SamplingModeParameterRadioButton.ParameterNumber = 233;
             // 
             // encoder1SamplingModeLabel
@@ -163,13 +163,13 @@ namespace PF700S_StartupWizard
             resources.ApplyResources(this.encoder1PPRParameterTextBox, "encoder1PPRParameterTextBox");
             this.encoder1PPRParameterTextBox.Name = "encoder1PPRParameterTextBox";
             this.encoder1PPRParameterTextBox.OverrideParameterBounds = false;
-            this.encoder1PPRParameterTextBox.ParameterID = new SylaTec.ParameterID(0, 242, SylaTec.ParameterType.ApplicationToDrive);
+            this.encoder1PPRParameterTextBox.ParameterID = new ZenmeTro.ParameterID(0, 242, ParameterType.RealParameter);
             this.encoder1PPRParameterTextBox.ParameterNumber = 242;
             this.encoder1PPRParameterTextBox.PortNumber = 0;
             this.encoder1PPRParameterTextBox.UserEngMaxValue = "0";
             this.encoder1PPRParameterTextBox.UserEngMinValue = "0";
-            this.encoder1PPRParameterTextBox.UserInternalMaxValue = ((long)(0));
-            this.encoder1PPRParameterTextBox.UserInternalMinValue = ((long)(0));
+            this.encoder1PPRParameterTextBox.UserInternalMaxValue = 0;
+            this.encoder1PPRParameterTextBox.UserInternalMinValue = 0;
             // 
             // encoder1PPRLabel
             // 
@@ -228,7 +228,7 @@ namespace PF700S_StartupWizard
 			}
 
 			//General Getting/Setting WizardForm data
-			ZenmeTro.APIParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+			SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
 			int parameterValue = internalParameter.pi.nValue;
 
 			//Do not perform any Writes here
@@ -243,7 +243,7 @@ namespace PF700S_StartupWizard
 
 			//if the wizard page has been shown (not just cached), make our Get/Modify/Set call
 			if (WizardPageShown) {
-				ZenmeTro.APIParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+				SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
 				int parameterValue = internalParameter.pi.nValue;
 
 				// Read-modify-write: clear bits 16-19, then OR in the combo index, so other bits

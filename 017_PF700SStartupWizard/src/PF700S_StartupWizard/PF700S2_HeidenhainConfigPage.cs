@@ -118,8 +118,8 @@ namespace PF700S_StartupWizard
             this.heidenhainPPRParameterTextBox.PortNumber = 0;
             this.heidenhainPPRParameterTextBox.UserEngMaxValue = "0";
             this.heidenhainPPRParameterTextBox.UserEngMinValue = "0";
-            this.heidenhainPPRParameterTextBox.UserInternalMaxValue = ((long)(0));
-            this.heidenhainPPRParameterTextBox.UserInternalMinValue = ((long)(0));
+            this.heidenhainPPRParameterTextBox.UserInternalMaxValue = 0;
+            this.heidenhainPPRParameterTextBox.UserInternalMinValue = 0;
             // 
             // heidenhainPPRLabel
             // 
@@ -141,8 +141,8 @@ namespace PF700S_StartupWizard
             this.heidenhainMarkerOffsetParameterTextBox.PortNumber = 0;
             this.heidenhainMarkerOffsetParameterTextBox.UserEngMaxValue = "0";
             this.heidenhainMarkerOffsetParameterTextBox.UserEngMinValue = "0";
-            this.heidenhainMarkerOffsetParameterTextBox.UserInternalMaxValue = ((long)(0));
-            this.heidenhainMarkerOffsetParameterTextBox.UserInternalMinValue = ((long)(0));
+            this.heidenhainMarkerOffsetParameterTextBox.UserInternalMaxValue = 0;
+            this.heidenhainMarkerOffsetParameterTextBox.UserInternalMinValue = 0;
             // 
             // heidenhainMarkerOffsetLabel
             // 
@@ -225,7 +225,7 @@ namespace PF700S_StartupWizard
 			}
 
 			//General Getting/Setting WizardForm data
-			ZenmeTro.APIParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
+			SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
 			int parameterValue = internalParameter.pi.nValue;
 
 			//Do not perform any Writes here
@@ -240,7 +240,7 @@ namespace PF700S_StartupWizard
 
 			//if the wizard page has been shown (not just cached), make our Get/Modify/Set call
 			if (WizardPageShown) {
-				ZenmeTro.APIParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
+				SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
 				int parameterValue = internalParameter.pi.nValue;
 
 				// Clears bits 10-12 and puts in the combo index, leaving the other bits of 263 as

@@ -52,7 +52,7 @@ namespace PF700S_StartupWizard
             this.motorFeedbackLossConfigPrimaryComboBox.HideReserved = true;
             this.motorFeedbackLossConfigPrimaryComboBox.KeepFocusWhenInvalid = false;
             this.motorFeedbackLossConfigPrimaryComboBox.Name = "motorFeedbackLossConfigPrimaryComboBox";
-            this.motorFeedbackLossConfigPrimaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 365, ZenmeTro.ParameterType.eWord);
+            this.motorFeedbackLossConfigPrimaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 365, ParameterType.RealParameter);
             this.motorFeedbackLossConfigPrimaryComboBox.ParameterNumber = 365;
             this.motorFeedbackLossConfigPrimaryComboBox.PortNumber = 0;
             this.motorFeedbackLossConfigPrimaryComboBox.SelectedEnum = -1;
@@ -70,7 +70,7 @@ namespace PF700S_StartupWizard
             this.motorFeedbackSelectPrimaryComboBox.HideReserved = false;
             this.motorFeedbackSelectPrimaryComboBox.KeepFocusWhenInvalid = false;
             this.motorFeedbackSelectPrimaryComboBox.Name = "motorFeedbackSelectPrimaryComboBox";
-            this.motorFeedbackSelectPrimaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 222, ZenmeTro.ParameterType.eWord);
+            this.motorFeedbackSelectPrimaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 222, ParameterType.RealParameter);
             this.motorFeedbackSelectPrimaryComboBox.ParameterNumber = 222;
             this.motorFeedbackSelectPrimaryComboBox.PortNumber = 0;
             this.motorFeedbackSelectPrimaryComboBox.SelectedEnum = -1;
@@ -87,7 +87,7 @@ namespace PF700S_StartupWizard
             this.fullPF700SCheckBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.fullPF700SCheckBox, "fullPF700SCheckBox");
             this.fullPF700SCheckBox.Name = "fullPF700SCheckBox";
-            this.fullPF700SCheckBox.ParameterID = new ZenmeTro.ParameterID(0, 147, ZenmeTro.ParameterType.eWord);
+            this.fullPF700SCheckBox.ParameterID = new ZenmeTro.ParameterID(0, 147, ParameterType.RealParameter);
             this.fullPF700SCheckBox.ParameterNumber = 147;
             // 
             // alternateFeedbackDeviceRadioButton
@@ -96,7 +96,7 @@ namespace PF700S_StartupWizard
             this.alternateFeedbackDeviceRadioButton.BitNumber = 16;
             this.alternateFeedbackDeviceRadioButton.KeepFocusWhenInvalid = false;
             this.alternateFeedbackDeviceRadioButton.Name = "alternateFeedbackDeviceRadioButton";
-            this.alternateFeedbackDeviceRadioButton.ParameterID = new ZenmeTro.ParameterID(0, 153, ZenmeTro.ParameterType.eWord);
+            this.alternateFeedbackDeviceRadioButton.ParameterID = new ZenmeTro.ParameterID(0, 153, ParameterType.RealParameter);
             this.alternateFeedbackDeviceRadioButton.ParameterNumber = 153;
             this.alternateFeedbackDeviceRadioButton.BitStateChanged += new System.EventHandler(this.alternateFeedbackDeviceRadioButton_BitStateChanged);
             // 
@@ -113,7 +113,7 @@ namespace PF700S_StartupWizard
             this.motorFeedbackSelectSecondaryComboBox.HideReserved = false;
             this.motorFeedbackSelectSecondaryComboBox.KeepFocusWhenInvalid = false;
             this.motorFeedbackSelectSecondaryComboBox.Name = "motorFeedbackSelectSecondaryComboBox";
-            this.motorFeedbackSelectSecondaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 223, ZenmeTro.ParameterType.eWord);
+            this.motorFeedbackSelectSecondaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 223, ParameterType.RealParameter);
             this.motorFeedbackSelectSecondaryComboBox.ParameterNumber = 223;
             this.motorFeedbackSelectSecondaryComboBox.PortNumber = 0;
             this.motorFeedbackSelectSecondaryComboBox.SelectedEnum = -1;
@@ -132,7 +132,7 @@ namespace PF700S_StartupWizard
             this.motorFeedbackLossConfigSecondaryComboBox.HideReserved = true;
             this.motorFeedbackLossConfigSecondaryComboBox.KeepFocusWhenInvalid = false;
             this.motorFeedbackLossConfigSecondaryComboBox.Name = "motorFeedbackLossConfigSecondaryComboBox";
-            this.motorFeedbackLossConfigSecondaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 366, ZenmeTro.ParameterType.eWord);
+            this.motorFeedbackLossConfigSecondaryComboBox.ParameterID = new ZenmeTro.ParameterID(0, 366, ParameterType.RealParameter);
             this.motorFeedbackLossConfigSecondaryComboBox.ParameterNumber = 366;
             this.motorFeedbackLossConfigSecondaryComboBox.PortNumber = 0;
             this.motorFeedbackLossConfigSecondaryComboBox.SelectedEnum = -1;

@@ -144,6 +144,10 @@ protected override void Dispose(bool disposing)
         {
             int nFullPF700S2, nFeedbackSelect;
 
+            // The controls raise their change events while the page loads; OnLoad sets the pages up once all are read.
+            if (!WizardPageLoaded)
+                return;
+
             // A Stegmann primary page may have come with a linear page on port 1, so that page is
             // removed with it; the type check keeps a linear page owned by the secondary side.
             if ((primaryFeedbackDeviceConfigPage != null) && (((object)primaryFeedbackDeviceConfigPage).GetType() == typeof(PF700S2_StegmannConfigPage)) && (((object)port1FeedbackDeviceConfigPage) != null))
@@ -262,6 +266,10 @@ protected override void Dispose(bool disposing)
         private void SetupEncoderSecondarySelections()
         {
             int nFullPF700S2, nFeedbackSelect;
+
+            // The controls raise their change events while the page loads; OnLoad sets the pages up once all are read.
+            if (!WizardPageLoaded)
+                return;
 
             // The port 1 linear page is shared with the primary side, so it is removed here only
             // when the secondary page is a Stegmann page.

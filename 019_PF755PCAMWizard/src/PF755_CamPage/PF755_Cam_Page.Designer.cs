@@ -319,13 +319,13 @@ namespace PF755_PCAMWizard.PF755_CamPage
             resources.ApplyResources(EndPointTextBox, "EndPointTextBox");
             EndPointTextBox.Name = "EndPointTextBox";
             EndPointTextBox.OverrideParameterBounds = false;
-            EndPointTextBox.ParameterID = new ParameterID(0, 1405, ParameterType.UNSIGNED32);
+            EndPointTextBox.ParameterID = new ParameterID(0, 1405, ParameterType.RealParameter);
             EndPointTextBox.ParameterNumber = 1405;
             EndPointTextBox.PortNumber = 0;
             EndPointTextBox.UserEngMaxValue = "0";
             EndPointTextBox.UserEngMinValue = "0";
-            EndPointTextBox.UserInternalMaxValue = 0L;
-            EndPointTextBox.UserInternalMinValue = 0L;
+            EndPointTextBox.UserInternalMaxValue = 0;
+            EndPointTextBox.UserInternalMinValue = 0;
             // 
             // BeginSlopeDescUnits
             // 
@@ -339,13 +339,13 @@ namespace PF755_PCAMWizard.PF755_CamPage
             resources.ApplyResources(BeginSlopeTextBox, "BeginSlopeTextBox");
             BeginSlopeTextBox.Name = "BeginSlopeTextBox";
             BeginSlopeTextBox.OverrideParameterBounds = false;
-            BeginSlopeTextBox.ParameterID = new ParameterID(0, 1403, ParameterType.UNSIGNED32);
+            BeginSlopeTextBox.ParameterID = new ParameterID(0, 1403, ParameterType.RealParameter);
             BeginSlopeTextBox.ParameterNumber = 1403;
             BeginSlopeTextBox.PortNumber = 0;
             BeginSlopeTextBox.UserEngMaxValue = "0";
             BeginSlopeTextBox.UserEngMinValue = "0";
-            BeginSlopeTextBox.UserInternalMaxValue = 0L;
-            BeginSlopeTextBox.UserInternalMinValue = 0L;
+            BeginSlopeTextBox.UserInternalMaxValue = 0;
+            BeginSlopeTextBox.UserInternalMinValue = 0;
             // 
             // EndSlopeDescUnits
             // 
@@ -359,13 +359,13 @@ namespace PF755_PCAMWizard.PF755_CamPage
             resources.ApplyResources(EndSlopeTextBox, "EndSlopeTextBox");
             EndSlopeTextBox.Name = "EndSlopeTextBox";
             EndSlopeTextBox.OverrideParameterBounds = false;
-            EndSlopeTextBox.ParameterID = new ParameterID(0, 1404, ParameterType.UNSIGNED32);
+            EndSlopeTextBox.ParameterID = new ParameterID(0, 1404, ParameterType.RealParameter);
             EndSlopeTextBox.ParameterNumber = 1404;
             EndSlopeTextBox.PortNumber = 0;
             EndSlopeTextBox.UserEngMaxValue = "0";
             EndSlopeTextBox.UserEngMinValue = "0";
-            EndSlopeTextBox.UserInternalMaxValue = 0L;
-            EndSlopeTextBox.UserInternalMinValue = 0L;
+            EndSlopeTextBox.UserInternalMaxValue = 0;
+            EndSlopeTextBox.UserInternalMinValue = 0;
             EndSlopeTextBox.TextChanged += new EventHandler(EndSlopeTextBox_TextChanged);
             // 
             // EnableAuxCamLabel

@@ -4,7 +4,7 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Drawing;
 using SylaTec;
-using SylaTec.Graph;
+using static SylaTec.Graph;
 
 namespace PF755_PCAMWizard.PF755_CamPage
 {
@@ -62,6 +62,7 @@ namespace PF755_PCAMWizard.PF755_CamPage
             // are set ahead of base.OnLoad.
             m_CamInfo = new CamInfo(m_CamRef, m_PCAMWizard.AllCamInformation, m_PCAMWizard);
             EndPointTextBox.ParameterNumber = m_CamInfo.EndPointParam;
+            EndPointDescUnits.ParameterNumber = m_CamInfo.EndPointParam;
 			
 			base.OnLoad(e);
 			

@@ -212,7 +212,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.FindHomeSpeedTextBox, "FindHomeSpeedTextBox");
             this.FindHomeSpeedTextBox.Name = "FindHomeSpeedTextBox";
             this.FindHomeSpeedTextBox.OverrideParameterBounds = false;
-            this.FindHomeSpeedTextBox.ParameterID = new SylaTec.ParameterID(0, 735, SylaTec.ParameterType.Bit);
+            this.FindHomeSpeedTextBox.ParameterID = new ParameterID(0, 735, ParameterType.RealParameter);
             this.FindHomeSpeedTextBox.ParameterNumber = 735;
             this.FindHomeSpeedTextBox.PortNumber = 0;
             this.FindHomeSpeedTextBox.UserEngMaxValue = "0";
@@ -232,7 +232,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.parameterTextBox1, "parameterTextBox1");
             this.parameterTextBox1.Name = "parameterTextBox1";
             this.parameterTextBox1.OverrideParameterBounds = false;
-            this.parameterTextBox1.ParameterID = new SylaTec.ParameterID(0, 736, SylaTec.ParameterType.Bit);
+            this.parameterTextBox1.ParameterID = new ParameterID(0, 736, ParameterType.RealParameter);
             this.parameterTextBox1.ParameterNumber = 736;
             this.parameterTextBox1.PortNumber = 0;
             this.parameterTextBox1.UserEngMaxValue = "0";
@@ -252,7 +252,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.UserHomePositionTextBox, "UserHomePositionTextBox");
             this.UserHomePositionTextBox.Name = "UserHomePositionTextBox";
             this.UserHomePositionTextBox.OverrideParameterBounds = false;
-            this.UserHomePositionTextBox.ParameterID = new SylaTec.ParameterID(0, 738, SylaTec.ParameterType.Bit);
+            this.UserHomePositionTextBox.ParameterID = new ParameterID(0, 738, ParameterType.RealParameter);
             this.UserHomePositionTextBox.ParameterNumber = 738;
             this.UserHomePositionTextBox.PortNumber = 0;
             this.UserHomePositionTextBox.UserEngMaxValue = "0";
@@ -266,7 +266,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.FeedbackSelectIC.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.FeedbackSelectIC, "FeedbackSelectIC");
             this.FeedbackSelectIC.Name = "FeedbackSelectIC";
-            this.FeedbackSelectIC.ParameterID = new SylaTec.ParameterID(0, 125, SylaTec.ParameterType.Bit);
+            this.FeedbackSelectIC.ParameterID = new ParameterID(0, 125, ParameterType.RealParameter);
             // 
             // FeedbackSelectHolder
             // 
@@ -279,7 +279,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.FeedbackSelectDescUnits.Controls.Add(this.FeedbackSelectHolder);
             resources.ApplyResources(this.FeedbackSelectDescUnits, "FeedbackSelectDescUnits");
             this.FeedbackSelectDescUnits.Name = "FeedbackSelectDescUnits";
-            this.FeedbackSelectDescUnits.ParameterID = new SylaTec.ParameterID(0, 125, SylaTec.ParameterType.Bit);
+            this.FeedbackSelectDescUnits.ParameterID = new ParameterID(0, 125, ParameterType.RealParameter);
             // 
             // HomeDICheckBox
             // 
@@ -287,7 +287,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.HomeDICheckBox.BitNumber = 1;
             this.HomeDICheckBox.KeepFocusWhenInvalid = false;
             this.HomeDICheckBox.Name = "HomeDICheckBox";
-            this.HomeDICheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.HomeDICheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.HomeDICheckBox.ParameterNumber = 731;
             this.HomeDICheckBox.UseVisualStyleBackColor = true;
             this.HomeDICheckBox.CheckedChanged += new System.EventHandler(this.HomeDIValueChangeEvent);
@@ -298,7 +298,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.HomeMarkerCheckBox.BitNumber = 2;
             this.HomeMarkerCheckBox.KeepFocusWhenInvalid = false;
             this.HomeMarkerCheckBox.Name = "HomeMarkerCheckBox";
-            this.HomeMarkerCheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.HomeMarkerCheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.HomeMarkerCheckBox.ParameterNumber = 731;
             this.HomeMarkerCheckBox.UseVisualStyleBackColor = true;
             this.HomeMarkerCheckBox.CheckedChanged += new System.EventHandler(this.HomeMarkerValueChangeEvent);
@@ -309,7 +309,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.HomeDIInvCheckBox.BitNumber = 6;
             this.HomeDIInvCheckBox.KeepFocusWhenInvalid = false;
             this.HomeDIInvCheckBox.Name = "HomeDIInvCheckBox";
-            this.HomeDIInvCheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.HomeDIInvCheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.HomeDIInvCheckBox.ParameterNumber = 731;
             this.HomeDIInvCheckBox.UseVisualStyleBackColor = true;
             // 
@@ -318,7 +318,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.DIFindHomeDescUnits.Controls.Add(this.popupParameterHolder1);
             resources.ApplyResources(this.DIFindHomeDescUnits, "DIFindHomeDescUnits");
             this.DIFindHomeDescUnits.Name = "DIFindHomeDescUnits";
-            this.DIFindHomeDescUnits.ParameterID = new SylaTec.ParameterID(0, 732, SylaTec.ParameterType.Bit);
+            this.DIFindHomeDescUnits.ParameterID = new ParameterID(0, 732, ParameterType.RealParameter);
             // 
             // popupParameterHolder1
             // 
@@ -332,14 +332,14 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.DIFindHomeIndirectControl.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.DIFindHomeIndirectControl, "DIFindHomeIndirectControl");
             this.DIFindHomeIndirectControl.Name = "DIFindHomeIndirectControl";
-            this.DIFindHomeIndirectControl.ParameterID = new SylaTec.ParameterID(0, 732, SylaTec.ParameterType.Bit);
+            this.DIFindHomeIndirectControl.ParameterID = new ParameterID(0, 732, ParameterType.RealParameter);
             // 
             // DIOLHomeLimitDescUnits
             // 
             this.DIOLHomeLimitDescUnits.Controls.Add(this.DIOLHomeLimitHolder);
             resources.ApplyResources(this.DIOLHomeLimitDescUnits, "DIOLHomeLimitDescUnits");
             this.DIOLHomeLimitDescUnits.Name = "DIOLHomeLimitDescUnits";
-            this.DIOLHomeLimitDescUnits.ParameterID = new SylaTec.ParameterID(0, 734, SylaTec.ParameterType.Bit);
+            this.DIOLHomeLimitDescUnits.ParameterID = new ParameterID(0, 734, ParameterType.RealParameter);
             // 
             // DIOLHomeLimitHolder
             // 
@@ -353,14 +353,14 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.DIOLHomeLimitIndirectControl.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.DIOLHomeLimitIndirectControl, "DIOLHomeLimitIndirectControl");
             this.DIOLHomeLimitIndirectControl.Name = "DIOLHomeLimitIndirectControl";
-            this.DIOLHomeLimitIndirectControl.ParameterID = new SylaTec.ParameterID(0, 734, SylaTec.ParameterType.Bit);
+            this.DIOLHomeLimitIndirectControl.ParameterID = new ParameterID(0, 734, ParameterType.RealParameter);
             // 
             // DIRedefinePositionDescUnits
             // 
             this.DIRedefinePositionDescUnits.Controls.Add(this.popupParameterHolder3);
             resources.ApplyResources(this.DIRedefinePositionDescUnits, "DIRedefinePositionDescUnits");
             this.DIRedefinePositionDescUnits.Name = "DIRedefinePositionDescUnits";
-            this.DIRedefinePositionDescUnits.ParameterID = new SylaTec.ParameterID(0, 733, SylaTec.ParameterType.Bit);
+            this.DIRedefinePositionDescUnits.ParameterID = new ParameterID(0, 733, ParameterType.RealParameter);
             // 
             // popupParameterHolder3
             // 
@@ -374,7 +374,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.DIRedefinePositionIndirectControl.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.DIRedefinePositionIndirectControl, "DIRedefinePositionIndirectControl");
             this.DIRedefinePositionIndirectControl.Name = "DIRedefinePositionIndirectControl";
-            this.DIRedefinePositionIndirectControl.ParameterID = new SylaTec.ParameterID(0, 733, SylaTec.ParameterType.Bit);
+            this.DIRedefinePositionIndirectControl.ParameterID = new ParameterID(0, 733, ParameterType.RealParameter);
             // 
             // InputDetailsButton
             // 
@@ -388,7 +388,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.MotorPsnFdbkDescUnits.Controls.Add(this.MotorPsnFdbkHolder);
             resources.ApplyResources(this.MotorPsnFdbkDescUnits, "MotorPsnFdbkDescUnits");
             this.MotorPsnFdbkDescUnits.Name = "MotorPsnFdbkDescUnits";
-            this.MotorPsnFdbkDescUnits.ParameterID = new SylaTec.ParameterID(0, 135, SylaTec.ParameterType.Bit);
+            this.MotorPsnFdbkDescUnits.ParameterID = new ParameterID(0, 135, ParameterType.RealParameter);
             // 
             // MotorPsnFdbkHolder
             // 
@@ -402,7 +402,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.MotorPsnFdbkIndirectControl.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.MotorPsnFdbkIndirectControl, "MotorPsnFdbkIndirectControl");
             this.MotorPsnFdbkIndirectControl.Name = "MotorPsnFdbkIndirectControl";
-            this.MotorPsnFdbkIndirectControl.ParameterID = new SylaTec.ParameterID(0, 135, SylaTec.ParameterType.Bit);
+            this.MotorPsnFdbkIndirectControl.ParameterID = new ParameterID(0, 135, ParameterType.RealParameter);
             // 
             // HoldAtHomeCheckBox
             // 
@@ -410,7 +410,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.HoldAtHomeCheckBox.BitNumber = 7;
             this.HoldAtHomeCheckBox.KeepFocusWhenInvalid = false;
             this.HoldAtHomeCheckBox.Name = "HoldAtHomeCheckBox";
-            this.HoldAtHomeCheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.HoldAtHomeCheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.HoldAtHomeCheckBox.ParameterNumber = 731;
             this.HoldAtHomeCheckBox.UseVisualStyleBackColor = true;
             this.HoldAtHomeCheckBox.CheckedChanged += new System.EventHandler(this.HomeCommonPageValueChangeEvents);
@@ -421,7 +421,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.HomingAlarmCheckBox.BitNumber = 5;
             this.HomingAlarmCheckBox.KeepFocusWhenInvalid = false;
             this.HomingAlarmCheckBox.Name = "HomingAlarmCheckBox";
-            this.HomingAlarmCheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.HomingAlarmCheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.HomingAlarmCheckBox.ParameterNumber = 731;
             this.HomingAlarmCheckBox.UseVisualStyleBackColor = true;
             // 
@@ -431,7 +431,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.ZChannelEnableCheckBox.BitNumber = 2;
             this.ZChannelEnableCheckBox.KeepFocusWhenInvalid = false;
             this.ZChannelEnableCheckBox.Name = "ZChannelEnableCheckBox";
-            this.ZChannelEnableCheckBox.ParameterID = new SylaTec.ParameterID(0, 731, SylaTec.ParameterType.Bit);
+            this.ZChannelEnableCheckBox.ParameterID = new ParameterID(0, 731, ParameterType.RealParameter);
             this.ZChannelEnableCheckBox.ParameterNumber = 731;
             this.ZChannelEnableCheckBox.UseVisualStyleBackColor = true;
             this.ZChannelEnableCheckBox.CheckedChanged += new System.EventHandler(this.ZChannelEnableValueChangeEvent);
@@ -447,7 +447,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.ZeroPositionCheckBox.BitNumber = 4;
             this.ZeroPositionCheckBox.KeepFocusWhenInvalid = false;
             this.ZeroPositionCheckBox.Name = "ZeroPositionCheckBox";
-            this.ZeroPositionCheckBox.ParameterID = new SylaTec.ParameterID(0, 721, SylaTec.ParameterType.Bit);
+            this.ZeroPositionCheckBox.ParameterID = new ParameterID(0, 721, ParameterType.RealParameter);
             this.ZeroPositionCheckBox.ParameterNumber = 721;
             this.ZeroPositionCheckBox.UseVisualStyleBackColor = true;
             // 
@@ -475,7 +475,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.ProfileRunAlarmCheckBox.BitNumber = 12;
             this.ProfileRunAlarmCheckBox.KeepFocusWhenInvalid = false;
             this.ProfileRunAlarmCheckBox.Name = "ProfileRunAlarmCheckBox";
-            this.ProfileRunAlarmCheckBox.ParameterID = new SylaTec.ParameterID(0, 1213, SylaTec.ParameterType.Bit);
+            this.ProfileRunAlarmCheckBox.ParameterID = new ParameterID(0, 1213, ParameterType.RealParameter);
             this.ProfileRunAlarmCheckBox.ParameterNumber = 1213;
             this.ProfileRunAlarmCheckBox.UseVisualStyleBackColor = true;
             // 
@@ -496,7 +496,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.EncPPRTextBox, "EncPPRTextBox");
             this.EncPPRTextBox.Name = "EncPPRTextBox";
             this.EncPPRTextBox.OverrideParameterBounds = false;
-            this.EncPPRTextBox.ParameterID = new SylaTec.ParameterID(0, 141, SylaTec.ParameterType.Bit);
+            this.EncPPRTextBox.ParameterID = new ParameterID(0, 141, ParameterType.RealParameter);
             this.EncPPRTextBox.ParameterNumber = 141;
             this.EncPPRTextBox.PortNumber = 0;
             this.EncPPRTextBox.UserEngMaxValue = "0";
@@ -523,7 +523,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.CountsPerUnitTextBox, "CountsPerUnitTextBox");
             this.CountsPerUnitTextBox.Name = "CountsPerUnitTextBox";
             this.CountsPerUnitTextBox.OverrideParameterBounds = false;
-            this.CountsPerUnitTextBox.ParameterID = new SylaTec.ParameterID(0, 1215, SylaTec.ParameterType.Bit);
+            this.CountsPerUnitTextBox.ParameterID = new ParameterID(0, 1215, ParameterType.RealParameter);
             this.CountsPerUnitTextBox.ParameterNumber = 1215;
             this.CountsPerUnitTextBox.PortNumber = 0;
             this.CountsPerUnitTextBox.UserEngMaxValue = "0";
@@ -543,7 +543,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.NegativeTorqueLimitTextBox, "NegativeTorqueLimitTextBox");
             this.NegativeTorqueLimitTextBox.Name = "NegativeTorqueLimitTextBox";
             this.NegativeTorqueLimitTextBox.OverrideParameterBounds = false;
-            this.NegativeTorqueLimitTextBox.ParameterID = new SylaTec.ParameterID(0, 671, SylaTec.ParameterType.Bit);
+            this.NegativeTorqueLimitTextBox.ParameterID = new ParameterID(0, 671, ParameterType.RealParameter);
             this.NegativeTorqueLimitTextBox.ParameterNumber = 671;
             this.NegativeTorqueLimitTextBox.PortNumber = 0;
             this.NegativeTorqueLimitTextBox.UserEngMaxValue = "0";
@@ -563,7 +563,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.RegenPowerLimitTextBox, "RegenPowerLimitTextBox");
             this.RegenPowerLimitTextBox.Name = "RegenPowerLimitTextBox";
             this.RegenPowerLimitTextBox.OverrideParameterBounds = false;
-            this.RegenPowerLimitTextBox.ParameterID = new SylaTec.ParameterID(0, 426, SylaTec.ParameterType.Bit);
+            this.RegenPowerLimitTextBox.ParameterID = new ParameterID(0, 426, ParameterType.RealParameter);
             this.RegenPowerLimitTextBox.ParameterNumber = 426;
             this.RegenPowerLimitTextBox.PortNumber = 0;
             this.RegenPowerLimitTextBox.UserEngMaxValue = "0";
@@ -586,7 +586,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.DBResistorComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.DBResistorComboBox, "DBResistorComboBox");
             this.DBResistorComboBox.Name = "DBResistorComboBox";
-            this.DBResistorComboBox.ParameterID = new SylaTec.ParameterID(0, 382, SylaTec.ParameterType.Bit);
+            this.DBResistorComboBox.ParameterID = new ParameterID(0, 382, ParameterType.RealParameter);
             this.DBResistorComboBox.ParameterNumber = 382;
             this.DBResistorComboBox.PortNumber = 0;
             this.DBResistorComboBox.SelectedEnum = -1;
@@ -606,7 +606,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             this.BusRegulationModeAComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.BusRegulationModeAComboBox, "BusRegulationModeAComboBox");
             this.BusRegulationModeAComboBox.Name = "BusRegulationModeAComboBox";
-            this.BusRegulationModeAComboBox.ParameterID = new SylaTec.ParameterID(0, 372, SylaTec.ParameterType.Bit);
+            this.BusRegulationModeAComboBox.ParameterID = new ParameterID(0, 372, ParameterType.RealParameter);
             this.BusRegulationModeAComboBox.ParameterNumber = 372;
             this.BusRegulationModeAComboBox.PortNumber = 0;
             this.BusRegulationModeAComboBox.SelectedEnum = -1;
@@ -640,7 +640,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             resources.ApplyResources(this.EnableHomingRadioButton, "EnableHomingRadioButton");
             this.EnableHomingRadioButton.KeepFocusWhenInvalid = false;
             this.EnableHomingRadioButton.Name = "EnableHomingRadioButton";
-            this.EnableHomingRadioButton.ParameterID = new SylaTec.ParameterID(0, 1213, SylaTec.ParameterType.Bit);
+            this.EnableHomingRadioButton.ParameterID = new ParameterID(0, 1213, ParameterType.RealParameter);
             this.EnableHomingRadioButton.ParameterNumber = 1213;
             this.EnableHomingRadioButton.BitStateChanged += new System.EventHandler(this.EnableHomingValueChangeEvent);
             // 

@@ -148,6 +148,9 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
         {
         }
 
+        /// <summary>The position cam wizard's switch into its control set.</summary>
+        public bool SetPCAMControls { set { ShowPCAMControls(value); } }
+
         private void FeedbackSelectValueChangeEvent(object sender, ParameterValueEventArgs e)
         {
             // With homing off, only the PPR binding is updated to follow the newly selected
@@ -264,7 +267,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     return false;
                 }
                 bool exists = false;
-                DeviceAccessObj.GetDoesParameterExists(indirectID, ref exists);
+                DeviceAccessObj.GetDoesParameterExists(indirectID, out exists);
                 if (!exists) return false;
                 int familyCode;
                 DeviceAccessObj.GetFamilyCode(indirectID.Port, out familyCode);
@@ -687,7 +690,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                 return;
             }
             
-            DeviceAccessObj.GetDoesParameterExists(indirectID, ref exists);
+            DeviceAccessObj.GetDoesParameterExists(indirectID, out exists);
             if (!exists) return;
 
             int familyCode;
@@ -703,7 +706,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             {
                 case 32:        // 20P-ENC-A1
                     {
-                        ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.Bit);
+                        ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.RealParameter);
                         ZChannelEnableCheckBox.BitNumber = 0;
                         break;
                     }
@@ -713,14 +716,14 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     {
                         if (indirectID.Number == 5)
                         {
-                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.Bit);
+                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.RealParameter);
                             ZChannelEnableCheckBox.BitNumber = 0;
                         }
                         else
                         {
                             if (indirectID.Number == 45) // on 'first' port
                             {
-                                ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.Bit);
+                                ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.RealParameter);
                                 ZChannelEnableCheckBox.BitNumber = 0;
                             }
                         }
@@ -730,14 +733,14 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     {
                         if (indirectID.Number == 4)
                         {
-                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.Bit);
+                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 1, ParameterType.RealParameter);
                             ZChannelEnableCheckBox.BitNumber = 0;
                         }
                         else
                         {
                             // When the link is anything other than parameter 4, this card's Z
                             // enable sits in parameter 11 instead of parameter 1.
-                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 11, ParameterType.Bit);
+                            ZChannelEnableCheckBox.ParameterID = new ParameterID(indirectID.Port, 11, ParameterType.RealParameter);
                             ZChannelEnableCheckBox.BitNumber = 0;
                         }
                         break;
@@ -773,7 +776,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             }
             
             bool exists = false;
-            DeviceAccessObj.GetDoesParameterExists(indirectID, ref exists);
+            DeviceAccessObj.GetDoesParameterExists(indirectID, out exists);
             if (!exists) return;
 
             int familyCode;
@@ -786,20 +789,20 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             {
                 case 32:        // 20P-ENC-A1
                     {
-                        EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 2/*'PPR/Cycle'*/, ParameterType.Bit);
+                        EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 2/*'PPR/Cycle'*/, ParameterType.RealParameter);
                         break;
                     }
                 case 33: // 1: 20P-ENC-R1
                     {
                         if (indirectID.Number == 5)
                         {
-                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 15/*'PR'*/, ParameterType.Bit);
+                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 15/*'PR'*/, ParameterType.RealParameter);
                         }
                         else
                         {
                             if(indirectID.Number == 45) // on 'first' port
                             {
-                                EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 45 /*'PRF'*/, ParameterType.Bit);
+                                EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 45 /*'PRF'*/, ParameterType.RealParameter);
                             }
                         }
                         break;
@@ -808,11 +811,11 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     {
                         if (indirectID.Number == 4)
                         {
-                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 2/*'PPR/Cycle'*/, ParameterType.Bit);
+                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 2/*'PPR/Cycle'*/, ParameterType.RealParameter);
                         }
                         else
                         {
-                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 12/*'PPR/Cycle'*/, ParameterType.Bit);
+                            EncPPRTextBox.ParameterID = new ParameterID(indirectID.Port, 12/*'PPR/Cycle'*/, ParameterType.RealParameter);
                         }
                         break;
                     }
@@ -906,7 +909,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             {
                 string str = "";
                 DeviceAccessObj.ConvertParameterInternalValueToEngineer(BusRegulationModeAComboBox.PortNumber,
-                    BusRegulationModeAComboBox.ParameterNumber, BusRegulationModeAComboBox.ParameterID.Type, out str);
+                    BusRegulationModeAComboBox.ParameterNumber, BusRegulationModeAComboBox.SelectedEnum, out str);
 
                 Wizard.WizardInfoProvider.SetError(BusRegulationModeAComboBox,
                     string.Format(My.Resources.PF755_HomeCommon_Page2.OverTravelWarning_Bus, BusRegulationModeADescUnits.Description, str));
@@ -1147,7 +1150,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
             // happens during OnLoad.
             if (ProfileControlsShown)
             {
-                ParameterID startStep_pID = new ParameterID(portNumber, m_nStartStepParam, ParameterType.Bit);
+                ParameterID startStep_pID = new ParameterID(portNumber, m_nStartStepParam, ParameterType.RealParameter);
                 CachedParameter cpStartStep = Wizard.GetCachedParameter(startStep_pID);
 
                 // Once changes have been applied during this session, the value on the drive is

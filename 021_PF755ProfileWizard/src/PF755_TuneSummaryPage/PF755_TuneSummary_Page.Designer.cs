@@ -74,7 +74,7 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             this.SpeedDesiredBWTextBox.Location = new System.Drawing.Point(108, 0);
             this.SpeedDesiredBWTextBox.Name = "SpeedDesiredBWTextBox";
             this.SpeedDesiredBWTextBox.OverrideParameterBounds = false;
-            this.SpeedDesiredBWTextBox.ParameterID = new ParameterID(0, 95, ParameterType.VALUE);
+            this.SpeedDesiredBWTextBox.ParameterID = new ParameterID(0, 95, ParameterType.RealParameter);
             this.SpeedDesiredBWTextBox.ParameterNumber = 95;
             this.SpeedDesiredBWTextBox.PortNumber = 0;
             this.SpeedDesiredBWTextBox.ReadOnly = true;
@@ -91,7 +91,7 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             this.KpSpeedLoopTextBox.Location = new System.Drawing.Point(90, 0);
             this.KpSpeedLoopTextBox.Name = "KpSpeedLoopTextBox";
             this.KpSpeedLoopTextBox.OverrideParameterBounds = false;
-            this.KpSpeedLoopTextBox.ParameterID = new ParameterID(0, 645, ParameterType.VALUE);
+            this.KpSpeedLoopTextBox.ParameterID = new ParameterID(0, 645, ParameterType.RealParameter);
             this.KpSpeedLoopTextBox.ParameterNumber = 645;
             this.KpSpeedLoopTextBox.PortNumber = 0;
             this.KpSpeedLoopTextBox.ReadOnly = true;
@@ -108,7 +108,7 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             this.KiSpeedLoopTextBox.Location = new System.Drawing.Point(83, 0);
             this.KiSpeedLoopTextBox.Name = "KiSpeedLoopTextBox";
             this.KiSpeedLoopTextBox.OverrideParameterBounds = false;
-            this.KiSpeedLoopTextBox.ParameterID = new ParameterID(0, 647, ParameterType.VALUE);
+            this.KiSpeedLoopTextBox.ParameterID = new ParameterID(0, 647, ParameterType.RealParameter);
             this.KiSpeedLoopTextBox.ParameterNumber = 647;
             this.KiSpeedLoopTextBox.PortNumber = 0;
             this.KiSpeedLoopTextBox.ReadOnly = true;
@@ -125,7 +125,7 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             this.PosRegGainTextBox.Location = new System.Drawing.Point(99, 0);
             this.PosRegGainTextBox.Name = "PosRegGainTextBox";
             this.PosRegGainTextBox.OverrideParameterBounds = false;
-            this.PosRegGainTextBox.ParameterID = new ParameterID(0, 839, ParameterType.VALUE);
+            this.PosRegGainTextBox.ParameterID = new ParameterID(0, 839, ParameterType.RealParameter);
             this.PosRegGainTextBox.ParameterNumber = 839;
             this.PosRegGainTextBox.PortNumber = 0;
             this.PosRegGainTextBox.ReadOnly = true;
@@ -142,7 +142,7 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             this.EncPosTolTextBox.Location = new System.Drawing.Point(147, 0);
             this.EncPosTolTextBox.Name = "EncPosTolTextBox";
             this.EncPosTolTextBox.OverrideParameterBounds = false;
-            this.EncPosTolTextBox.ParameterID = new ParameterID(0, 726, ParameterType.VALUE);
+            this.EncPosTolTextBox.ParameterID = new ParameterID(0, 726, ParameterType.RealParameter);
             this.EncPosTolTextBox.ParameterNumber = 726;
             this.EncPosTolTextBox.PortNumber = 0;
             this.EncPosTolTextBox.ReadOnly = true;

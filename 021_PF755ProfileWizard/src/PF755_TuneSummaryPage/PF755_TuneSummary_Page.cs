@@ -5,6 +5,7 @@ using System.IO;
 using System.Reflection;
 using System.Windows.Forms;
 using SylaTec;
+using MotorControlTypes = PF755ProfileWizard.PF755_HomeCommonPage.PF755_HomeCommon_Page.MotorControlTypes;
 
 namespace PF755ProfileWizard.PF755_TuneSummaryPage
 {
@@ -48,9 +49,13 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
                 DisplayIndexAttribute DisplayIndex;
                 DisplayIndex = System.Attribute.GetCustomAttribute(pinfo, typeof(DisplayIndexAttribute)) as DisplayIndexAttribute;
 
-                if (DisplayIndex != null && this.dataGridView1.Columns.Contains(pinfo.Name))
+                // The columns are found by the property they show (Mono names them by their header).
+                foreach (DataGridViewColumn column in this.dataGridView1.Columns)
                 {
-                    m_IndexLookup.Add(DisplayIndex.Index, this.dataGridView1.Columns[pinfo.Name].Index);
+                    if (DisplayIndex != null && column.DataPropertyName == pinfo.Name)
+                    {
+                        m_IndexLookup.Add(DisplayIndex.Index, column.Index);
+                    }
                 }
             }
 
@@ -161,13 +166,13 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
             if (m_ProfileWizard.StepsInformation.MotorControl == MotorControlTypes.Induction_FV ||
                 m_ProfileWizard.StepsInformation.MotorControl == MotorControlTypes.PM_FV)
             {
-                KiSpeedLoopTextBox.ParameterID = new ParameterID(0,647, ParameterType.VALUE);
-                KpSpeedLoopTextBox.ParameterID = new ParameterID(0,645, ParameterType.VALUE);
+                KiSpeedLoopTextBox.ParameterID = new ParameterID(0,647, ParameterType.RealParameter);
+                KpSpeedLoopTextBox.ParameterID = new ParameterID(0,645, ParameterType.RealParameter);
             }
             else
             {
-                 KiSpeedLoopTextBox.ParameterID = new ParameterID(0,664, ParameterType.VALUE);
-                 KpSpeedLoopTextBox.ParameterID = new ParameterID(0, 663, ParameterType.VALUE);
+                 KiSpeedLoopTextBox.ParameterID = new ParameterID(0,664, ParameterType.RealParameter);
+                 KpSpeedLoopTextBox.ParameterID = new ParameterID(0, 663, ParameterType.RealParameter);
             }
 
             KiSpeedLoopDescUnits.ParameterID = KiSpeedLoopTextBox.ParameterID;

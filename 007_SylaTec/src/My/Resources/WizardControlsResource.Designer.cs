@@ -1,4 +1,4 @@
-namespace My.Resources {
+namespace SylaTec.My.Resources {
     using System;
     
     

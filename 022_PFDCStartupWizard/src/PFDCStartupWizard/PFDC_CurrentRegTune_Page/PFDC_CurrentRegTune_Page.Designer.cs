@@ -125,7 +125,7 @@ namespace PFDCStartupWizard.PFDC_CurrentRegTune_Page
             ArmResistanceTextBox.KeepFocusWhenInvalid = false;
             ArmResistanceTextBox.Name = "ArmResistanceTextBox";
             ArmResistanceTextBox.OverrideParameterBounds = false;
-            ArmResistanceTextBox.ParameterID = new ParameterID(0, 453, ParameterType.Int);
+            ArmResistanceTextBox.ParameterID = new ZenmeTro.ParameterID(0, 453, ParameterType.RealParameter);
             ArmResistanceTextBox.ParameterNumber = 453;
             ArmResistanceTextBox.PortNumber = 0;
             ArmResistanceTextBox.UserEngMaxValue = "0";
@@ -149,7 +149,7 @@ namespace PFDCStartupWizard.PFDC_CurrentRegTune_Page
             ArmInductanceTextBox.KeepFocusWhenInvalid = false;
             ArmInductanceTextBox.Name = "ArmInductanceTextBox";
             ArmInductanceTextBox.OverrideParameterBounds = false;
-            ArmInductanceTextBox.ParameterID = new ParameterID(0, 454, ParameterType.Int);
+            ArmInductanceTextBox.ParameterID = new ZenmeTro.ParameterID(0, 454, ParameterType.RealParameter);
             ArmInductanceTextBox.ParameterNumber = 454;
             ArmInductanceTextBox.PortNumber = 0;
             ArmInductanceTextBox.UserEngMaxValue = "0";
@@ -242,7 +242,7 @@ namespace PFDCStartupWizard.PFDC_CurrentRegTune_Page
             StartInhibitsListView.KeepFocusWhenInvalid = false;
             StartInhibitsListView.MultiSelect = false;
             StartInhibitsListView.Name = "StartInhibitsListView";
-            StartInhibitsListView.ParameterID = new ParameterID(0, 1403, ParameterType.Int);
+            StartInhibitsListView.ParameterID = new ZenmeTro.ParameterID(0, 1403, ParameterType.RealParameter);
             StartInhibitsListView.ParameterNumber = 1403;
             StartInhibitsListView.ReadOnly = true;
             StartInhibitsListView.UseCompatibleStateImageBehavior = false;

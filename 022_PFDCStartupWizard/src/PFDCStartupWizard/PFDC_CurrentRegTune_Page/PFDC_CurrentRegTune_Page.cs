@@ -99,7 +99,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
         _5_UpdateAllInfo,
         AfterLastStep
     };
-    protected TuningSteps CurrentStepInTuning = TuningSteps.FirstStep;
+    protected TuningSteps CurrentStepInTuning = TuningSteps.NoTuning;
 
     // These are the possible final results - 
     // They will determine the final check mark or stop sign
@@ -549,7 +549,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
     /// A flag keeps overlapping errors to one message box; the tune is ended as ControlError and
     /// the status handler is called so the worker wakes and runs the final step.
     /// </summary>
-    private void driveControl_ReceivedErrorMessage(object sender, LostControlEventArgs e)
+    private void driveControl_ReceivedErrorMessage(object sender, EventArgs e)
     {
         if (m_bShowingError) return;
         m_bShowingError = true;
@@ -581,7 +581,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
     /// <summary>
     ///     Do nothing with the message - just update
     /// </summary>
-    private void driveControl_ReceivedStatusMessage(object sender, StatusFeedbackEventArgs e)
+    private void driveControl_ReceivedStatusMessage(object sender, EventArgs e)
     {
         m_WaitForUpdate.Set();
 

@@ -130,7 +130,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.SelfTuneDirComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.SelfTuneDirComboBox, "SelfTuneDirComboBox");
             this.SelfTuneDirComboBox.Name = "SelfTuneDirComboBox";
-            this.SelfTuneDirComboBox.ParameterID = new ZenmeTro.ParameterID(0, 1029, ZenmeTro.ParameterType.INT);
+            this.SelfTuneDirComboBox.ParameterID = new ZenmeTro.ParameterID(0, 1029, ParameterType.RealParameter);
             this.SelfTuneDirComboBox.ParameterNumber = 1029;
             this.SelfTuneDirComboBox.PortNumber = 0;
             this.SelfTuneDirComboBox.SelectedEnum = -1;
@@ -154,7 +154,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             resources.ApplyResources(this.SelfTuneCurrentTextBox, "SelfTuneCurrentTextBox");
             this.SelfTuneCurrentTextBox.Name = "SelfTuneCurrentTextBox";
             this.SelfTuneCurrentTextBox.OverrideParameterBounds = false;
-            this.SelfTuneCurrentTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1048, ZenmeTro.ParameterType.INT);
+            this.SelfTuneCurrentTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1048, ParameterType.RealParameter);
             this.SelfTuneCurrentTextBox.ParameterNumber = 1048;
             this.SelfTuneCurrentTextBox.PortNumber = 0;
             this.SelfTuneCurrentTextBox.UserEngMaxValue = "0";
@@ -213,7 +213,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.InertiaTextBox.KeepFocusWhenInvalid = false;
             this.InertiaTextBox.Name = "InertiaTextBox";
             this.InertiaTextBox.OverrideParameterBounds = false;
-            this.InertiaTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1014, ZenmeTro.ParameterType.INT);
+            this.InertiaTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1014, ParameterType.RealParameter);
             this.InertiaTextBox.ParameterNumber = 1014;
             this.InertiaTextBox.PortNumber = 0;
             this.InertiaTextBox.UserEngMaxValue = "0";
@@ -227,7 +227,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.FrictionTextBox.KeepFocusWhenInvalid = false;
             this.FrictionTextBox.Name = "FrictionTextBox";
             this.FrictionTextBox.OverrideParameterBounds = false;
-            this.FrictionTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1015, ZenmeTro.ParameterType.INT);
+            this.FrictionTextBox.ParameterID = new ZenmeTro.ParameterID(0, 1015, ParameterType.RealParameter);
             this.FrictionTextBox.ParameterNumber = 1015;
             this.FrictionTextBox.PortNumber = 0;
             this.FrictionTextBox.UserEngMaxValue = "0";
@@ -241,7 +241,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.KpSpeedTextBox.KeepFocusWhenInvalid = false;
             this.KpSpeedTextBox.Name = "KpSpeedTextBox";
             this.KpSpeedTextBox.OverrideParameterBounds = false;
-            this.KpSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 87, ZenmeTro.ParameterType.INT);
+            this.KpSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 87, ParameterType.RealParameter);
             this.KpSpeedTextBox.ParameterNumber = 87;
             this.KpSpeedTextBox.PortNumber = 0;
             this.KpSpeedTextBox.UserEngMaxValue = "0";
@@ -255,7 +255,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.KiSpeedTextBox.KeepFocusWhenInvalid = false;
             this.KiSpeedTextBox.Name = "KiSpeedTextBox";
             this.KiSpeedTextBox.OverrideParameterBounds = false;
-            this.KiSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 88, ZenmeTro.ParameterType.INT);
+            this.KiSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 88, ParameterType.RealParameter);
             this.KiSpeedTextBox.ParameterNumber = 88;
             this.KiSpeedTextBox.PortNumber = 0;
             this.KiSpeedTextBox.UserEngMaxValue = "0";
@@ -288,8 +288,8 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.driveControl.DriveLogicCommand = 0;
             resources.ApplyResources(this.driveControl, "driveControl");
             this.driveControl.Name = "driveControl";
-            this.driveControl.ReceivedErrorMessage += new ZenmeTro.LostControlEventHandler(this.driveControl_ReceivedErrorMessage);
-            this.driveControl.ReceivedStatusMessage += new ZenmeTro.StatusFeedbackEventHandler(this.driveControl_ReceivedStatusMessage);
+            this.driveControl.ReceivedErrorMessage += new System.EventHandler(this.driveControl_ReceivedErrorMessage);
+            this.driveControl.ReceivedStatusMessage += new System.EventHandler(this.driveControl_ReceivedStatusMessage);
             // 
             // checkPanel
             // 
@@ -347,7 +347,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             this.StartInhibitsListView.KeepFocusWhenInvalid = false;
             this.StartInhibitsListView.MultiSelect = false;
             this.StartInhibitsListView.Name = "StartInhibitsListView";
-            this.StartInhibitsListView.ParameterID = new ZenmeTro.ParameterID(0, 1403, ZenmeTro.ParameterType.INT);
+            this.StartInhibitsListView.ParameterID = new ZenmeTro.ParameterID(0, 1403, ParameterType.RealParameter);
             this.StartInhibitsListView.ParameterNumber = 1403;
             this.StartInhibitsListView.ReadOnly = true;
             this.StartInhibitsListView.UseCompatibleStateImageBehavior = false;

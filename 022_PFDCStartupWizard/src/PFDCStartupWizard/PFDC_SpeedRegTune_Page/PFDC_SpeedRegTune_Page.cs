@@ -473,7 +473,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             driveControl.DriveLogicCommand = (int)LogicCommands.ClearCommand; // Clear the command
         }
 
-        private void driveControl_ReceivedErrorMessage(object sender, LostControlEventArgs e)
+        private void driveControl_ReceivedErrorMessage(object sender, EventArgs e)
         {
             // MessageBox pumps messages, so another error event could arrive while it is open.
             // This flag drops those nested calls.
@@ -504,7 +504,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             }
         }
 
-        private void driveControl_ReceivedStatusMessage(object sender, StatusFeedbackEventArgs e)
+        private void driveControl_ReceivedStatusMessage(object sender, EventArgs e)
         {
             // Each status message from the drive control wakes the worker thread.
             m_WaitForUpdate.Set();

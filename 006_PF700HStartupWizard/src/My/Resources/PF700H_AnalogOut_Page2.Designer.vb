@@ -1,0 +1,10 @@
+Namespace My.Resources
+    ' Strongly-typed access to the PF700H_AnalogOut_Page2 strings.
+    Friend Class PF700H_AnalogOut_Page2
+        Friend Shared ReadOnly ResourceManager As New Global.System.Resources.ResourceManager("PF700HStartupWizard.PF700H_AnalogOut_Page2", GetType(PF700H_AnalogOut_Page2).Assembly)
+        Friend Shared ReadOnly Property NewMaxChange As String = ResourceManager.GetString("NewMaxChange")
+        Friend Shared ReadOnly Property NewMinChange As String = ResourceManager.GetString("NewMinChange")
+        Friend Shared ReadOnly Property VoltsAbbreviation As String = ResourceManager.GetString("VoltsAbbreviation")
+        Friend Shared ReadOnly Property mAmpsAbbreviation As String = ResourceManager.GetString("mAmpsAbbreviation")
+    End Class
+End Namespace

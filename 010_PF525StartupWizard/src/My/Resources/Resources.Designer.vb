@@ -1,0 +1,7 @@
+Namespace My.Resources
+    ' Strongly-typed access to the wizard strings (WizardDescription, WizardToolTips).
+    Friend Class Resources
+        Friend Shared ReadOnly ResourceManager As New Global.System.Resources.ResourceManager("PF525StartupWizard.Resources", GetType(Resources).Assembly)
+        Friend Shared ReadOnly Property WizardDescription As String = ResourceManager.GetString("WizardDescription")
+    End Class
+End Namespace

@@ -1,0 +1,88 @@
+using System;
+using System.IO;
+using System.Linq;
+using System.Windows.Forms;
+using CsTests;
+using GalroLia;
+using Microsoft.Win32;
+using PF755_StartupWizard;
+using Xunit;
+using ZenmeTro;
+using Wizard = PF755_StartupWizard.PF755_StartupWizard;
+
+/// <summary>The PF755 start-up wizard's date and time page over the drive's clock object (class 24).</summary>
+public class PF755StartupWizardTests : PF755Drive
+{
+    /// <summary>Shows the wizard, presses a button of the date/time page, answers its dialog, then waits for the page to read the drive again.</summary>
+    static string PressAndAnswer(Wizard w, string button, Action<Form> answer)
+    {
+        for (int i = 0; i < 50 && Find<TextBox>(w, "textBox2").Text == ""; i++) Pump();
+        var timer = new Timer { Interval = 200 };
+        timer.Tick += (s, e) =>
+        {
+            Form dlg = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal);
+            if (dlg == null) return;
+            timer.Stop();
+            answer(dlg);
+            dlg.AcceptButton.PerformClick();
+        };
+        timer.Start();
+        Find<Button>(w, button).PerformClick();
+        timer.Dispose();
+        for (int i = 0; i < 20; i++) Pump();
+        return Find<TextBox>(w, "CurrentTimeTB").Text + "|" + Find<TextBox>(w, "textBox2").Text;
+    }
+
+    [Fact]
+    public void TheDeviceTimeIsSetThroughThePageAndReadBack()
+    {
+        using (Wizard w = new Wizard(Access()))
+        {
+            w.Show();
+            Pump();
+            string shown = PressAndAnswer(w, "b3SetDeviceTime", dlg => dlg.Controls.OfType<DateTimePicker>().Single().Value = new DateTime(2031, 5, 6, 7, 8, 9));
+            byte[] data = new byte[32];
+            int size = 0;
+            m_drive.SendGeneric(0, 24, 1, 0, ref data, ref size);
+            DateTime drive = new DateTime(1970, 1, 1).AddSeconds(BitConverter.ToUInt32(data, 20));
+            Assert.InRange((drive - new DateTime(2031, 5, 6, 7, 8, 9)).TotalSeconds, 0, 5);
+            Assert.StartsWith("2031-05-06 07:08", shown);
+        }
+    }
+
+    [Fact]
+    public void AChosenTimeZoneBecomesTheDrivesActiveZone()
+    {
+        using (Wizard w = new Wizard(Access()))
+        {
+            w.Show();
+            Pump();
+            string shown = PressAndAnswer(w, "b1SetTimeZoneButton", dlg => dlg.Controls.OfType<ComboBox>().Single().SelectedIndex = 2);
+            byte[] data = new byte[4];
+            int size = 0;
+            m_drive.SendGeneric(0, 24, 0, 10, ref data, ref size);
+            Assert.Equal(2, BitConverter.ToInt16(data, 0));
+            Assert.EndsWith("|UTC+01:00 Central Europe", shown);
+        }
+    }
+
+    [Fact]
+    public void TheBrowserOffersTheThree755WizardsOnTheDrive()
+    {
+        string dir = Path.Combine(Path.GetTempPath(), "pf755host") + Path.DirectorySeparatorChar;
+        Directory.CreateDirectory(dir);
+        File.Copy(typeof(Microsoft.VisualBasic.Interaction).Assembly.Location, dir + "DriveExplorer Lite.exe", true);
+        using (RegistryKey rk = Registry.LocalMachine.CreateSubKey(@"Software\Fenlevio Automation\DriveExplorer Lite"))
+            rk.SetValue("InstallPath", dir);
+        DeviceAccess da = Access();
+        BrowserForm browser = new BrowserForm(ref da);
+        browser.SetDeviceAsReadOnly(false);
+        browser.SetClientLevel((int)(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2));
+        CompatibleWizardCollection list = new CompatibleWizardCollection();
+        browser.GetCompatibleWizards(1, ref list);
+        string[] classes = list.Cast<CompatibleWizard>().Select(x => x.Class).ToArray();
+        Assert.Contains(typeof(Wizard).FullName, classes);
+        Assert.Contains(typeof(PF755ProfileWizard.PF755_ProfileWizard).FullName, classes);
+        Assert.Contains(typeof(PF755_PCAMWizard.PF755_PCAMWizard).FullName, classes);
+    }
+}

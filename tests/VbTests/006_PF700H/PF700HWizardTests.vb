@@ -1,0 +1,54 @@
+Imports DriveStub
+Imports RADrvAPIDE
+Imports ZenmeTro
+Imports PF700HStartupWizard
+
+''' <summary>The PF700H start-up wizard (006) on its stand-in drive.</summary>
+Public Class PF700HWizardTests
+    Private ReadOnly m_Drive As Drive
+
+    Public Sub New()
+        Drive.Clear()
+        m_Drive = Drive.Load("pf700h")
+    End Sub
+
+    Private Function Open() As PF700HStartupWizard.PF700HStartupWizard
+        Dim w As New PF700HStartupWizard.PF700HStartupWizard(New DeviceAccessDE(0, eClientApp.OEM))
+        w.Show()
+        Application.DoEvents()
+        Return w
+    End Function
+
+    Private Function Value(ByVal number As Integer) As Integer
+        m_Drive.Read(number, Value)
+    End Function
+
+    <Fact>
+    Public Sub MotorDataEntryIsWrittenOnFinish()
+        Using w = Open()
+            WizardUi.Enter(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox"), 400.0.ToString("F1"))
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(4000, Value(41))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MotorDataEntryAboveTheDriveRatingIsRefused()
+        Using w = Open(), closer As New ModalCloser()
+            WizardUi.Enter(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox"), 500.0.ToString("F1"))
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(1, closer.Texts.Count)
+            Assert.Equal(4600, Value(41))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ResetPageRestoresTheDriveDefaults()
+        m_Drive.Write(41, 4000)
+        Using w = Open(), closer As New ModalCloser("Yes")
+            WizardUi.Press(w, "Reset to Defaults")
+            Assert.Equal(4600, Value(41))
+            Assert.Equal(128, Value(209) And 128)
+        End Using
+    End Sub
+End Class

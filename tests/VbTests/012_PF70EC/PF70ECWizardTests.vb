@@ -1,0 +1,51 @@
+Imports DriveStub
+Imports RADrvAPIDE
+Imports SylaTec
+Imports ZenmeTro
+Imports PF70ECStartupWizard
+
+''' <summary>The PF70EC start-up wizard (012) on its stand-in drive.</summary>
+Public Class PF70ECWizardTests
+    Private ReadOnly m_Drive As Drive
+
+    Public Sub New()
+        Drive.Clear()
+        m_Drive = Drive.Load("pf70ec")
+    End Sub
+
+    Private Function Open() As PF70ECStartupWizard.PF70ECStartupWizard
+        Dim w As New PF70ECStartupWizard.PF70ECStartupWizard(New DeviceAccessDE(0, eClientApp.OEM))
+        w.Show()
+        Application.DoEvents()
+        Return w
+    End Function
+
+    Private Function Value(ByVal number As Integer) As Integer
+        m_Drive.Read(number, Value)
+    End Function
+
+    <Fact>
+    Public Sub EncoderChosenInVectorModeIsWrittenOnFinish()
+        Using w = Open()
+            Dim mode As ParameterComboBox = WizardUi.Show(Of PF70_PF70EC_MotorControl_Page)(w, "motorcontrolComboBox")
+            mode.SelectedEnum = 4
+            CType(mode.Parent.Controls.Find("encoderComboBox", True)(0), ComboBox).SelectedIndex = 0
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(4, Value(53))
+            Assert.Equal(3, Value(80))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(2, True)>
+    <InlineData(1, False)>
+    Public Sub EncoderRowsShowOnlyFromRevisionTwo(ByVal revision As Integer, ByVal shown As Boolean)
+        m_Drive.MajorRev = revision
+        Using w = Open()
+            Dim regulation As Control = WizardUi.Show(Of PF70_PF70EC_MotorControl_Page)(w, "regulationComboBox")
+            For Each name As String In {"regulationComboBox", "motorfeedbackComboBox", "encoderPPRTextBox", "encoderComboBox"}
+                Assert.Equal(shown, regulation.Parent.Controls.Find(name, False)(0).Visible)
+            Next
+        End Using
+    End Sub
+End Class

@@ -1,0 +1,98 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports DriveStub
+Imports RADrvAPIDE
+Imports SafeSpeedMonitorStartupWizard
+
+' The test assembly stands in for the host executable that the wizard browser checks (version 6.0 or later).
+<Assembly: System.Reflection.AssemblyFileVersion("6.0.0.0")>
+
+''' <summary>The safe speed monitor wizard (029 with 015's welcome page) on its stand-in safety monitor.</summary>
+Public Class SafeSpeedMonitorWizardTests
+    Private Const WizardClass As String = "SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard"
+    Private ReadOnly m_Drive As Drive
+
+    Public Sub New()
+        Drive.Clear()
+        m_Drive = Drive.Load("SafeSpeedMonitor")
+    End Sub
+
+    Private Function Open() As SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard
+        Dim w As New SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard(New DeviceAccessDE(0, ZenmeTro.eClientApp.DriveExplorer))
+        w.Show()
+        Application.DoEvents()
+        Return w
+    End Function
+
+    Private Function Value(ByVal number As Integer) As Integer
+        m_Drive.Read(number, Value)
+    End Function
+
+    <Fact>
+    Public Sub BrowserListsAndLaunchesTheWizardForTheSafetyMonitor()
+        ' What the host's installer leaves: its executable in the install folder the registry names.
+        Dim dir As String = Path.Combine(Path.GetTempPath(), "host029") & Path.DirectorySeparatorChar
+        Directory.CreateDirectory(dir)
+        File.Copy(GetType(SafeSpeedMonitorWizardTests).Assembly.Location, dir & "DriveExplorer Lite.exe", True)
+        Registry.LocalMachine.CreateSubKey("Software\Fenlevio Automation\DriveExplorer Lite").SetValue("InstallPath", dir)
+
+        Dim browser As New GalroLia.CoWizardBrowseDriveExplorer()
+        Dim list As String = Nothing, ret As Integer
+        Assert.Equal(0, browser.GetListOfWizards(0, 3, False, list))
+        Assert.Contains(WizardClass, list)
+        Using closer As New ModalCloser("Run")
+            Assert.Equal(0, browser.LaunchWizard(0, GetType(SafeSpeedMonitor_Safety_Mode_Page).Assembly.Location, WizardClass, False, ret))
+            Assert.Contains(closer.Texts, Function(t) t.StartsWith("Safe Speed Monitor Startup Wizard"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SafetyModeChoiceReachesTheDriveOnFinish()
+        Using w = Open()
+            WizardUi.Show(Of SafeSpeedMonitor_Safety_Mode_Page)(w, "StopType_SLS").Checked = True
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(3, Value(21))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(True, False)>
+    <InlineData(False, True)>
+    Public Sub FinishIsShownOnlyForAnOfflineDevice(ByVal online As Boolean, ByVal shown As Boolean)
+        m_Drive.Online = online
+        Using w = Open()
+            Assert.Equal(shown, FindButton(w, "Finish").Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PendingChangesPageUnlocksAndLocksOnlyWithTheRightPassword()
+        m_Drive.Online = True
+        Using w = Open(), closer As New ModalCloser()
+            Dim password = WizardUi.Show(Of SafeSpeedMonitor_Pending_Changes_Page)(w, "passwordTextBox")
+            password.Text = "1111"
+            WaitFor(Function() FindButton(w, "Unlock").Enabled)
+            WizardUi.Press(w, "Unlock")
+            Assert.Equal(1, Value(5))
+            Assert.Contains("Error", closer.Texts)
+            password.Text = "1234"
+            WizardUi.Press(w, "Unlock")
+            Assert.Equal(0, Value(5))
+            WaitFor(Function() FindButton(w, "Lock").Enabled)
+            WizardUi.Press(w, "Lock")
+            Assert.Equal(1, Value(5))
+        End Using
+    End Sub
+
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While Not condition() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    Private Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
+        Return c.Controls.Cast(Of Control)().Select(Function(x) If(TypeOf x Is Button AndAlso x.Text.Replace("&", "") = text, DirectCast(x, Button), FindButton(x, text))).FirstOrDefault(Function(b) b IsNot Nothing)
+    End Function
+End Class
