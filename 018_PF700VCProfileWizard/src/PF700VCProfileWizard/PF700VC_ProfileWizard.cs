@@ -20,11 +20,12 @@ namespace PF700VCProfileWizard
     /// changes at 19 and the monitor at 20 only when online. GetPage(18) and the step page index
     /// math depend on this order.
     /// </summary>
-    [WizardType(WizardTypes.Profile)]
+    [WizardType(WizardTypes.Application)]
     [WizardDescTip("PF700VCProfileWizard.Properties.Resources", typeof(PF700VC_ProfileWizard))]
     [SupportedClientVersion("5.02,-1,-1,2.00")]
     [SupportedProtocols(ProtocolFlags.Serial | ProtocolFlags.TCPIP)]
-    [SupportedClientLevels(ClientLevelFlags.Modify | ClientLevelFlags.ViewOnly)]
+    [SupportedClientLevels(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2)]
+    [CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_OFF_LINE, AccessModes.READ_WRITE, "19:1.0")]
 
     public class PF700VC_ProfileWizard : TreeWizardForm
     {
@@ -32,11 +33,11 @@ namespace PF700VCProfileWizard
         public AllStepsInformation StepsInformation = null;
         public string WizardDescription
         {
-            get { return PF700VCProfileWizard.Properties.Resources.WizardDescription; }
+            get { return My.Resources.Resources.WizardDescription; }
         }
         public string WizardToolTips
         {
-            get { return PF700VCProfileWizard.Properties.Resources.WizardToolTips; }
+            get { return My.Resources.Resources.WizardToolTips; }
         }
         // graphical representation of our profile.  
         //   (This form will be used to edit StepsInformation, which drives what's shown in this graph.)
@@ -46,7 +47,7 @@ namespace PF700VCProfileWizard
         {
             try
             {
-                Text = PF700VCProfileWizard.Properties.Resources.TreeWizardTitle;               // title bar text
+                Text = My.Resources.Resources.TreeWizardTitle;               // title bar text
 
                 AddPage(new PF700VC_Welcome_Page());
                 AddPage(new PF700VC_HomeCommon_Page());
@@ -98,22 +99,22 @@ namespace PF700VCProfileWizard
                 StepsGraph.Dock = DockStyle.Fill;
                 StepsGraph.StepChangeEvent += StepsGraph_StepChangeEvent;
 
-                StepsGraph.Y_AxisTitle = Properties.Resources.Velocity;
+                StepsGraph.Y_AxisTitle = My.Resources.Resources.Velocity;
 
                 // add column widths to subtract from width of graph.
                 Label tempLab = new Label();
                 // These two label lines become rows 0 and 1; the EditControl calls with row
                 // indices 0 and 1 depend on this order.
-                StepsGraph.AddLineOfControls(typeof(Label), Properties.Resources.StepType, tempLab.PreferredHeight);
-                StepsGraph.AddLineOfControls(typeof(Label), Properties.Resources.Transition, tempLab.PreferredHeight);
+                StepsGraph.AddLineOfControls(typeof(Label), My.Resources.Resources.StepType, tempLab.PreferredHeight);
+                StepsGraph.AddLineOfControls(typeof(Label), My.Resources.Resources.Transition, tempLab.PreferredHeight);
 
                 // get rid of action step clone column at far left.
                 StepsGraph.ActionStepTitle = "";
 
                 StepsGraph.EditControl(-1, 0, "TextAlign", System.Reflection.BindingFlags.SetProperty,
-                                               ContentAlignment.MiddleCenter);
+                                               new object[] { ContentAlignment.MiddleCenter });
                 StepsGraph.EditControl(-1, 1, "TextAlign", System.Reflection.BindingFlags.SetProperty,
-                                               ContentAlignment.MiddleCenter);
+                                               new object[] { ContentAlignment.MiddleCenter });
 
                 // Build Form
                 base.OnLoad(e);
@@ -125,12 +126,12 @@ namespace PF700VCProfileWizard
                 {
                     // The column width is the widest of all transition texts, each formatted with
                     // its longest likely argument, so no transition text is clipped.
-                    width = (int)Math.Max(width, g.MeasureString(string.Format(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraphTrans_Time_Blend,
+                    width = (int)Math.Max(width, g.MeasureString(string.Format(My.Resources.PF700VC_Step_Page2.StepGraphTrans_Time_Blend,
                                                                                 GetCachedParameter(portNumber, 724).piEng.strEngMaxValue),
                                                                    Font).Width);
 
-                    width = (int)Math.Max(width, g.MeasureString(string.Format(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraphTrans_DigIn, (6).ToString()), Font).Width);
-                    width = (int)Math.Max(width, g.MeasureString(string.Format(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraphTrans_EncAbs_IncBlend, GetCachedParameter(portNumber, 724).piEng.strEngMinValue),
+                    width = (int)Math.Max(width, g.MeasureString(string.Format(My.Resources.PF700VC_Step_Page2.StepGraphTrans_DigIn, (6).ToString()), Font).Width);
+                    width = (int)Math.Max(width, g.MeasureString(string.Format(My.Resources.PF700VC_Step_Page2.StepGraphTrans_EncAbs_IncBlend, GetCachedParameter(portNumber, 724).piEng.strEngMinValue),
                                                                    Font).Width);
 
                     int lastParamNumber;
@@ -139,12 +140,12 @@ namespace PF700VCProfileWizard
                     if (DeviceAccessObj.GetLastParameterNumber(portNumber, out lastParamNumber) != 0)
                         lastParamNumber = 877;
 
-                    width = (int)Math.Max(width, g.MeasureString(string.Format(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraphTrans_ParamLevel, lastParamNumber, ">",
+                    width = (int)Math.Max(width, g.MeasureString(string.Format(My.Resources.PF700VC_Step_Page2.StepGraphTrans_ParamLevel, lastParamNumber, ">",
                                                                    GetCachedParameter(portNumber, 725).piEng.strEngMinValue),
                                                                    Font).Width);
 
-                    width = (int)Math.Max(width, g.MeasureString(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraphTrans_End, Font).Width);
-                    width = (int)Math.Max(width, g.MeasureString(PF700VCProfileWizard.PF700VC_StepPage.PF700VC_Step_Page2.StepGraph_EndHoldPos, Font).Width);
+                    width = (int)Math.Max(width, g.MeasureString(My.Resources.PF700VC_Step_Page2.StepGraphTrans_End, Font).Width);
+                    width = (int)Math.Max(width, g.MeasureString(My.Resources.PF700VC_Step_Page2.StepGraph_EndHoldPos, Font).Width);
                 }
                 finally
                 {
@@ -325,9 +326,9 @@ namespace PF700VCProfileWizard
             // set 'excluded' step text format to center so things don't get
             // messed up when it is converted to a graph step.
             StepsGraph.EditControl(-1, 0, "TextAlign", System.Reflection.BindingFlags.SetProperty,
-                                           ContentAlignment.MiddleCenter);
+                                           new object[] { ContentAlignment.MiddleCenter });
             StepsGraph.EditControl(-1, 1, "TextAlign", System.Reflection.BindingFlags.SetProperty,
-                                           ContentAlignment.MiddleCenter);
+                                           new object[] { ContentAlignment.MiddleCenter });
         }
     }
 }

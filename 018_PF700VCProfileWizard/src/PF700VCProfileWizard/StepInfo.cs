@@ -93,14 +93,14 @@ namespace PF700VCProfileWizard
             int i;
             for (i = 0; i <= 7; i++)
             {
-                m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, FirstStepFirstParam + i + StepParamSeperation * (m_nStepNum - 1), ParameterType.ParameterType_Value)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
+                m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, FirstStepFirstParam + i + StepParamSeperation * (m_nStepNum - 1), ParameterType.RealParameter)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
 
             }
 
-            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 413, ParameterType.ParameterType_Value)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
-            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 708, ParameterType.ParameterType_Value)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
+            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 413, ParameterType.RealParameter)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
+            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 708, ParameterType.RealParameter)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
 
-            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 79, ParameterType.ParameterType_Value)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
+            m_Wizard.GetCachedParameter(new ParameterID(m_Wizard.PortNumber, 79, ParameterType.RealParameter)).ParameterValue_IDChangeEvent += new ParameterValue_IDChangeEventHandler(CP_StepValChangeEvent);
 
             m_IntraStepVelocity = new List<List<PointF>>();
             m_IntraStepPosition = new List<List<PointF>>();
@@ -802,7 +802,7 @@ namespace PF700VCProfileWizard
                     return m_DwellParamInfo;
 
                 m_DwellParam = param;
-                m_Wizard.DeviceAccessObj.GetFullParameterDescription(new ParameterID(m_Wizard.PortNumber, m_DwellParam, ParameterType.ParameterType_Value), out m_DwellParamInfo);
+                m_Wizard.DeviceAccessObj.GetFullParameterDescription(new ParameterID(m_Wizard.PortNumber, m_DwellParam, ParameterType.RealParameter), out m_DwellParamInfo);
 
                 return m_DwellParamInfo;
             }

@@ -548,7 +548,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
                 if (e.InternalValue != (int)FeedbackSelectEnums.Encoder && e.InternalValue != (int)FeedbackSelectEnums.SlipComp && FeedbackSelectComboBox.Enabled == true)
                 {
                     string sSlipComp;
-                    DeviceAccessObj.GetEnumText(new ParameterID(this.portNumber, 53, ParameterType.Enum), 4, out sSlipComp);
+                    DeviceAccessObj.GetEnumText(new ParameterID(this.portNumber, 53, ParameterType.RealParameter), 4, out sSlipComp);
 
                     string sCurr2Sim;
                     DeviceAccessObj.GetEnumText(FeedbackSelectComboBox.ParameterID, (int)FeedbackSelectEnums.SlipComp, out sCurr2Sim);
@@ -1128,7 +1128,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.HomingRadioButton, "HomingRadioButton");
             this.HomingRadioButton.KeepFocusWhenInvalid = false;
             this.HomingRadioButton.Name = "HomingRadioButton";
-            this.HomingRadioButton.ParameterID = new ZenmeTro.ParameterID(0, 259, ZenmeTro.ParameterType.Enum);
+            this.HomingRadioButton.ParameterID = new ZenmeTro.ParameterID(0, 259, ParameterType.RealParameter);
             this.HomingRadioButton.ParameterNumber = 259;
             // 
             // FeedbackSelectComboBox
@@ -1140,7 +1140,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.FeedbackSelectComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.FeedbackSelectComboBox, "FeedbackSelectComboBox");
             this.FeedbackSelectComboBox.Name = "FeedbackSelectComboBox";
-            this.FeedbackSelectComboBox.ParameterID = new ZenmeTro.ParameterID(0, 80, ZenmeTro.ParameterType.Enum);
+            this.FeedbackSelectComboBox.ParameterID = new ZenmeTro.ParameterID(0, 80, ParameterType.RealParameter);
             this.FeedbackSelectComboBox.ParameterNumber = 80;
             this.FeedbackSelectComboBox.PortNumber = 0;
             this.FeedbackSelectComboBox.SelectedEnum = -1;
@@ -1164,7 +1164,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.EncoderZChanComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.EncoderZChanComboBox, "EncoderZChanComboBox");
             this.EncoderZChanComboBox.Name = "EncoderZChanComboBox";
-            this.EncoderZChanComboBox.ParameterID = new ZenmeTro.ParameterID(0, 423, ZenmeTro.ParameterType.Enum);
+            this.EncoderZChanComboBox.ParameterID = new ZenmeTro.ParameterID(0, 423, ParameterType.RealParameter);
             this.EncoderZChanComboBox.ParameterNumber = 423;
             this.EncoderZChanComboBox.PortNumber = 0;
             this.EncoderZChanComboBox.SelectedEnum = -1;
@@ -1175,7 +1175,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.FindHomeSpeedTextBox, "FindHomeSpeedTextBox");
             this.FindHomeSpeedTextBox.Name = "FindHomeSpeedTextBox";
             this.FindHomeSpeedTextBox.OverrideParameterBounds = false;
-            this.FindHomeSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 713, ZenmeTro.ParameterType.Enum);
+            this.FindHomeSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 713, ParameterType.RealParameter);
             this.FindHomeSpeedTextBox.ParameterNumber = 713;
             this.FindHomeSpeedTextBox.PortNumber = 0;
             this.FindHomeSpeedTextBox.UserEngMaxValue = "0";
@@ -1204,7 +1204,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.FindHomeRampTextBox, "FindHomeRampTextBox");
             this.FindHomeRampTextBox.Name = "FindHomeRampTextBox";
             this.FindHomeRampTextBox.OverrideParameterBounds = false;
-            this.FindHomeRampTextBox.ParameterID = new ZenmeTro.ParameterID(0, 714, ZenmeTro.ParameterType.Enum);
+            this.FindHomeRampTextBox.ParameterID = new ZenmeTro.ParameterID(0, 714, ParameterType.RealParameter);
             this.FindHomeRampTextBox.ParameterNumber = 714;
             this.FindHomeRampTextBox.PortNumber = 0;
             this.FindHomeRampTextBox.UserEngMaxValue = "0";
@@ -1247,7 +1247,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn1ComboBox.HideReserved = true;
             this.DigitalIn1ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn1ComboBox.Name = "DigitalIn1ComboBox";
-            this.DigitalIn1ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 361, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn1ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 361, ParameterType.RealParameter);
             this.DigitalIn1ComboBox.ParameterNumber = 361;
             this.DigitalIn1ComboBox.PortNumber = 0;
             this.DigitalIn1ComboBox.SelectedEnum = -1;
@@ -1285,7 +1285,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn2ComboBox.HideReserved = true;
             this.DigitalIn2ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn2ComboBox.Name = "DigitalIn2ComboBox";
-            this.DigitalIn2ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 362, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn2ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 362, ParameterType.RealParameter);
             this.DigitalIn2ComboBox.ParameterNumber = 362;
             this.DigitalIn2ComboBox.PortNumber = 0;
             this.DigitalIn2ComboBox.SelectedEnum = -1;
@@ -1300,7 +1300,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn3ComboBox.HideReserved = true;
             this.DigitalIn3ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn3ComboBox.Name = "DigitalIn3ComboBox";
-            this.DigitalIn3ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 363, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn3ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 363, ParameterType.RealParameter);
             this.DigitalIn3ComboBox.ParameterNumber = 363;
             this.DigitalIn3ComboBox.PortNumber = 0;
             this.DigitalIn3ComboBox.SelectedEnum = -1;
@@ -1315,7 +1315,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn4ComboBox.HideReserved = true;
             this.DigitalIn4ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn4ComboBox.Name = "DigitalIn4ComboBox";
-            this.DigitalIn4ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 364, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn4ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 364, ParameterType.RealParameter);
             this.DigitalIn4ComboBox.ParameterNumber = 364;
             this.DigitalIn4ComboBox.PortNumber = 0;
             this.DigitalIn4ComboBox.SelectedEnum = -1;
@@ -1330,7 +1330,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn5ComboBox.HideReserved = true;
             this.DigitalIn5ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn5ComboBox.Name = "DigitalIn5ComboBox";
-            this.DigitalIn5ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 365, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn5ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 365, ParameterType.RealParameter);
             this.DigitalIn5ComboBox.ParameterNumber = 365;
             this.DigitalIn5ComboBox.PortNumber = 0;
             this.DigitalIn5ComboBox.SelectedEnum = -1;
@@ -1345,7 +1345,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalIn6ComboBox.HideReserved = true;
             this.DigitalIn6ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalIn6ComboBox.Name = "DigitalIn6ComboBox";
-            this.DigitalIn6ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 366, ZenmeTro.ParameterType.Enum);
+            this.DigitalIn6ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 366, ParameterType.RealParameter);
             this.DigitalIn6ComboBox.ParameterNumber = 366;
             this.DigitalIn6ComboBox.PortNumber = 0;
             this.DigitalIn6ComboBox.SelectedEnum = -1;
@@ -1403,7 +1403,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalOut2ComboBox.HideReserved = true;
             this.DigitalOut2ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalOut2ComboBox.Name = "DigitalOut2ComboBox";
-            this.DigitalOut2ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 384, ZenmeTro.ParameterType.Enum);
+            this.DigitalOut2ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 384, ParameterType.RealParameter);
             this.DigitalOut2ComboBox.ParameterNumber = 384;
             this.DigitalOut2ComboBox.PortNumber = 0;
             this.DigitalOut2ComboBox.SelectedEnum = -1;
@@ -1417,7 +1417,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalOut1ComboBox.HideReserved = true;
             this.DigitalOut1ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalOut1ComboBox.Name = "DigitalOut1ComboBox";
-            this.DigitalOut1ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 380, ZenmeTro.ParameterType.Enum);
+            this.DigitalOut1ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 380, ParameterType.RealParameter);
             this.DigitalOut1ComboBox.ParameterNumber = 380;
             this.DigitalOut1ComboBox.PortNumber = 0;
             this.DigitalOut1ComboBox.SelectedEnum = -1;
@@ -1431,7 +1431,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DigitalOut3ComboBox.HideReserved = true;
             this.DigitalOut3ComboBox.KeepFocusWhenInvalid = false;
             this.DigitalOut3ComboBox.Name = "DigitalOut3ComboBox";
-            this.DigitalOut3ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 388, ZenmeTro.ParameterType.Enum);
+            this.DigitalOut3ComboBox.ParameterID = new ZenmeTro.ParameterID(0, 388, ParameterType.RealParameter);
             this.DigitalOut3ComboBox.ParameterNumber = 388;
             this.DigitalOut3ComboBox.PortNumber = 0;
             this.DigitalOut3ComboBox.SelectedEnum = -1;
@@ -1483,7 +1483,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.BusRegModeAComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.BusRegModeAComboBox, "BusRegModeAComboBox");
             this.BusRegModeAComboBox.Name = "BusRegModeAComboBox";
-            this.BusRegModeAComboBox.ParameterID = new ZenmeTro.ParameterID(0, 161, ZenmeTro.ParameterType.Enum);
+            this.BusRegModeAComboBox.ParameterID = new ZenmeTro.ParameterID(0, 161, ParameterType.RealParameter);
             this.BusRegModeAComboBox.ParameterNumber = 161;
             this.BusRegModeAComboBox.PortNumber = 0;
             this.BusRegModeAComboBox.SelectedEnum = -1;
@@ -1503,7 +1503,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             this.DBResTypeComboBox.KeepFocusWhenInvalid = false;
             resources.ApplyResources(this.DBResTypeComboBox, "DBResTypeComboBox");
             this.DBResTypeComboBox.Name = "DBResTypeComboBox";
-            this.DBResTypeComboBox.ParameterID = new ZenmeTro.ParameterID(0, 163, ZenmeTro.ParameterType.Enum);
+            this.DBResTypeComboBox.ParameterID = new ZenmeTro.ParameterID(0, 163, ParameterType.RealParameter);
             this.DBResTypeComboBox.ParameterNumber = 163;
             this.DBResTypeComboBox.PortNumber = 0;
             this.DBResTypeComboBox.SelectedEnum = -1;
@@ -1520,7 +1520,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.RegenPwrLmtTextBox, "RegenPwrLmtTextBox");
             this.RegenPwrLmtTextBox.Name = "RegenPwrLmtTextBox";
             this.RegenPwrLmtTextBox.OverrideParameterBounds = false;
-            this.RegenPwrLmtTextBox.ParameterID = new ZenmeTro.ParameterID(0, 153, ZenmeTro.ParameterType.Enum);
+            this.RegenPwrLmtTextBox.ParameterID = new ZenmeTro.ParameterID(0, 153, ParameterType.RealParameter);
             this.RegenPwrLmtTextBox.ParameterNumber = 153;
             this.RegenPwrLmtTextBox.PortNumber = 0;
             this.RegenPwrLmtTextBox.UserEngMaxValue = "0";
@@ -1539,7 +1539,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.NegTorqLmtTextBox, "NegTorqLmtTextBox");
             this.NegTorqLmtTextBox.Name = "NegTorqLmtTextBox";
             this.NegTorqLmtTextBox.OverrideParameterBounds = false;
-            this.NegTorqLmtTextBox.ParameterID = new ZenmeTro.ParameterID(0, 437, ZenmeTro.ParameterType.Enum);
+            this.NegTorqLmtTextBox.ParameterID = new ZenmeTro.ParameterID(0, 437, ParameterType.RealParameter);
             this.NegTorqLmtTextBox.ParameterNumber = 437;
             this.NegTorqLmtTextBox.PortNumber = 0;
             this.NegTorqLmtTextBox.UserEngMaxValue = "0";
@@ -1558,7 +1558,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.EncPPRTextBox, "EncPPRTextBox");
             this.EncPPRTextBox.Name = "EncPPRTextBox";
             this.EncPPRTextBox.OverrideParameterBounds = false;
-            this.EncPPRTextBox.ParameterID = new ZenmeTro.ParameterID(0, 413, ZenmeTro.ParameterType.Enum);
+            this.EncPPRTextBox.ParameterID = new ZenmeTro.ParameterID(0, 413, ParameterType.RealParameter);
             this.EncPPRTextBox.ParameterNumber = 413;
             this.EncPPRTextBox.PortNumber = 0;
             this.EncPPRTextBox.UserEngMaxValue = "0";
@@ -1577,7 +1577,7 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
             resources.ApplyResources(this.CountPerUnitTextBox, "CountPerUnitTextBox");
             this.CountPerUnitTextBox.Name = "CountPerUnitTextBox";
             this.CountPerUnitTextBox.OverrideParameterBounds = false;
-            this.CountPerUnitTextBox.ParameterID = new ZenmeTro.ParameterID(0, 708, ZenmeTro.ParameterType.Enum);
+            this.CountPerUnitTextBox.ParameterID = new ZenmeTro.ParameterID(0, 708, ParameterType.RealParameter);
             this.CountPerUnitTextBox.ParameterNumber = 708;
             this.CountPerUnitTextBox.PortNumber = 0;
             this.CountPerUnitTextBox.UserEngMaxValue = "0";

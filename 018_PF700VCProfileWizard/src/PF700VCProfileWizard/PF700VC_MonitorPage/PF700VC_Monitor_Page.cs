@@ -32,12 +32,12 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             List<ParameterID> paramList = new List<ParameterID>();
             
             //Add Parameters to List
-            paramList.Add(new ParameterID(portNumber, 700, ParameterType.Monitor));
-            paramList.Add(new ParameterID(portNumber, 701, ParameterType.Monitor));
-            paramList.Add(new ParameterID(portNumber, 25, ParameterType.Monitor));
-            paramList.Add(new ParameterID(portNumber, 210, ParameterType.Monitor));
-            paramList.Add(new ParameterID(portNumber, 211, ParameterType.Monitor));
-            paramList.Add(new ParameterID(portNumber, 212, ParameterType.Monitor));
+            paramList.Add(new ParameterID(portNumber, 700, ParameterType.RealParameter));
+            paramList.Add(new ParameterID(portNumber, 701, ParameterType.RealParameter));
+            paramList.Add(new ParameterID(portNumber, 25, ParameterType.RealParameter));
+            paramList.Add(new ParameterID(portNumber, 210, ParameterType.RealParameter));
+            paramList.Add(new ParameterID(portNumber, 211, ParameterType.RealParameter));
+            paramList.Add(new ParameterID(portNumber, 212, ParameterType.RealParameter));
 
             //Add List of parameters to AcqUpdate
             m_AcqUpdate.Parameters.AddUpdate(paramList);
@@ -286,7 +286,7 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             }            
 
             //Start AcqUpdate
-            m_AcqUpdate.Parameters.StartUpdates(500);
+            m_AcqUpdate.Parameters.StartUpdates(500, UpdatePriority.AtRate);
 
             //Call base class.
             base.OnPageShow();
@@ -399,7 +399,7 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             resources.ApplyResources(UnitsTraveledTextBox, "UnitsTraveledTextBox");
             UnitsTraveledTextBox.Name = "UnitsTraveledTextBox";
             UnitsTraveledTextBox.OverrideParameterBounds = false;
-            UnitsTraveledTextBox.ParameterID = new ParameterID(0, 701, ParameterType.Monitor);
+            UnitsTraveledTextBox.ParameterID = new ParameterID(0, 701, ParameterType.RealParameter);
             UnitsTraveledTextBox.ParameterNumber = 701;
             UnitsTraveledTextBox.PortNumber = 0;
             UnitsTraveledTextBox.ReadOnly = true;
@@ -441,7 +441,7 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             resources.ApplyResources(SpeedFeedbackTextBox, "SpeedFeedbackTextBox");
             SpeedFeedbackTextBox.Name = "SpeedFeedbackTextBox";
             SpeedFeedbackTextBox.OverrideParameterBounds = false;
-            SpeedFeedbackTextBox.ParameterID = new ParameterID(0, 25, ParameterType.Monitor);
+            SpeedFeedbackTextBox.ParameterID = new ParameterID(0, 25, ParameterType.RealParameter);
             SpeedFeedbackTextBox.ParameterNumber = 25;
             SpeedFeedbackTextBox.PortNumber = 0;
             SpeedFeedbackTextBox.ReadOnly = true;

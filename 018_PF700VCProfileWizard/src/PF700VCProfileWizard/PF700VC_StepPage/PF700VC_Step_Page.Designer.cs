@@ -208,7 +208,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             StepTypeComboBox.HideReserved = true;
             StepTypeComboBox.KeepFocusWhenInvalid = false;
             StepTypeComboBox.Name = "StepTypeComboBox";
-            StepTypeComboBox.ParameterID = new ZenmeTro.ParameterID(0, 720, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            StepTypeComboBox.ParameterID = new ZenmeTro.ParameterID(0, 720, ParameterType.RealParameter);
             StepTypeComboBox.ParameterNumber = 720;
             StepTypeComboBox.PortNumber = 0;
             StepTypeComboBox.SelectedEnum = -1;
@@ -262,7 +262,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             NumTimesRepeatTextBox.KeepFocusWhenInvalid = false;
             NumTimesRepeatTextBox.Name = "NumTimesRepeatTextBox";
             NumTimesRepeatTextBox.OverrideParameterBounds = false;
-            NumTimesRepeatTextBox.ParameterID = new ZenmeTro.ParameterID(0, 726, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            NumTimesRepeatTextBox.ParameterID = new ZenmeTro.ParameterID(0, 726, ParameterType.RealParameter);
             NumTimesRepeatTextBox.ParameterNumber = 726;
             NumTimesRepeatTextBox.PortNumber = 0;
             NumTimesRepeatTextBox.UserEngMaxValue = "0";
@@ -289,7 +289,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             NextStepTextBox.KeepFocusWhenInvalid = false;
             NextStepTextBox.Name = "NextStepTextBox";
             NextStepTextBox.OverrideParameterBounds = false;
-            NextStepTextBox.ParameterID = new ZenmeTro.ParameterID(0, 727, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            NextStepTextBox.ParameterID = new ZenmeTro.ParameterID(0, 727, ParameterType.RealParameter);
             NextStepTextBox.ParameterNumber = 727;
             NextStepTextBox.PortNumber = 0;
             NextStepTextBox.UserEngMaxValue = "0";
@@ -316,7 +316,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             AccelTimeTextBox.KeepFocusWhenInvalid = false;
             AccelTimeTextBox.Name = "AccelTimeTextBox";
             AccelTimeTextBox.OverrideParameterBounds = false;
-            AccelTimeTextBox.ParameterID = new ZenmeTro.ParameterID(0, 722, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            AccelTimeTextBox.ParameterID = new ZenmeTro.ParameterID(0, 722, ParameterType.RealParameter);
             AccelTimeTextBox.ParameterNumber = 722;
             AccelTimeTextBox.PortNumber = 0;
             AccelTimeTextBox.UserEngMaxValue = "0";
@@ -343,7 +343,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             DecelTimeTextBox.KeepFocusWhenInvalid = false;
             DecelTimeTextBox.Name = "DecelTimeTextBox";
             DecelTimeTextBox.OverrideParameterBounds = false;
-            DecelTimeTextBox.ParameterID = new ZenmeTro.ParameterID(0, 723, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            DecelTimeTextBox.ParameterID = new ZenmeTro.ParameterID(0, 723, ParameterType.RealParameter);
             DecelTimeTextBox.ParameterNumber = 723;
             DecelTimeTextBox.PortNumber = 0;
             DecelTimeTextBox.UserEngMaxValue = "0";
@@ -385,7 +385,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             StepSpeedTextBox.KeepFocusWhenInvalid = false;
             StepSpeedTextBox.Name = "StepSpeedTextBox";
             StepSpeedTextBox.OverrideParameterBounds = false;
-            StepSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 721, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            StepSpeedTextBox.ParameterID = new ZenmeTro.ParameterID(0, 721, ParameterType.RealParameter);
             StepSpeedTextBox.ParameterNumber = 721;
             StepSpeedTextBox.PortNumber = 0;
             StepSpeedTextBox.UserEngMaxValue = "0";
@@ -420,7 +420,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             ValueParamTextBox.KeepFocusWhenInvalid = false;
             ValueParamTextBox.Name = "ValueParamTextBox";
             ValueParamTextBox.OverrideParameterBounds = false;
-            ValueParamTextBox.ParameterID = new ZenmeTro.ParameterID(0, 724, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            ValueParamTextBox.ParameterID = new ZenmeTro.ParameterID(0, 724, ParameterType.RealParameter);
             ValueParamTextBox.ParameterNumber = 724;
             ValueParamTextBox.PortNumber = 0;
             ValueParamTextBox.UserEngMaxValue = "0";
@@ -482,7 +482,7 @@ namespace PF700VCProfileWizard.PF700VC_StepPage
             DwellTextBox.KeepFocusWhenInvalid = false;
             DwellTextBox.Name = "DwellTextBox";
             DwellTextBox.OverrideParameterBounds = false;
-            DwellTextBox.ParameterID = new ZenmeTro.ParameterID(0, 725, ZenmeTro.ParameterType.THREE_DIGIT_NUM_PARAM);
+            DwellTextBox.ParameterID = new ZenmeTro.ParameterID(0, 725, ParameterType.RealParameter);
             DwellTextBox.ParameterNumber = 725;
             DwellTextBox.PortNumber = 0;
             DwellTextBox.UserEngMaxValue = "0";

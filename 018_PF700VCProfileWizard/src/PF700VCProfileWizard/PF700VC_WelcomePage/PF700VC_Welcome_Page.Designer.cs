@@ -24,7 +24,7 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
 
         private void InitializeComponent()
         {
-            global::System.Resources.ComponentResourceManager resources = new global::System.Resources.ComponentResourceManager(typeof(PF700VC_Welcome_Page));
+            global::System.ComponentModel.ComponentResourceManager resources = new global::System.ComponentModel.ComponentResourceManager(typeof(PF700VC_Welcome_Page));
             this.OnlyVelPic = new System.Windows.Forms.Label();
             this.OnlyVelLabel = new System.Windows.Forms.Label();
             this.LaunchStartupPic = new System.Windows.Forms.Label();
