@@ -115,6 +115,10 @@ namespace DiagramWizard
             }
         }
 
+        /// <summary>Base name of the help file in place of the caller's module name (empty: the module name).</summary>
+        [Category("Help Settings")]
+        public String OverrideHelpFileName { get; set; }
+
         #endregion
 
         #region IExtenderProvider Members
@@ -180,7 +184,7 @@ namespace DiagramWizard
                 StackFrame frame = new StackFrame(2);
                 FileInfo file = new FileInfo(frame.GetMethod().Module.FullyQualifiedName);
 
-                baseHelpFileName = m_HelpFilePath + file.Name.Substring(0, file.Name.Length - file.Extension.Length) + ".chm";
+                baseHelpFileName = m_HelpFilePath + (string.IsNullOrEmpty(OverrideHelpFileName) ? file.Name.Substring(0, file.Name.Length - file.Extension.Length) : OverrideHelpFileName) + ".chm";
 
                 m_BaseHelpFileName[extendee] = baseHelpFileName;
             }

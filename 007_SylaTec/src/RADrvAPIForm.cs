@@ -1100,6 +1100,8 @@ namespace SylaTec
                 case eRADrvDataType.eRADrvBitEnum8_default:
                 case eRADrvDataType.eRADrvBitEnum16:
                 case eRADrvDataType.eRADrvBitEnum32:
+                    bIsNumeric = true; // a bit enum reads as its 0/1 digits, whatever their count
+                    break;
                 case eRADrvDataType.eRADrvCustom:
                 case eRADrvDataType.eRADrvProgRefNoPC:
                 case eRADrvDataType.eRADrvMailbox:
@@ -1182,6 +1184,8 @@ namespace SylaTec
                 case eRADrvDataType.eRADrvBitEnum8_default:
                 case eRADrvDataType.eRADrvBitEnum16:
                 case eRADrvDataType.eRADrvBitEnum32:
+                    bIsNumeric = true; // a bit enum reads as its 0/1 digits, whatever their count
+                    break;
                 case eRADrvDataType.eRADrvCustom:
                 case eRADrvDataType.eRADrvProgRefNoPC:
                 case eRADrvDataType.eRADrvMailbox:

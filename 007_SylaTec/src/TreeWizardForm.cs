@@ -46,6 +46,10 @@ namespace SylaTec
 
         protected override void Dispose(bool disposing)
         {
+            // The wizard going away leaves its page, as after a cancel: the page stops its pollers and drive control.
+            if (disposing && m_CurrentPage != null)
+                m_CurrentPage.OnPageUnshow();
+            m_CurrentPage = null;
             if (disposing && components != null)
                 components.Dispose();
             base.Dispose(disposing);

@@ -1085,9 +1085,9 @@ Public Class UploadThread
 
 
         'Get general information for each parameter
-        pIdParameterType = (ParameterType.Param)
+        pIdParameterType = (ParameterType.RealParameter)
         If isVirtual Then
-            pIdParameterType = (ParameterType.DevPtr)
+            pIdParameterType = (ParameterType.VirtualParameter)
         End If
 
         For paramNum = 1 To numOfComponents
@@ -1477,9 +1477,9 @@ Public Class UploadThread
 
 
         'Get general information for each parameter
-        pIdParameterType = (ParameterType.Diagnostic)
+        pIdParameterType = (ParameterType.RealDiagnostic)
         If isVirtual Then
-            pIdParameterType = (ParameterType.HostDiagnostic)
+            pIdParameterType = (ParameterType.VirtualDiagnostic)
         End If
         paramInfo = New structFullParameterInfo
 

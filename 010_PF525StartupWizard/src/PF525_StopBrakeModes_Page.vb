@@ -1,43 +1,15 @@
 ''' <summary>
-''' Stop mode, DC brake time and level, and the dynamic brake resistor. The DC brake settings apply
-''' only to the DC brake stop modes.
+''' The PF40P stop/brake page (016) on the PF525's parameters: stop mode P45, DC brake time and level
+''' P434/P435, dynamic brake resistor P437.
 ''' </summary>
 Public Class PF525_StopBrakeModes_Page
+    Inherits PF40P_StopBrakeModes_Page
 
     Public Sub New(ByVal parent As TreeWizardForm)
-        InitializeComponent()
-        portNumber = CType(parent, RADrvAPIForm).PortNumber
-        stopmodeComboBox.PortNumber = portNumber
-        dcbraketimeTextBox.PortNumber = portNumber
-        dcbrakelevelTextBox.PortNumber = portNumber
-        dbresistortypeComboBox.PortNumber = portNumber
-    End Sub
-
-    Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
-        If Me.DesignMode Then
-            MyBase.OnLoad(e)
-            Exit Sub
-        End If
-
-        Wizard.WizardToolTip.SetToolTip(stopmodeLabel, "[P45 - " & Wizard.GetCachedParameter(portNumber, 45).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dcbraketimeLabel, "[P434 - " & Wizard.GetCachedParameter(portNumber, 434).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dcbrakelevelLabel, "[P435 - " & Wizard.GetCachedParameter(portNumber, 435).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dbresistortypeLabel, "[P437 - " & Wizard.GetCachedParameter(portNumber, 437).pi.strName & "]")
-        Dirty = False
-        MyBase.OnLoad(e)
-    End Sub
-
-    Public Overrides Sub InitializePageParameters()
-        MyBase.InitializePageParameters()
-        StopModeChoice()
-    End Sub
-
-    ' Stop modes 2, 3, 6 and 7 (DC Brake and DC BrakeAuto, with or without clearing faults) brake with DC.
-    Protected Sub StopModeChoice() Handles stopmodeComboBox.SelectedIndexChanged
-        Dim dcBrake As Boolean = (stopmodeComboBox.SelectedEnum Mod 4) >= 2
-        dcbraketimeTextBox.Enabled = dcBrake
-        dcbraketimeLabel.Enabled = dcBrake
-        dcbrakelevelTextBox.Enabled = dcBrake
-        dcbrakelevelLabel.Enabled = dcBrake
+        MyBase.New(parent)
+        stopmodeComboBox.ParameterNumber = 45
+        dcbraketimeTextBox.ParameterNumber = 434
+        dcbrakelevelTextBox.ParameterNumber = 435
+        dbresistortypeComboBox.ParameterNumber = 437
     End Sub
 End Class

@@ -7,7 +7,6 @@ using System.Runtime.InteropServices;
 using System.Security.Permissions;
 
 using System.Windows.Forms;
-using RADrive;
 
 #endregion "Using Directives"
 
@@ -101,8 +100,11 @@ namespace Kinetix3_Configuration_Wizard
             // header.
             base.OnCreateControl();
 
-            // Create the NativeWindow object to disable column resize
-            hdrCtrl = new HeaderControl(this);
+            // Create the NativeWindow object to disable column resize (the header stays resizable where user32 is missing)
+            try { hdrCtrl = new HeaderControl(this); } catch (DllNotFoundException) { }
+            // Mono draws the list's own item area over its child controls: the editors sit on the parent, over the list
+            Parent.Controls.Add(m_textBox);
+            Parent.Controls.Add(m_comboBox);
         }
 
         /// <summary>
@@ -210,7 +212,7 @@ namespace Kinetix3_Configuration_Wizard
             // The editor sits over the value cell, using the row's Y and the value column's X.
             // Width comes from the header and height from the parameter cell.
             subItemBounds = m_lvItem.SubItems[2].Bounds;
-            textBoxLoc = new Point(subItemBounds.X, m_lvItem.Bounds.Y);
+            textBoxLoc = new Point(Left + subItemBounds.X, Top + m_lvItem.Bounds.Y);
             m_textBox.Width = valueHeader.Width;
             m_textBox.Height = m_lvItem.SubItems[1].Bounds.Height;
             m_textBox.Location = textBoxLoc;
@@ -339,7 +341,7 @@ namespace Kinetix3_Configuration_Wizard
             List<String> enumList;
 
             subItemBounds = m_lvItem.SubItems[2].Bounds;
-            comboBoxLoc = new Point(subItemBounds.X, m_lvItem.Bounds.Y);
+            comboBoxLoc = new Point(Left + subItemBounds.X, Top + m_lvItem.Bounds.Y);
             // Items are cleared because the same combo box is reused for every enum parameter.
             m_comboBox.Items.Clear();
             m_comboBox.Width = valueHeader.Width;
@@ -411,7 +413,7 @@ namespace Kinetix3_Configuration_Wizard
                 HiddenControls();
                 return;
             }
-            else if (m_lvItem.K3Param.AccessCtrlType == K3AccessControl.ReadOnly)
+            else if (m_lvItem.K3Param.AccessCtrlType == ParamAccessType.ReadOnly)
             {
                 HiddenControls();
                 return;

@@ -41,7 +41,7 @@ namespace Kinetix3_Configuration_Wizard
         {
             if (m.Msg == WM_CHAR)
             {
-                if (m_textBoxType == K3TextBoxType.NumberType)
+                if (m_textBoxType == K3TextBoxType.FloatType)
                 {
                     // Number boxes allow digits, backspace (8), '.', '-' and '+', but sign and
                     // point placement is not checked, so the text may still not parse.

@@ -70,7 +70,7 @@ Partial Class PF40P_AutoTune_Page
         Me.Controls.Add(Me.CautionText)
         Me.Controls.Add(Me.titleLabel)
         resources.ApplyResources(Me, "$this")
-        Me.Name = "PF40P_AutoTune_Page"
+        Me.Name = Me.GetType().Name
         Me.ResumeLayout(False)
     End Sub
     Protected WithEvents titleLabel As System.Windows.Forms.Label

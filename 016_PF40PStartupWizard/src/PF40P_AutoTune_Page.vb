@@ -1,7 +1,8 @@
 ''' <summary>
-''' Static and rotate auto-tune. A tune writes the motor data, sets P127 to the tune type and starts
-''' the drive; the drive sets P127 back to 0 when the tune is done and leaves its results in P128 and
-''' P129. The page then stops the drive and waits for P6 bit 0 (running) to clear.
+''' Static and rotate auto-tune. A tune writes the motor data, sets TuneParameter (P127) to the tune type
+''' and starts the drive; the drive sets it back to 0 when the tune is done and leaves its results in the
+''' two result boxes' parameters (P128, P129). The page then stops the drive and waits for P6 bit 0
+''' (running) to clear. PF525_AutoTune_Page (010) is this page on other parameter numbers.
 ''' </summary>
 Public Class PF40P_AutoTune_Page
     Protected referenceAndFeedbackInfo As StructReferenceOrFeedBackInfo
@@ -9,6 +10,7 @@ Public Class PF40P_AutoTune_Page
     Protected APPLIEDCHANGESTESTS As String = ""
     Protected APPLIEDCHANGESCHANGES As String = ""
     Protected parametersToWrite() As Integer = {31, 32, 33, 126, 125}
+    Protected TuneParameter As Integer = 127
     ' TuneType is 0 when idle, 1 for static and 2 for rotate. TuneStep 1 waits for the tune, 2 for the stop.
     Protected TuneType As Integer
     Protected TuneStep As Integer
@@ -16,7 +18,7 @@ Public Class PF40P_AutoTune_Page
 
     Public Sub New(ByVal parent As TreeWizardForm)
         InitializeComponent()
-        portNumber = CType(parent, PF40PStartupWizard).m_Port
+        portNumber = parent.PortNumber
         irvoltagedropTextBox.PortNumber = portNumber
         fluxcurrentrefTextBox.PortNumber = portNumber
     End Sub
@@ -28,8 +30,8 @@ Public Class PF40P_AutoTune_Page
         End If
 
         CautionText.Text = My.Resources.PF40P_AutoTune_Page2.Caution
-        Wizard.WizardToolTip.SetToolTip(irvoltagedropLabel, "[P128 - " & Wizard.GetCachedParameter(portNumber, 128).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(fluxcurrentrefLabel, "[P129 - " & Wizard.GetCachedParameter(portNumber, 129).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(irvoltagedropLabel, "[P" & irvoltagedropTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, irvoltagedropTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(fluxcurrentrefLabel, "[P" & fluxcurrentrefTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, fluxcurrentrefTextBox.ParameterNumber).pi.strName & "]")
         Wizard.WizardToolTip.SetToolTip(StaticTuneButton, My.Resources.PF40P_AutoTune_Page2.InitStatic)
         Wizard.WizardToolTip.SetToolTip(RotateTuneButton, My.Resources.PF40P_AutoTune_Page2.InitRotate)
         Me.Dirty = False
@@ -82,14 +84,14 @@ Public Class PF40P_AutoTune_Page
         StaticTuneButton.Enabled = sender Is StaticTuneButton
         RotateTuneButton.Enabled = sender Is RotateTuneButton
         If STOREDVALUES.Count = 0 Then
-            For Each item As Integer In parametersToWrite.Concat(New Integer() {128, 129})
+            For Each item As Integer In parametersToWrite.Concat(New Integer() {irvoltagedropTextBox.ParameterNumber, fluxcurrentrefTextBox.ParameterNumber})
                 STOREDVALUES.Add(New StoredValue(item, portNumber, Wizard, DeviceAccessObj))
             Next
         End If
         For Each item As Integer In parametersToWrite
             Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, item).pi.nValue, item, portNumber, False)
         Next
-        DeviceAccessObj.SetParameterValue(portNumber, 127, TuneType)
+        DeviceAccessObj.SetParameterValue(portNumber, TuneParameter, TuneType)
         Counter = 0
         TuneStep = 1
         driveControl.DriveLogicCommand = 18
@@ -100,7 +102,7 @@ Public Class PF40P_AutoTune_Page
         Dim value As Integer
         Counter = Counter + 1
         If TuneStep = 1 Then
-            DeviceAccessObj.GetParameterValue(portNumber, 127, value)
+            DeviceAccessObj.GetParameterValue(portNumber, TuneParameter, value)
             If value = TuneType And Counter <= 1000 Then Exit Sub
             Dim done As Boolean = value = 0
             Dim result As String = If(done, My.Resources.PF40P_AutoTune_Page2.TestCompleteYes, My.Resources.PF40P_AutoTune_Page2.TestCompleteTimeout)
@@ -126,8 +128,8 @@ Public Class PF40P_AutoTune_Page
             Next
             Me.Dirty = APPLIEDCHANGESCHANGES <> ""
             APPLIEDCHANGESCHANGES = If(Me.Dirty, My.Resources.PF40P_AutoTune_Page2.ChangesMade & System.Environment.NewLine & APPLIEDCHANGESCHANGES, My.Resources.PF40P_AutoTune_Page2.NoChanges)
-            irvoltagedropTextBox.Text = Wizard.GetCachedParameter(portNumber, 128).Value
-            fluxcurrentrefTextBox.Text = Wizard.GetCachedParameter(portNumber, 129).Value
+            irvoltagedropTextBox.Text = Wizard.GetCachedParameter(portNumber, irvoltagedropTextBox.ParameterNumber).Value
+            fluxcurrentrefTextBox.Text = Wizard.GetCachedParameter(portNumber, fluxcurrentrefTextBox.ParameterNumber).Value
             StaticTuneButton.Text = My.Resources.PF40P_AutoTune_Page2.StaticTune
             RotateTuneButton.Text = My.Resources.PF40P_AutoTune_Page2.RotateTune
             StaticTuneButton.Enabled = True

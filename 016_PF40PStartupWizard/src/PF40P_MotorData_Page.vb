@@ -1,11 +1,12 @@
 ''' <summary>
-''' Motor nameplate data: volts, hertz, overload current and full load amps.
+''' Motor nameplate data: volts, hertz, overload current and full load amps. PF525_MotorData_Page (010)
+''' adds poles, speed and power.
 ''' </summary>
 Public Class PF40P_MotorData_Page
 
     Public Sub New(ByVal parent As TreeWizardForm)
         InitializeComponent()
-        portNumber = CType(parent, PF40PStartupWizard).m_Port
+        portNumber = parent.PortNumber
         motornpvoltsTextBox.PortNumber = portNumber
         motornphertzTextBox.PortNumber = portNumber
         motorolcurrentTextBox.PortNumber = portNumber
@@ -16,10 +17,10 @@ Public Class PF40P_MotorData_Page
         MyBase.OnLoad(e)
         If Me.DesignMode Then Exit Sub
 
-        Wizard.WizardToolTip.SetToolTip(motornpvoltsLabel, "[P31 - " & Wizard.GetCachedParameter(portNumber, 31).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(motornphertzLabel, "[P32 - " & Wizard.GetCachedParameter(portNumber, 32).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(motorolcurrentLabel, "[P33 - " & Wizard.GetCachedParameter(portNumber, 33).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(motornpflaLabel, "[P126 - " & Wizard.GetCachedParameter(portNumber, 126).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(motornpvoltsLabel, "[P" & motornpvoltsTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, motornpvoltsTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(motornphertzLabel, "[P" & motornphertzTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, motornphertzTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(motorolcurrentLabel, "[P" & motorolcurrentTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, motorolcurrentTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(motornpflaLabel, "[P" & motornpflaTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, motornpflaTextBox.ParameterNumber).pi.strName & "]")
         Me.Dirty = False
     End Sub
 End Class

@@ -100,7 +100,7 @@ Partial Class PF40P_RampRates_Page
         Me.Controls.Add(Me.minspeedLabel)
         Me.Controls.Add(Me.titleLabel)
         resources.ApplyResources(Me, "$this")
-        Me.Name = "PF40P_RampRates_Page"
+        Me.Name = Me.GetType().Name
         Me.ResumeLayout(False)
     End Sub
     Protected WithEvents titleLabel As System.Windows.Forms.Label

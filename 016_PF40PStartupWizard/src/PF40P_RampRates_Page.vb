@@ -1,12 +1,14 @@
 ''' <summary>
 ''' Speed limits, both accel/decel time pairs and the S curve. The minimum frequency may not exceed
-''' the maximum frequency.
+''' the maximum frequency. PF525_RampRates_Page (010) is this page on other parameter numbers.
 ''' </summary>
 Public Class PF40P_RampRates_Page
+    Protected NewMaxChange As String = My.Resources.PF40P_RampRates_Page2.NewMaxChange
+    Protected NewMinChange As String = My.Resources.PF40P_RampRates_Page2.NewMinChange
 
     Public Sub New(ByVal parent As TreeWizardForm)
         InitializeComponent()
-        portNumber = CType(parent, PF40PStartupWizard).m_Port
+        portNumber = parent.PortNumber
         minspeedTextBox.PortNumber = portNumber
         maxspeedTextBox.PortNumber = portNumber
         acceltime1TextBox.PortNumber = portNumber
@@ -22,13 +24,13 @@ Public Class PF40P_RampRates_Page
             Exit Sub
         End If
 
-        Wizard.WizardToolTip.SetToolTip(minspeedLabel, "[P34 - " & Wizard.GetCachedParameter(portNumber, 34).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(maxspeedLabel, "[P35 - " & Wizard.GetCachedParameter(portNumber, 35).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(acceltime1Label, "[P39 - " & Wizard.GetCachedParameter(portNumber, 39).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(deceltime1Label, "[P40 - " & Wizard.GetCachedParameter(portNumber, 40).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(acceltime2Label, "[P67 - " & Wizard.GetCachedParameter(portNumber, 67).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(deceltime2Label, "[P68 - " & Wizard.GetCachedParameter(portNumber, 68).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(scurveLabel, "[P83 - " & Wizard.GetCachedParameter(portNumber, 83).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(minspeedLabel, "[P" & minspeedTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, minspeedTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(maxspeedLabel, "[P" & maxspeedTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, maxspeedTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(acceltime1Label, "[P" & acceltime1TextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, acceltime1TextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(deceltime1Label, "[P" & deceltime1TextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, deceltime1TextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(acceltime2Label, "[P" & acceltime2TextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, acceltime2TextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(deceltime2Label, "[P" & deceltime2TextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, deceltime2TextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(scurveLabel, "[P" & scurveTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, scurveTextBox.ParameterNumber).pi.strName & "]")
         Me.Dirty = False
         minspeedTextBox.OverrideParameterBounds = True
         ModifyMinMax()
@@ -44,11 +46,11 @@ Public Class PF40P_RampRates_Page
         If myTextBox.ParameterNumber > 0 Then
             Dim value As String = Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue
             If Convert.ToDouble(value) > Convert.ToDouble(newMax) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF40P_RampRates_Page2.NewMaxChange, value, newMax))
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMaxChange, value, newMax))
                 myTextBox.Text = newMax
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf Convert.ToDouble(value) < Convert.ToDouble(newMin) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF40P_RampRates_Page2.NewMinChange, value, newMin))
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMinChange, value, newMin))
                 myTextBox.Text = newMin
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
@@ -58,7 +60,7 @@ Public Class PF40P_RampRates_Page
     End Sub
 
     Protected Sub ModifyMinMax()
-        SetMinMax(minspeedTextBox, Wizard.GetCachedParameter(portNumber, 35).piEng.strEngValue, "0")
+        SetMinMax(minspeedTextBox, Wizard.GetCachedParameter(portNumber, maxspeedTextBox.ParameterNumber).piEng.strEngValue, "0")
     End Sub
 
     Private Sub UnsetInfoDueToTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles minspeedTextBox.TextChanged

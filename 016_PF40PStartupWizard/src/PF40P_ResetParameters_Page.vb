@@ -1,13 +1,14 @@
 ''' <summary>
-''' Restores the drive's factory defaults: P41 = 1 starts the reset and the drive sets it back to 0
-''' once the defaults are in place.
+''' Restores the drive's factory defaults: ResetParameter (P41) = 1 starts the reset and the drive sets
+''' it back to 0 once the defaults are in place. PF525_ResetParameters_Page (010) resets through P53.
 ''' </summary>
 Public Class PF40P_ResetParameters_Page
     Private m_bResetComplete As Boolean = False
+    Protected ResetParameter As Integer = 41
 
     Public Sub New(ByVal parent As TreeWizardForm)
         InitializeComponent()
-        Me.portNumber = CType(parent, PF40PStartupWizard).m_Port
+        Me.portNumber = parent.PortNumber
     End Sub
 
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
@@ -18,7 +19,7 @@ Public Class PF40P_ResetParameters_Page
 
         descriptionLabel.Text = My.Resources.PF40P_ResetParameters_Page2.ResetDescription
         explanationLabel.Text = My.Resources.PF40P_ResetParameters_Page2.ResetExplanation
-        Wizard.WizardToolTip.SetToolTip(defaultsButton, "[P41 - " & Wizard.GetCachedParameter(portNumber, 41).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(defaultsButton, "[P" & ResetParameter & " - " & Wizard.GetCachedParameter(portNumber, ResetParameter).pi.strName & "]")
 
         ' The reset is offered only online and not read-only; otherwise the panel says why not.
         Dim bOnline As Boolean
@@ -46,13 +47,13 @@ Public Class PF40P_ResetParameters_Page
         completedPicture.Visible = False
         m_bResetComplete = False
 
-        ' Waits up to about 10 s for P41 to read back 0 (Ready/Idle).
+        ' Waits up to about 10 s for ResetParameter to read back 0 (Ready/Idle).
         Dim data As Integer = 1
         Dim loops As Integer = 0
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
-        If DeviceAccessObj.SetParameterValue(portNumber, 41, 1) = 0 Then
+        If DeviceAccessObj.SetParameterValue(portNumber, ResetParameter, 1) = 0 Then
             While data <> 0 And loops < 10
-                If DeviceAccessObj.GetParameterValue(portNumber, 41, data) <> 0 Then data = 1
+                If DeviceAccessObj.GetParameterValue(portNumber, ResetParameter, data) <> 0 Then data = 1
                 loops = loops + 1
                 If data <> 0 Then System.Threading.Thread.Sleep(1000)
             End While

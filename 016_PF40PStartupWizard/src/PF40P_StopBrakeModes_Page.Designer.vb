@@ -55,7 +55,7 @@ Partial Class PF40P_StopBrakeModes_Page
         Me.Controls.Add(Me.stopmodeLabel)
         Me.Controls.Add(Me.titleLabel)
         resources.ApplyResources(Me, "$this")
-        Me.Name = "PF40P_StopBrakeModes_Page"
+        Me.Name = Me.GetType().Name
         Me.ResumeLayout(False)
     End Sub
     Protected WithEvents titleLabel As System.Windows.Forms.Label

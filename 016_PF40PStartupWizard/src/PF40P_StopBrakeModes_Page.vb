@@ -1,12 +1,12 @@
 ''' <summary>
 ''' Stop mode, DC brake time and level, and the dynamic brake resistor. The DC brake settings apply
-''' only to the DC brake stop modes.
+''' only to the DC brake stop modes. PF525_StopBrakeModes_Page (010) is this page on other parameter numbers.
 ''' </summary>
 Public Class PF40P_StopBrakeModes_Page
 
     Public Sub New(ByVal parent As TreeWizardForm)
         InitializeComponent()
-        portNumber = CType(parent, PF40PStartupWizard).m_Port
+        portNumber = parent.PortNumber
         stopmodeComboBox.PortNumber = portNumber
         dcbraketimeTextBox.PortNumber = portNumber
         dcbrakelevelTextBox.PortNumber = portNumber
@@ -19,10 +19,10 @@ Public Class PF40P_StopBrakeModes_Page
             Exit Sub
         End If
 
-        Wizard.WizardToolTip.SetToolTip(stopmodeLabel, "[P37 - " & Wizard.GetCachedParameter(portNumber, 37).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dcbraketimeLabel, "[P80 - " & Wizard.GetCachedParameter(portNumber, 80).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dcbrakelevelLabel, "[P81 - " & Wizard.GetCachedParameter(portNumber, 81).pi.strName & "]")
-        Wizard.WizardToolTip.SetToolTip(dbresistortypeLabel, "[P82 - " & Wizard.GetCachedParameter(portNumber, 82).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(stopmodeLabel, "[P" & stopmodeComboBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, stopmodeComboBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(dcbraketimeLabel, "[P" & dcbraketimeTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, dcbraketimeTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(dcbrakelevelLabel, "[P" & dcbrakelevelTextBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, dcbrakelevelTextBox.ParameterNumber).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(dbresistortypeLabel, "[P" & dbresistortypeComboBox.ParameterNumber & " - " & Wizard.GetCachedParameter(portNumber, dbresistortypeComboBox.ParameterNumber).pi.strName & "]")
         Dirty = False
         MyBase.OnLoad(e)
     End Sub

@@ -556,7 +556,7 @@ namespace RADrvAPIDE
             Drive d = Port(nPortValue, out nResult);
             nMajorRev = d == null ? 0 : d.MajorRev;
             nMinorRev = d == null ? 0 : d.MinorRev;
-            strProductRev = nMajorRev + "." + nMinorRev.ToString("000");
+            strProductRev = d == null ? "0.000" : d.MajorRev + "." + d.MinorRev.ToString("000");
             return nResult;
         }
 

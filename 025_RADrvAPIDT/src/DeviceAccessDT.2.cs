@@ -9,7 +9,7 @@ namespace RADrvAPIDT
 	/// <summary>
 	/// IMPLEMENTS: RADrvAPI.DeviceAccess
 	/// </summary>
-	public sealed partial class DeviceAccessDT : ZenmeTro.DeviceAccess
+	public partial class DeviceAccessDT : ZenmeTro.DeviceAccess
 	{
 
 		/// <summary>

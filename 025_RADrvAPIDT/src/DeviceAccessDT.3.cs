@@ -11,7 +11,7 @@ namespace RADrvAPIDT
     /// Setup over the host's schema instances, the per-port lookups, and the DeviceAccess members that
     /// DeviceAccessDT.cs and DeviceAccessDT.2.cs leave to the base.
     /// </summary>
-    public sealed partial class DeviceAccessDT
+    public partial class DeviceAccessDT
     {
         int m_nDisplaySchemaInstanceNumber;
 

@@ -16,7 +16,7 @@ using System.Diagnostics;
 namespace RADrvAPIDT
 {
     [Serializable]
-    public sealed partial class DeviceAccessDT : DeviceAccess
+    public partial class DeviceAccessDT : DeviceAccess
     {
         public const int RADSDK_SUCCESS = 0;
         SchemaCreator m_SchemaCreator = null;

@@ -64,6 +64,14 @@ namespace TalroMex
             return bReference ? io.Reference.Descriptor : io.Feedback.Descriptor;
         }
 
+        /// <summary>DSI parameters take no links: each answers link 0 (none).</summary>
+        public override int GetParameterLinkValue(ParameterID parameterID, out int nLinkValue)
+        {
+            IDsiParameterItem item;
+            nLinkValue = 0;
+            return GetParDiag(parameterID, out item) ? RADSDK_SUCCESS : base.GetParameterLinkValue(parameterID, out nLinkValue);
+        }
+
         public override int GetProtocol(out ProtocolFlags eProtocol)
         {
             eProtocol = ProtocolFlags.TCPIP;

@@ -5,7 +5,7 @@ namespace GalroLia {
 	/// <summary>
 	/// Adapts a raw window handle passed in by COM callers to IWin32Window for owner windows.
 	/// </summary>
-	internal class WindowWrapper : IWin32Window
+	public class WindowWrapper : IWin32Window
 	{
 		private IntPtr m_handle = IntPtr.Zero;
 		public WindowWrapper(IntPtr handle)

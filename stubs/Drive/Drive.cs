@@ -243,7 +243,7 @@ namespace DriveStub
         }
 
         /// <summary>Generic message: service 0 (or 0x0E) reads, 1 (or 0x10) writes a device object attribute
-        /// held by the drive (identity: class 1 instance 1 attributes 1, 4, 6, 7; the clock, class 24, in DriveClock.cs; the trend, class 0x33, in DriveTrend.cs; others seeded by "generic:"
+        /// held by the drive (identity: class 1 instance 1 attributes 1, 4, 6, 7; the clock, class 24, in DriveClock.cs; the trend, class 0x33, in DriveTrend.cs; counts and queues in DriveQueue.cs; others seeded by "generic:"
         /// lines or written before). Anything else is not supported.</summary>
         public int SendGeneric(int service, int cls, int instance, int attribute, ref byte[] data, ref int size)
         {
@@ -253,6 +253,8 @@ namespace DriveStub
                 int clock = cls == 24 ? Clock(service, instance, attribute, ref data, ref size) : -1;
                 if (clock >= 0) return clock;
                 if (cls == 0x33) return Trend(service, instance, attribute, ref data, ref size);
+                int count = Counts(service, cls, instance, attribute, ref data, ref size);
+                if (count >= 0) return count;
                 if (service == 1 || service == 0x10)
                 {
                     if (!m_objects.ContainsKey(key)) return NotSupported;

@@ -21,6 +21,9 @@ static class Host
 	                     "Host.exe dt <drive> [<assembly> <class>]   the same over the drive's schema instance (DT)\n" +
 	                     "Host.exe wizard <ProgId> <drive>          start a CoCOMWizard on the drive's port\n" +
 	                     "Host.exe dtwizard <ProgId> <drive>        start a CoCOMWizard on the drive's schema instance (DT)\n" +
+	                     "Host.exe idf <drive> [<assembly> <class>]  browse (or launch) over an IDF module of the drive (DPI, else DSI v3)\n" +
+	                     "Host.exe idfwizard <ProgId> <drive>       start a CoCOMWizard on that IDF module\n" +
+	                     "Host.exe adc <project> <drive> [settings]  the ADC auditor: the project (a drive loaded offline) downloaded to the drive\n" +
 	                     "<drive>: a description in drives/ (family name) or a path";
 
 	[STAThread]
@@ -60,8 +63,18 @@ static class Host
 					}
 					break;
 				}
+			case "idf":
+				{
+					ZenmeTro.DeviceAccess da = Idf(Drive.Load(args[1]));
+					BrowserForm browser = new BrowserForm(ref da);
+					browser.SetClientLevel((int)(ZenmeTro.ClientLevelFlags.SupportsLevel1 | ZenmeTro.ClientLevelFlags.SupportsLevel2));
+					browser.SetDeviceAsReadOnly(false);
+					r = args.Length > 3 ? browser.LaunchModalFormHWND(MainWindow, Path.Combine(dir, args[2]), args[3], out ret) : browser.ListWizardsHWND(MainWindow, 5, true, out ret);
+					break;
+				}
 			case "wizard":
 			case "dtwizard":
+			case "idfwizard":
 				{
 					if (args.Length < 3) { Console.WriteLine(Usage); return 1; }
 					Drive drive = Drive.Load(args[2]);
@@ -70,9 +83,21 @@ static class Host
 					CoCOMWizard wizard = (CoCOMWizard)Activator.CreateInstance(t);
 					bool again;
 					ret = 0;
-					r = args[0] == "dtwizard" ? wizard.Initialize_DT_1(drive.Instance, false) : wizard.Initialize_DE_1(drive.Ports[0], false);
+					r = args[0] == "dtwizard" ? wizard.Initialize_DT_1(drive.Instance, false) : args[0] == "idfwizard" ? wizard.Initialize_IDF(Idf(drive)) : wizard.Initialize_DE_1(drive.Ports[0], false);
 					if (r == 0) r = wizard.LaunchWizard(out ret, out again);
 					wizard.Dispose();
+					break;
+				}
+			case "adc":
+				{
+					if (args.Length < 3) { Console.WriteLine(Usage); return 1; }
+					Drive project = Drive.Load(args[1]), online = Drive.Load(args[2]);
+					object launcher = Activator.CreateInstance(FindByProgId(dir, "AdcAuditorWizard.ICOMAdcAuditLauncher", true));
+					object[] a = { MainWindow, project.Instance, project.Instance, online.Instance, args.Length > 3 ? args[3] : project.Ports[0] + ",1,1,0;", project.Ports[0], 0, 0 };
+					launcher.GetType().GetMethod("ShowAuditor").Invoke(launcher, a);
+					Console.WriteLine("settings \"" + a[4] + "\"");
+					r = 0;
+					ret = (int)a[7];
 					break;
 				}
 			default:
@@ -83,10 +108,16 @@ static class Host
 		return r;
 	}
 
+	/// <summary>What an IDF host hands a wizard: the DeviceAccess of the drive's module (DPI for a DPI drive, else DSI data version 3).</summary>
+	static ZenmeTro.DeviceAccess Idf(Drive drive)
+	{
+		return TalroMex.DeviceAccessIDF.CreateInstance(drive["protocol"] == "DPI" ? RA.IDF.StdDrive.DPI.DpiModule.Create(drive) : RA.IDF.StdDrive.DSI.DsiModule.Create(drive, 3), ZenmeTro.eClientApp.ConfigReductionWin32, null);
+	}
+
 	/// <summary>The host's own window, which owns the browser, the wizards and their messages.</summary>
 	static int MainWindow { get { return new System.Windows.Forms.Form { Text = "Host" }.Handle.ToInt32(); } }
 
-	/// <summary>What the host's installer leaves: the host executable in its install folder and the InstallPath key naming it.</summary>
+	/// <summary>What the host's installer leaves: the host executable in its install folder, the InstallPath key naming it and the diagram folder.</summary>
 	static void Install()
 	{
 		string dir = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "host") + Path.DirectorySeparatorChar;
@@ -94,17 +125,19 @@ static class Host
 		File.Copy(Assembly.GetEntryAssembly().Location, dir + "DriveExplorer Lite.exe", true);
 		using (RegistryKey rk = Registry.LocalMachine.CreateSubKey("Software\\Fenlevio Automation\\DriveExplorer Lite"))
 			rk.SetValue("InstallPath", dir);
+		using (RegistryKey rk = Registry.LocalMachine.CreateSubKey("SOFTWARE\\Fenlevio Automation\\Common"))
+			rk.SetValue("Diagrams Path", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "diagrams"));
 	}
 
-	/// <summary>The CoCOMWizard subclass in the assemblies beside the host whose ProgId or full name is progId.</summary>
-	static Type FindByProgId(string dir, string progId)
+	/// <summary>The CoCOMWizard subclass (any class) in the assemblies beside the host whose ProgId or full name is progId.</summary>
+	static Type FindByProgId(string dir, string progId, bool anyClass = false)
 	{
 		return Directory.GetFiles(dir, "*.dll").SelectMany(f =>
 		{
 			try { return Assembly.LoadFrom(f).GetTypes(); }
 			catch (ReflectionTypeLoadException e) { return e.Types.Where(x => x != null).ToArray(); }
 			catch { return new Type[0]; }
-		}).FirstOrDefault(x => x.IsSubclassOf(typeof(CoCOMWizard)) && !x.IsAbstract &&
+		}).FirstOrDefault(x => (anyClass || x.IsSubclassOf(typeof(CoCOMWizard))) && !x.IsAbstract &&
 			(x.FullName == progId || x.GetCustomAttributes(typeof(ProgIdAttribute), false).Any(a => ((ProgIdAttribute)a).Value == progId)));
 	}
 }

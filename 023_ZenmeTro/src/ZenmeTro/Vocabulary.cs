@@ -39,6 +39,8 @@ namespace ZenmeTro
 		RMF = 9,
 		BMF = 10,
 		SMF = 11,
+		/// <summary>The project set-up client that starts the ADC auditor (001).</summary>
+		Setup = 12,
 		/// <summary>The names the launchers use: DT is DriveTools, AOP the add-on profile client (RSLogix5000).</summary>
 		DT = DriveTools,
 		AOP = RSLogix5000
@@ -139,7 +141,9 @@ namespace ZenmeTro
 		eRADrvMailbox,
 		eRADrvCustom,
 		eRADrvProgRefNoPC,
-		eRADrvProgRefNoPCandSoftLimits
+		eRADrvProgRefNoPCandSoftLimits,
+		/// <summary>Integer, enumerated and event types of the ADC auditor's parameter editor (001) that no type above names.</summary>
+		eRADrvInt9, eRADrvInt10, eRADrvInt12, eRADrvParamEnum, eRADrvEvent1, eRADrvEvent2
 	}
 
 	public enum DpiParameterType

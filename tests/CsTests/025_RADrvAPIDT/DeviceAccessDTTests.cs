@@ -1,9 +1,11 @@
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using DataEngineering;
 using DriveStub;
+using GalroLia;
 using RADrvAPIDT;
 using Xunit;
 using ZenmeTro;
@@ -74,5 +76,32 @@ public class DeviceAccessDTTests
         {
             au.Dispose();
         }
+    }
+}
+
+public class BrowserOverDTTests
+{
+    [CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_OFF_LINE, AccessModes.READ_WRITE, "128:1.0"), SupportedClientVersion("5.02,-1")]
+    public class NoDTForm : GalroLiaTests.TestWizard { public NoDTForm(DeviceAccess da) : base(da) { } }
+
+    [Fact]
+    public void TheBrowserOverDTListsTheWizardsForDTAndLaunchesOneOnTheSchema()
+    {
+        Drive test = Drive.ByPort(1) ?? Drive.Load("test");
+        DeviceAccess da = new DeviceAccessDT(test.Instance, eClientApp.DriveTools);
+        BrowserForm browser = new BrowserForm(ref da);
+        browser.SetClientLevel((int)ClientLevelFlags.SupportsLevel1);
+        browser.SetDeviceAsReadOnly(false);
+        CompatibleWizardCollection list = new CompatibleWizardCollection();
+        Assert.Equal(0, browser.GetCompatibleWizards((int)eClientApp.DriveTools, ref list));
+        string[] listed = list.Cast<CompatibleWizard>().Select(c => c.Class).ToArray();
+        Assert.Contains(typeof(GalroLiaTests.FitWizard).FullName, listed);
+        Assert.DoesNotContain(typeof(NoDTForm).FullName, listed);
+        string file = typeof(NoDTForm).Assembly.Location;
+        RADrvWizardTrustList trusted = new RADrvWizardTrustList();
+        if (!trusted.IsTrusted(file)) trusted.AddTrustedItem(file);
+        int ret;
+        Assert.Equal(0, new CoWizardBrowseDriveTools().LaunchWizard(test.Instance, file, typeof(GalroLiaTests.FitWizard).FullName, false, out ret));
+        Assert.IsType<DeviceAccessDT>(GalroLiaTests.TestWizard.Given);
     }
 }

@@ -1,8 +1,10 @@
 using System;
 using System.Diagnostics;
 using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using DriveStub;
+using GalroLia;
 using RA.IDF.StdDrive.DPI;
 using RA.IDF.StdDrive.DSI;
 using TalroMex;
@@ -27,6 +29,24 @@ public class DeviceAccessIDFTests
     }
 
     [Fact]
+    public void TheBrowserOverIdfListsAWizardAndLaunchesItOnTheModulesAccess()
+    {
+        DeviceAccess da = DeviceAccessIDF.CreateInstance(DpiModule.Create(Drive.ByPort(1) ?? Drive.Load("test")), eClientApp.ConfigReductionWin32);
+        BrowserForm browser = new BrowserForm(ref da);
+        browser.SetClientLevel((int)ClientLevelFlags.SupportsLevel1);
+        browser.SetDeviceAsReadOnly(false);
+        CompatibleWizardCollection list = new CompatibleWizardCollection();
+        Assert.Equal(0, browser.GetCompatibleWizards(5, ref list));
+        Assert.Contains(typeof(GalroLiaTests.FitWizard).FullName, list.Cast<CompatibleWizard>().Select(c => c.Class));
+        string file = typeof(GalroLiaTests.FitWizard).Assembly.Location;
+        RADrvWizardTrustList trusted = new RADrvWizardTrustList();
+        if (!trusted.IsTrusted(file)) trusted.AddTrustedItem(file);
+        int ret;
+        Assert.Equal(0, browser.LaunchModalFormHWND(0, file, typeof(GalroLiaTests.FitWizard).FullName, out ret));
+        Assert.Same(da, GalroLiaTests.TestWizard.Given);
+    }
+
+    [Fact]
     public void CreateInstancePicksTheClassForTheModule()
     {
         Assert.IsType<DeviceAccessIDFDsi>(Open("dsi"));
@@ -48,6 +68,15 @@ public class DeviceAccessIDFTests
         Assert.Equal(0, da.SetParameterValue(0, 41, 375));
         Assert.Equal(0, da.GetParameterEngineerValueString(0, 41, out eng));
         Assert.Equal(3.75.ToString("F2"), eng);
+    }
+
+    [Fact]
+    public void ADsiParameterHasNoLinkAndAnUnknownOneFails()
+    {
+        int link;
+        Assert.Equal(0, Open("dsi").GetParameterLinkValue(0, 41, out link));
+        Assert.Equal(0, link);
+        Assert.NotEqual(0, Open("dsi").GetParameterLinkValue(0, 999, out link));
     }
 
     [Fact]

@@ -24,6 +24,21 @@ Public Class PF700HWizardTests
     End Function
 
     <Fact>
+    Public Sub BrowserListsAndLaunchesTheWizardForTheDrive()
+        HostBrowser.AssertListsAndLaunches(GetType(PF700HStartupWizard.PF700HStartupWizard))
+    End Sub
+
+    <Fact>
+    Public Sub PendingChangesListOnlyTheChangedParameters()
+        Using w = Open()
+            WizardUi.Show(Of PF700H_RampRates_Page)(w, "directionmethodComboBox").SelectedIndex = 1
+            Dim pending As String = WizardUi.Show(Of SylaTec.PendingChangesPage)(w, "pendingChangesTextBox").Text
+            Assert.Contains("Parameter 190 [Direction Mode] from Unipolar to Bipolar", pending)
+            Assert.DoesNotContain("Parameter 320", pending)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MotorDataEntryIsWrittenOnFinish()
         Using w = Open()
             WizardUi.Enter(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox"), 400.0.ToString("F1"))

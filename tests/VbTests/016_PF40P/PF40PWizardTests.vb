@@ -24,6 +24,11 @@ Public Class PF40PWizardTests
     End Function
 
     <Fact>
+    Public Sub BrowserListsAndLaunchesTheWizardForTheDrive()
+        HostBrowser.AssertListsAndLaunches(GetType(PF40PStartupWizard.PF40PStartupWizard))
+    End Sub
+
+    <Fact>
     Public Sub RelayOutputChoiceIsWrittenOnFinish()
         Using w = Open()
             WizardUi.Show(Of PF40P_RelayOut_Page)(w, "relayout1ComboBox").SelectedEnum = 2

@@ -1,15 +1,9 @@
-Imports System.IO
-Imports Microsoft.Win32
 Imports DriveStub
 Imports RADrvAPIDE
 Imports SafeSpeedMonitorStartupWizard
 
-' The test assembly stands in for the host executable that the wizard browser checks (version 6.0 or later).
-<Assembly: System.Reflection.AssemblyFileVersion("6.0.0.0")>
-
 ''' <summary>The safe speed monitor wizard (029 with 015's welcome page) on its stand-in safety monitor.</summary>
 Public Class SafeSpeedMonitorWizardTests
-    Private Const WizardClass As String = "SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard"
     Private ReadOnly m_Drive As Drive
 
     Public Sub New()
@@ -30,20 +24,7 @@ Public Class SafeSpeedMonitorWizardTests
 
     <Fact>
     Public Sub BrowserListsAndLaunchesTheWizardForTheSafetyMonitor()
-        ' What the host's installer leaves: its executable in the install folder the registry names.
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "host029") & Path.DirectorySeparatorChar
-        Directory.CreateDirectory(dir)
-        File.Copy(GetType(SafeSpeedMonitorWizardTests).Assembly.Location, dir & "DriveExplorer Lite.exe", True)
-        Registry.LocalMachine.CreateSubKey("Software\Fenlevio Automation\DriveExplorer Lite").SetValue("InstallPath", dir)
-
-        Dim browser As New GalroLia.CoWizardBrowseDriveExplorer()
-        Dim list As String = Nothing, ret As Integer
-        Assert.Equal(0, browser.GetListOfWizards(0, 3, False, list))
-        Assert.Contains(WizardClass, list)
-        Using closer As New ModalCloser("Run")
-            Assert.Equal(0, browser.LaunchWizard(0, GetType(SafeSpeedMonitor_Safety_Mode_Page).Assembly.Location, WizardClass, False, ret))
-            Assert.Contains(closer.Texts, Function(t) t.StartsWith("Safe Speed Monitor Startup Wizard"))
-        End Using
+        HostBrowser.AssertListsAndLaunches(GetType(SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard))
     End Sub
 
     <Fact>

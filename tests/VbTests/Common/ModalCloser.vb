@@ -1,17 +1,17 @@
-''' <summary>Closes the dialogs a call shows (message boxes, prompts), answering with a button's text, and keeps their captions.</summary>
+''' <summary>Closes the dialogs a call shows (message boxes, prompts), answering with a button's text, and keeps them and their captions.</summary>
 Public NotInheritable Class ModalCloser
     Implements IDisposable
 
     Private ReadOnly m_Timer As New Timer With {.Interval = 200}
     Public Property Texts As New List(Of String)
-    Private ReadOnly m_Handled As New List(Of Form)
+    Public ReadOnly Property Forms As New List(Of Form)
 
     Public Sub New(Optional ByVal button As String = Nothing)
         AddHandler m_Timer.Tick,
             Sub()
                 For Each f As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                     If Not f.Modal Then Continue For
-                    If Not m_Handled.Contains(f) Then m_Handled.Add(f) : Texts.Add(f.Text)
+                    If Not Forms.Contains(f) Then Forms.Add(f) : Texts.Add(f.Text)
                     Dim b As Button = AllControls(f).OfType(Of Button).FirstOrDefault(Function(x) x.Text.Replace("&", "") = button)
                     If b IsNot Nothing Then b.PerformClick() Else f.Close()
                 Next
