@@ -199,7 +199,7 @@ namespace AdcAuditorWizard
         {
             this.components = new System.ComponentModel.Container();
             System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(AdcAuditorForm));
-            this.autoHelp1 = new SylaTec.AutoHelp(this.components);
+            this.autoHelp1 = new DiagramWizard.AutoHelp(this.components);
             this.treePagePanel.SuspendLayout();
             this.buttonPanel.SuspendLayout();
             this.WizardsplitContainer.Panel1.SuspendLayout();
@@ -311,6 +311,6 @@ namespace AdcAuditorWizard
 
         #endregion
         private System.ComponentModel.IContainer components;
-        private SylaTec.AutoHelp autoHelp1;
+        private DiagramWizard.AutoHelp autoHelp1;
     }
 }

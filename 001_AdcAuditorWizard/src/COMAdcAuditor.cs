@@ -4,6 +4,7 @@ using System.Linq;
 using System.Text;
 using System.Windows.Forms;
 using System.Runtime.InteropServices;
+using GalroLia;
 
 namespace AdcAuditorWizard
 {
@@ -323,7 +324,7 @@ namespace AdcAuditorWizard
         /// <summary>
         /// List of write errors resulting from attempting to download
         /// </summary>
-        public List<RADrvAPIDT.DpiMsg> FailedMessages
+        public List<DpiMsg> FailedMessages
         {
             get;
             private set;
@@ -333,7 +334,7 @@ namespace AdcAuditorWizard
         {
             PortNumber = portNumber;
             AdcConfigProblems = new List<MisConfigInfo>();
-            FailedMessages = new List<RADrvAPIDT.DpiMsg>();
+            FailedMessages = new List<DpiMsg>();
         }
     }
 

@@ -5,8 +5,6 @@ using System.Linq;
 using ZenmeTro;
 using RADrvAPIDT;
 using SylaTec;
-using RADrvTechSupportContentProvider;
-using PCDTechSupportWizard;
 using AdcAuditorWizard.Properties;
 
 namespace AdcAuditorWizard
@@ -223,12 +221,12 @@ namespace AdcAuditorWizard
          {
             int[] allPorts;
             eRetCode = info.OfflineDA.GetPortsInUse(out allPorts);
-            if (eRetCode != RADrvErrors.RA_SUCCESS)
+            if (eRetCode != DpiErrors.Okay)
                return Resources.Error_Proj;
 
             int conPort;
             eRetCode = info.OnlineDA.GetConnectedPortValue(out conPort);
-            if (eRetCode != RADrvErrors.RA_SUCCESS)
+            if (eRetCode != DpiErrors.Okay)
                return Resources.Error_Drive;
             // If the connected port differs from the project, no per-port result means anything,
             // so the method stops before looking at any port.
@@ -236,7 +234,7 @@ namespace AdcAuditorWizard
                return Resources.ConnPortMismatch;
             offlinePorts = new List<int>(allPorts);
             eRetCode = info.OnlineDA.GetPortsInUse(out allPorts);
-            if (eRetCode != RADrvErrors.RA_SUCCESS)
+            if (eRetCode != DpiErrors.Okay)
                return Resources.Error_Drive;
             onlinePorts = new List<int>(allPorts);
          }
@@ -260,7 +258,7 @@ namespace AdcAuditorWizard
                int catalog;
                eRetCode = info.OfflineDA.GetPortDeviceInfo(port, out vendor, out family, out config,
                   out hasProductId, out productCode, out firmware, out catalog, out revision);
-               if (eRetCode != RADrvErrors.RA_SUCCESS)
+               if (eRetCode != DpiErrors.Okay)
                   return Resources.Error_Proj;
                bool found = onlinePorts.Contains(port);
                bool temporary = IsTemporaryDevice(vendor, family, config);
@@ -281,7 +279,7 @@ namespace AdcAuditorWizard
                   int vendorOnline, familyOnline, configOnline;
                   eRetCode = info.OnlineDA.GetPortDeviceInfo(port, out vendorOnline, out familyOnline, out configOnline,
                      out hasProductId, out onlineProductCode, out firmware, out catalog, out revision);
-                  if (eRetCode != RADrvErrors.RA_SUCCESS)
+                  if (eRetCode != DpiErrors.Okay)
                      return Resources.Error_Drive;
                   bool match = (vendor == vendorOnline) && (family == familyOnline) && (config == configOnline);
                   if (!match)
@@ -348,7 +346,7 @@ namespace AdcAuditorWizard
                string revision;
                eRetCode = info.OnlineDA.GetPortDeviceInfo(port, out vendorOnline, out familyOnline, out configOnline, out hasProductId,
                   out productCode, out firmware, out catalog, out revision);
-               if (eRetCode != RADrvErrors.RA_SUCCESS)
+               if (eRetCode != DpiErrors.Okay)
                   return Resources.Error_Drive;
 
                PeripheralResult key = PeripheralResult.D_OnlineOnly;
@@ -462,15 +460,15 @@ namespace AdcAuditorWizard
       {
          FailureCases failure = FailureCases.Success;
          int mutable;
-         if (m_fullDA.OnlineDA.GetParameterValue(new ParameterID((int)writeFailure.PortNumber, 5, ParameterType.ptUINT8),
-            out mutable) == RADrvErrors.RA_SUCCESS)
+         if (m_fullDA.OnlineDA.GetParameterValue(new ParameterID((int)writeFailure.PortNumber, 5, ParameterType.RealParameter),
+            out mutable) == DpiErrors.Okay)
          {
             if (mutable == 1)
                failure |= FailureCases.UnlockSafetyCard;
          }
          int expert;
-         if (m_fullDA.OnlineDA.GetParameterValue(new ParameterID((int)writeFailure.PortNumber, 6, ParameterType.ptUINT8),
-            out expert) == RADrvErrors.RA_SUCCESS)
+         if (m_fullDA.OnlineDA.GetParameterValue(new ParameterID((int)writeFailure.PortNumber, 6, ParameterType.RealParameter),
+            out expert) == DpiErrors.Okay)
          {
             if (expert == 1)
                failure |= FailureCases.SafetyCardToProgram;
@@ -480,9 +478,9 @@ namespace AdcAuditorWizard
 
       private FailureCases TestDeviceLogixFailure(DpiMsg writeFailure)
       {
-         ParameterID programID = new ParameterID((int)writeFailure.PortNumber, 53, ParameterType.ptUINT32);
+         ParameterID programID = new ParameterID((int)writeFailure.PortNumber, 53, ParameterType.RealParameter);
          int value;
-         if (m_fullDA.OnlineDA.GetParameterValue(programID, out value) == RADrvErrors.RA_SUCCESS)
+         if (m_fullDA.OnlineDA.GetParameterValue(programID, out value) == DpiErrors.Okay)
          {
             if (value == 0)
                return FailureCases.DisableDeviceLogix;
@@ -503,12 +501,12 @@ namespace AdcAuditorWizard
          bool parameterFound = true;
          bool parameterForceReadOnly = false;
          ParameterID parameter = new ParameterID((int)writeFailure.PortNumber, (int)writeFailure.Instance, false, writeFailure.VirtualPort);
-         if (m_fullDA.OnlineDA.GetDoesParameterExists(parameter, out parameterFound) == RADrvErrors.RA_SUCCESS)
+         if (m_fullDA.OnlineDA.GetDoesParameterExists(parameter, out parameterFound) == DpiErrors.Okay)
          {
             structFullParameterOfflineInfo offline, online;
             if (parameterFound &&
-                (m_fullDA.OfflineDA.GetFullParameterOfflineDescription(parameter, out offline) == RADrvErrors.RA_SUCCESS) &&
-                (m_fullDA.OnlineDA.GetFullParameterOfflineDescription(parameter, out online) == RADrvErrors.RA_SUCCESS))
+                (m_fullDA.OfflineDA.GetFullParameterOfflineDescription(parameter, out offline) == DpiErrors.Okay) &&
+                (m_fullDA.OnlineDA.GetFullParameterOfflineDescription(parameter, out online) == DpiErrors.Okay))
             {
                 // Counts as forced read-only only when the project says the parameter is writable
                 // and the drive says it is not.
@@ -585,7 +583,7 @@ namespace AdcAuditorWizard
             // Turns the raw bits into the value they mean. For REAL the bits are reread as a
             // float. For unsigned types the int is widened through UInt32, so 0xFFFFFFFF compares
             // as 4294967295 and not -1.
-            if (cParameter.pi.enumTypeParameter == eRADrvDataType.ptREAL_800F)
+            if (cParameter.pi.enumTypeParameter == eRADrvDataType.eRADrvFloat32)
                value = new Int32Float() { Int32 = valueAttempted }.Float;
             else if (!cParameter.pi.descriptorAttributes.bParameterSignedType)
                value = (UInt32)valueAttempted;
@@ -600,7 +598,7 @@ namespace AdcAuditorWizard
                // assume current value should be in range
                int minValueInt = cMinParameter.InternalValue;
                double minValue;
-               if (cMinParameter.pi.enumTypeParameter == eRADrvDataType.ptREAL_800F)
+               if (cMinParameter.pi.enumTypeParameter == eRADrvDataType.eRADrvFloat32)
                   minValue = new Int32Float() { Int32 = minValueInt }.Float;
                else if (!cMinParameter.pi.descriptorAttributes.bParameterSignedType)
                   minValue = (UInt32)minValueInt;
@@ -618,7 +616,7 @@ namespace AdcAuditorWizard
                // assume current value should be in range
                int maxValueInt = cMaxParameter.InternalValue;
                double maxValue;
-               if (cMaxParameter.pi.enumTypeParameter == eRADrvDataType.ptREAL_800F)
+               if (cMaxParameter.pi.enumTypeParameter == eRADrvDataType.eRADrvFloat32)
                   maxValue = new Int32Float() { Int32 = maxValueInt }.Float;
                else if (!cMaxParameter.pi.descriptorAttributes.bParameterSignedType)
                   maxValue = (UInt32)maxValueInt;
@@ -639,9 +637,9 @@ namespace AdcAuditorWizard
          // General purpose device failures here
          int firmOffline, revOffline, firmOnline, revOnline;
          // check overall product info
-         if (m_fullDA.OfflineDA.GetProductRev((int)writeFailure.PortNumber, out firmOffline, out revOffline, out productCode) == RADrvErrors.RA_SUCCESS)
+         if (m_fullDA.OfflineDA.GetProductRev((int)writeFailure.PortNumber, out firmOffline, out revOffline, out productCode) == DpiErrors.Okay)
          {
-            if (m_fullDA.OnlineDA.GetProductRev((int)writeFailure.PortNumber, out firmOnline, out revOnline, out productCode) == RADrvErrors.RA_SUCCESS)
+            if (m_fullDA.OnlineDA.GetProductRev((int)writeFailure.PortNumber, out firmOnline, out revOnline, out productCode) == DpiErrors.Okay)
             {
                if ((firmOffline != firmOnline) || (revOffline != revOnline))
                   found = true;
@@ -651,9 +649,9 @@ namespace AdcAuditorWizard
          // also check if host parameter writes
          if (writeFailure.VirtualPort)
          {
-            if (m_fullDA.OfflineDA.GetProductRev(0, out firmOffline, out revOffline, out productCode) == RADrvErrors.RA_SUCCESS)
+            if (m_fullDA.OfflineDA.GetProductRev(0, out firmOffline, out revOffline, out productCode) == DpiErrors.Okay)
             {
-               if (m_fullDA.OnlineDA.GetProductRev(0, out firmOnline, out revOnline, out productCode) == RADrvErrors.RA_SUCCESS)
+               if (m_fullDA.OnlineDA.GetProductRev(0, out firmOnline, out revOnline, out productCode) == DpiErrors.Okay)
                {
                   if ((firmOffline != firmOnline) || (revOffline != revOnline))
                      found = true;

@@ -373,6 +373,8 @@ namespace SylaTec
                     else
                         bHasWrittenValue = true;
                 }
+
+                UpdateDisplayString();
             }
 
             base.OnItemSelectionChanged(e);

@@ -118,12 +118,12 @@ namespace AdcAuditorWizard.WriteSolutions
 			// extended attributes.
 			switch(m_cp.DescriptorAttributes.nParameterDataType)
 			{
-				case eRADrvDataType.RAD_TYPE_INT9:
-				case eRADrvDataType.RAD_TYPE_INT10:
-				case eRADrvDataType.RAD_TYPE_INT12:
-				case eRADrvDataType.RAD_TYPE_INT16:
-				case eRADrvDataType.RAD_TYPE_INT32:
-				case eRADrvDataType.RAD_TYPE_INT8:
+				case eRADrvDataType.eRADrvInt9:
+				case eRADrvDataType.eRADrvInt10:
+				case eRADrvDataType.eRADrvInt12:
+				case eRADrvDataType.eRADrvInt16:
+				case eRADrvDataType.eRADrvInt32:
+				case eRADrvDataType.eRADrvInt8:
 				{
 					ParameterListView plv = new ParameterListView();
 					plv.ParameterID = pid;
@@ -139,9 +139,9 @@ namespace AdcAuditorWizard.WriteSolutions
 					plv.Initialize();
 				}
 					break;
-				case eRADrvDataType.RAD_TYPE_PARAM_ENUM:
-				case eRADrvDataType.RAD_TYPE_EVENT1:
-				case eRADrvDataType.RAD_TYPE_EVENT2:
+				case eRADrvDataType.eRADrvParamEnum:
+				case eRADrvDataType.eRADrvEvent1:
+				case eRADrvDataType.eRADrvEvent2:
 				{
 					ParameterComboBox pcb = new ParameterComboBox();
 					pcb.Width = 150;
@@ -152,8 +152,8 @@ namespace AdcAuditorWizard.WriteSolutions
 					pcb.Initialize();
 				}
 					break;
-				case eRADrvDataType.RAD_TYPE_PARAM_BIT:
-				case eRADrvDataType.RAD_TYPE_PARAM_BIT2:
+				case eRADrvDataType.eRADrvBitEnum16:
+				case eRADrvDataType.eRADrvBitEnum32:
 				default:
 				{
 					// Reference selection is checked before the input, output and feedback lists,
@@ -225,7 +225,7 @@ namespace AdcAuditorWizard.WriteSolutions
 			// entry. A failed write is dropped without a message.
 			int ret = m_deviceAccess.SetParameterValue(e.ParameterValue_ID.ParameterID, e.ParameterValue_ID.InternalValue);
 
-			if (ret == (int) RADrvErr.ERR_SUCCESS)
+			if (ret == DpiErrors.Okay)
 			{
 				m_itemFailure.IsEdited = true;
 
