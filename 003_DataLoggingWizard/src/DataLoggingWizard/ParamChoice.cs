@@ -6,7 +6,6 @@ using System.IO;
 using System.Runtime.Serialization.Formatters.Binary;
 using System.Windows.Forms;
 using SylaTec;
-using DataLoggingWizard.My.Resources;
 
 
 namespace DataLoggingWizard
@@ -19,7 +18,7 @@ namespace DataLoggingWizard
         // first time a parameter is needed.  We store it in memory, not a file since we can just refill from the driver.
         protected object m_AsyncLock = new object();
         Dictionary<ParameterID, ParamInfo> m_AllParameterInfo = new Dictionary<ParameterID, ParamInfo>();
-        Dictionary<DeviceAccess.SectionID, SectionOfParamsToUpdate> m_AllSections = new Dictionary<DeviceAccess.SectionID, SectionOfParamsToUpdate>();
+        Dictionary<SectionID, SectionOfParamsToUpdate> m_AllSections = new Dictionary<SectionID, SectionOfParamsToUpdate>();
 
         ConfigFileAccess m_ConfigFile;
         protected DataLogging_Wizard m_Wizard;
@@ -68,7 +67,7 @@ namespace DataLoggingWizard
                 port = 0;
             }
 
-            this.parameterSelector1.SelectedParameter = new ParameterID(port, 1, ParameterType.System);
+            this.parameterSelector1.SelectedParameter = new ParameterID(port, 1, ParameterType.RealParameter);
 
             PositionCopyButtons();
 
@@ -194,24 +193,24 @@ namespace DataLoggingWizard
                     int nMax = 0;
                     switch (res.FullInfo.descriptorAttributes.nParameterDataType)
                     {
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar8Unsigned:
+                        case eRADrvDataType.eRADrvUint8:
                             nMax = 8;
                             break;
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar16Unsigned:
+                        case eRADrvDataType.eRADrvUint16:
                             nMax = 16;
                             break;
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar32Unsigned:
+                        case eRADrvDataType.eRADrvUint32:
                             nMax = 32;
                             break;
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar8UnsignedBitField:
+                        case eRADrvDataType.eRADrvBitEnum8_default:
                             nMax = 8;
                             reallyHasBits = false;
                             break;
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar16UnsignedBitField:
+                        case eRADrvDataType.eRADrvBitEnum16:
                             nMax = 16;
                             reallyHasBits = false;
                             break;
-                        case DeviceAccessConstantsAndStructures.eRADrvDataType.kRADrvScalar32UnsignedBitField:
+                        case eRADrvDataType.eRADrvBitEnum32:
                             nMax = 32;
                             reallyHasBits = false;
                             break;
@@ -351,7 +350,7 @@ namespace DataLoggingWizard
             // make the values from the box
             if (FromBox)
             {
-                intervalTotalSeconds = Convert.ToInt32(Box.Text);
+                intervalTotalSeconds = Convert.ToInt32(Box.MaskedTextProvider.ToString(true, false)); // digits and prompts, as Text gives with IncludePrompt (Mono's Text keeps the literals)
                 intervalTotal = 100 * 100;
 
                 hours = intervalTotalSeconds / intervalTotal;
@@ -866,7 +865,7 @@ namespace DataLoggingWizard
             base.OnPageShow();
             if (this.parameterSelector1.SelectedParameter == null)
             {
-                this.parameterSelector1.SelectedParameter = new ParameterID(base.portNumber, 1, ParameterType.System);
+                this.parameterSelector1.SelectedParameter = new ParameterID(base.portNumber, 1, ParameterType.RealParameter);
                 return;
             }
             this.parameterSelector1.SelectedParameter = this.parameterSelector1.SelectedParameter;

@@ -50,7 +50,7 @@ namespace DataLoggingWizard
                     #pragma warning disable 168
                     IntPtr h = activeForm.Handle;
                     #pragma warning restore
-                    SendMessage(activeForm.Handle, Win32.MSG.WM_SETCURSOR, activeForm.Handle, new IntPtr(Win32.Cursor.HTCLIENT));
+                    try { SendMessage(activeForm.Handle, Win32.MSG.WM_SETCURSOR, activeForm.Handle, new IntPtr(Win32.Cursor.HTCLIENT)); } catch (TypeLoadException) { } // no user32 here: the cursor updates on the next move
                 }
             }
         }

@@ -264,7 +264,7 @@ namespace HighSpeedTrendWizard
             // OnEnabledChanged both re-run this check.
             if (!m_used || !Enabled)
                 m_error = string.Empty;
-            else if (pid == null || ((pid.Number == 0) && (pid.Port == 0) && (pid.Type == ParameterType.PT_NONE)))
+            else if (pid == null || ((pid.Number == 0) && (pid.Port == 0) && (pid.Type == ParameterType.Undefined)))
             {
                 if (m_errorOnNoSelect)
                     m_error = My.Resources.Resources.NeedToSelectParameter;

@@ -81,7 +81,7 @@ namespace HighSpeedTrendWizard
             {
                 // A null ID, a number below 1 or a type of pt_None disables the reference instead
                 // of storing it.
-                if (value == null || value.Number < 1 || value.Type == ParameterType.pt_None)
+                if (value == null || value.Number < 1 || value.Type == ParameterType.Undefined)
                 {
                     IsDisabled = true;
                     return;

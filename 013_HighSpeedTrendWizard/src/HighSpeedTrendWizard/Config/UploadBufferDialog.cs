@@ -1,5 +1,4 @@
-using MDHelper;
-using MDHelper.Extensions;
+using ZenmeTro;
 using System;
 using System.ComponentModel;
 using System.Drawing;

@@ -10,11 +10,12 @@ namespace HighSpeedTrendWizard.TrendForm
 
 	[
 		ZenmeTro.WizardDescTip("HighSpeedTrendWizard.Properties.Resources", typeof(HighSpeedTrendForm)), 
-		ZenmeTro.WizardType(WizardTypes.wtActive), 
-		ZenmeTro.SupportedProtocols(ProtocolFlags.dpMVI70_CIP), 
-		ZenmeTro.SupportedClientLevels(ClientLevelFlags.clProgramming | ClientLevelFlags.clService), 
+		ZenmeTro.WizardType(WizardTypes.Diagnostic), 
+		ZenmeTro.SupportedProtocols(ProtocolFlags.DPI), 
+		ZenmeTro.SupportedClientLevels(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2), 
 		ZenmeTro.SupportedClientVersion("5.02,-1,-1"), 
-		ZenmeTro.SupportedPlatforms(PlatformFlags.pfDriverworks | PlatformFlags.pfPCSoftware | PlatformFlags.pfHMI)		
+		ZenmeTro.SupportedPlatforms(PlatformFlags.WIN_32),
+		ZenmeTro.CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_LINE, AccessModes.READ_WRITE, "155:1.0")
 	]		
 	public class HighSpeedTrendForm : TreeWizardForm
 	{
