@@ -48,7 +48,8 @@ namespace DriveStub
 
         public static string Folder { get { return Path.Combine(Path.GetDirectoryName(new Uri(typeof(Drive).Assembly.CodeBase).LocalPath), "drives"); } }
         public static Drive[] All { get { lock (s_drives) return s_drives.ToArray(); } }
-        public static Drive ByPort(int port) { return All.FirstOrDefault(d => d.Ports.Contains(port)); }
+        /// <summary>The drive loaded last on the port: a newly loaded drive takes its ports (schemas stay apart by Instance).</summary>
+        public static Drive ByPort(int port) { return All.LastOrDefault(d => d.Ports.Contains(port)); }
         public static Drive ByInstance(int instance) { return All.FirstOrDefault(d => d.Instance == instance); }
         public static void Clear() { lock (s_drives) s_drives.Clear(); }
         /// <summary>Takes the drive off (false) or puts it back (true) where ByPort and ByInstance look.</summary>

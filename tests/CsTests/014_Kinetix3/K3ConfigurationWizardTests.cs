@@ -1,37 +1,26 @@
-using System;
 using System.Linq;
 using System.Windows.Forms;
 using CsTests;
-using DriveStub;
 using Kinetix3_Configuration_Wizard;
-using RADrvAPIDE;
 using Xunit;
-using ZenmeTro;
 
 /// <summary>The Kinetix 3 configuration wizard (014) over its stand-in drive (kinetix3.txt), which takes port 0 for each test.</summary>
-public class K3ConfigurationWizardTests : IDisposable
+public class K3ConfigurationWizardTests : DriveTest
 {
-    readonly Drive[] m_others = Drive.All.Where(d => d.Ports.Contains(0)).ToArray();
-    readonly Drive m_drive;
     readonly K3ConfigurationWizard m_wizard;
 
-    public K3ConfigurationWizardTests()
+    public K3ConfigurationWizardTests() : base("kinetix3")
     {
-        foreach (Drive d in m_others) d.SetRegistered(false);
-        m_drive = Drive.Load("kinetix3");
-        m_wizard = new K3ConfigurationWizard(new DeviceAccessDE(0, eClientApp.OEM));
+        m_wizard = new K3ConfigurationWizard(Access());
         m_wizard.Show();
         Application.DoEvents();
     }
 
-    public void Dispose()
+    public override void Dispose()
     {
         m_wizard.Dispose();
-        m_drive.SetRegistered(false);
-        foreach (Drive d in m_others) d.SetRegistered(true);
+        base.Dispose();
     }
-
-    int Value(int number) { int v; m_drive.Read(number, out v); return v; }
 
     /// <summary>Shows the page and clicks the value cell of the named row, as a user opens its editor.</summary>
     K3ListViewItem Click(string page, string row)
@@ -67,7 +56,7 @@ public class K3ConfigurationWizardTests : IDisposable
     public void AValueEnteredInTheListIsWrittenToTheDrive()
     {
         Enter("Motion", "Velocity Limit", "1234");
-        Assert.Equal(1234, Value(960));
+        Assert.Equal(1234, Read(960));
     }
 
     [Fact]
@@ -79,7 +68,7 @@ public class K3ConfigurationWizardTests : IDisposable
         Enter("Units", "User Velocity Unit", "in/min");
         Enter("Units", "User Velocity Scale", "2");
         K3ListViewItem limit = Click("Motion", "Velocity Limit");
-        Assert.Equal(0x3200, Value(958));
+        Assert.Equal(0x3200, Read(958));
         Assert.Equal(new[] { (1500.0).ToString("F2"), "in/min" }, new[] { limit.SubItems[2].Text, limit.SubItems[3].Text });
     }
 
@@ -94,7 +83,7 @@ public class K3ConfigurationWizardTests : IDisposable
             Application.DoEvents();
             Assert.Equal(2, closer.Closed);
         }
-        Assert.Equal(250, Value(964));
-        Assert.Equal(0x3100, Value(890));
+        Assert.Equal(250, Read(964));
+        Assert.Equal(0x3100, Read(890));
     }
 }

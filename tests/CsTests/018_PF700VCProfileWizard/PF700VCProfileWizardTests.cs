@@ -3,58 +3,39 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Linq;
 using System.Reflection;
-using System.Threading;
 using System.Windows.Forms;
+using CsTests;
 using DriveStub;
 using PF700VCProfileWizard;
-using RADrvAPIDE;
 using SylaTec;
 using Xunit;
-using ZenmeTro;
 using Wizard = PF700VCProfileWizard.PF700VC_ProfileWizard;
 
 /// <summary>The PF700VC profile wizard over the PowerFlex 700VC stand-in drive (pf700vc.txt), which takes port 0 for each test.</summary>
-public class PF700VCProfileWizardTests : IDisposable
+public class PF700VCProfileWizardTests : DriveTest
 {
-    readonly Drive[] m_others = Drive.All.Where(d => d.Ports.Contains(0)).ToArray();
-    readonly Drive m_drive;
     readonly Wizard m_wizard;
 
-    public PF700VCProfileWizardTests()
+    public PF700VCProfileWizardTests() : base("pf700vc")
     {
-        foreach (Drive d in m_others) d.SetRegistered(false);
-        m_drive = Drive.Load("pf700vc");
-        m_wizard = new Wizard(new DeviceAccessDE(0, eClientApp.OEM));
+        m_wizard = new Wizard(Access());
     }
 
-    public void Dispose()
+    public override void Dispose()
     {
         m_wizard.Dispose();
-        m_drive.SetRegistered(false);
-        foreach (Drive d in m_others) d.SetRegistered(true);
+        base.Dispose();
     }
 
     void Open(params Action<Drive>[] setup)
     {
         foreach (Action<Drive> s in setup) s(m_drive);
-        m_wizard.Show();
-        Pump();
+        Shown(m_wizard);
     }
 
-    static void Pump()
-    {
-        for (int i = 0; i < 10; i++) { Application.DoEvents(); Thread.Sleep(20); }
-    }
+    T Find<T>(string name) where T : Control { return Find<T>(m_wizard, name); }
 
-    T Find<T>(string name) where T : Control { return (T)m_wizard.Controls.Find(name, true).Single(); }
-
-    Button Button(string name) { return (Button)typeof(TreeWizardForm).GetField(name, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(m_wizard); }
-
-    void Click(string button)
-    {
-        Button(button).PerformClick();
-        Pump();
-    }
+    void Click(string button) { Click(m_wizard, button); }
 
     /// <summary>What leaving a text box does: validating (a parameter text box takes its text) and validated.</summary>
     static void Enter(Control box, string text)
@@ -64,8 +45,6 @@ public class PF700VCProfileWizardTests : IDisposable
         typeof(Control).GetMethod("OnValidated", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(box, new object[] { EventArgs.Empty });
         Pump();
     }
-
-    int Read(int number) { int value; m_drive.Read(number, out value); return value; }
 
     [Fact]
     public void TheWelcomePageHoldsTheUserUntilTheRequiredSettingsAreAcceptedAndFinishWritesThem()

@@ -15,10 +15,8 @@ public class PF755PCAMWizardTests : PF755Drive
     [Fact]
     public void ACamPointEditedInTheTableIsWrittenOnFinish()
     {
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             DataGridView grid = CamGrid(w);
             grid.CurrentCell = grid[1, 2];
             grid.BeginEdit(true);
@@ -34,10 +32,8 @@ public class PF755PCAMWizardTests : PF755Drive
     [Fact]
     public void EachSegmentsTypeIsItsPointsBitOfTheTypeParameter()
     {
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             DataGridView grid = CamGrid(w);
             foreach (var (row, button) in new[] { (1, "CubicButton"), (2, "CubicButton"), (1, "LinearButton"), (3, "CubicButton") })
             {

@@ -1,13 +1,9 @@
 using System;
-using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using CsTests;
 using GalroLia;
-using Microsoft.Win32;
 using PF755_StartupWizard;
 using Xunit;
-using ZenmeTro;
 using Wizard = PF755_StartupWizard.PF755_StartupWizard;
 
 /// <summary>The PF755 start-up wizard's date and time page over the drive's clock object (class 24).</summary>
@@ -36,10 +32,8 @@ public class PF755StartupWizardTests : PF755Drive
     [Fact]
     public void TheDeviceTimeIsSetThroughThePageAndReadBack()
     {
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             string shown = PressAndAnswer(w, "b3SetDeviceTime", dlg => dlg.Controls.OfType<DateTimePicker>().Single().Value = new DateTime(2031, 5, 6, 7, 8, 9));
             byte[] data = new byte[32];
             int size = 0;
@@ -53,10 +47,8 @@ public class PF755StartupWizardTests : PF755Drive
     [Fact]
     public void AChosenTimeZoneBecomesTheDrivesActiveZone()
     {
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             string shown = PressAndAnswer(w, "b1SetTimeZoneButton", dlg => dlg.Controls.OfType<ComboBox>().Single().SelectedIndex = 2);
             byte[] data = new byte[4];
             int size = 0;
@@ -69,18 +61,9 @@ public class PF755StartupWizardTests : PF755Drive
     [Fact]
     public void TheBrowserOffersTheThree755WizardsOnTheDrive()
     {
-        string dir = Path.Combine(Path.GetTempPath(), "pf755host") + Path.DirectorySeparatorChar;
-        Directory.CreateDirectory(dir);
-        File.Copy(typeof(Microsoft.VisualBasic.Interaction).Assembly.Location, dir + "DriveExplorer Lite.exe", true);
-        using (RegistryKey rk = Registry.LocalMachine.CreateSubKey(@"Software\Fenlevio Automation\DriveExplorer Lite"))
-            rk.SetValue("InstallPath", dir);
-        DeviceAccess da = Access();
-        BrowserForm browser = new BrowserForm(ref da);
-        browser.SetDeviceAsReadOnly(false);
-        browser.SetClientLevel((int)(ClientLevelFlags.SupportsLevel1 | ClientLevelFlags.SupportsLevel2));
-        CompatibleWizardCollection list = new CompatibleWizardCollection();
-        browser.GetCompatibleWizards(1, ref list);
-        string[] classes = list.Cast<CompatibleWizard>().Select(x => x.Class).ToArray();
+        CompatibleWizard[] listed;
+        Browser(out listed);
+        string[] classes = listed.Select(x => x.Class).ToArray();
         Assert.Contains(typeof(Wizard).FullName, classes);
         Assert.Contains(typeof(PF755ProfileWizard.PF755_ProfileWizard).FullName, classes);
         Assert.Contains(typeof(PF755_PCAMWizard.PF755_PCAMWizard).FullName, classes);

@@ -12,10 +12,8 @@ public class PF755ProfileWizardTests : PF755Drive
     public void HomingTurnedOnWithAFindHomeSpeedAndStartStepIsWrittenOnFinish()
     {
         m_drive.Write(734, 22001);
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             w.SetCurrentPage(1);
             Pump();
             Find<RadioButton>(Find<ParameterRadioButton>(w, "EnableHomingRadioButton"), "trueRadioButton").PerformClick();
@@ -31,10 +29,8 @@ public class PF755ProfileWizardTests : PF755Drive
     [Fact]
     public void AStepEditedInTheSummaryIsWrittenOnFinish()
     {
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             w.SetCurrentPage(18);
             Pump();
             StepInfo step = w.StepsInformation.Steps[1];
@@ -55,10 +51,8 @@ public class PF755ProfileWizardTests : PF755Drive
         m_drive.Write(1257, 5);
         m_drive.Write(1270, 4);
         m_drive.Write(1277, 2);
-        using (Wizard w = new Wizard(Access()))
+        using (Wizard w = Shown(new Wizard(Access())))
         {
-            w.Show();
-            Pump();
             Assert.Equal(new[] { 2, 3, 5 }, w.StepsInformation.Steps.Where(s => s.IsStepUsed).Select(s => s.Step));
             Assert.True(w.StepsInformation.Steps[4].IsStepParamUsed(6));
             Assert.False(w.StepsInformation.Steps[2].IsStepParamUsed(6));

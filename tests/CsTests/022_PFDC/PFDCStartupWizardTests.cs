@@ -1,58 +1,23 @@
-using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Reflection;
-using System.Threading;
 using System.Windows.Forms;
 using CsTests;
-using DriveStub;
-using RADrvAPIDE;
-using SylaTec;
 using Xunit;
-using ZenmeTro;
 using Wizard = PFDCStartupWizard.PFDCStartupWizard;
 
 /// <summary>The PowerFlex DC start-up wizard over its stand-in drive (pfdc.txt), which takes port 0 for each test.</summary>
-public class PFDCStartupWizardTests : IDisposable
+public class PFDCStartupWizardTests : DriveTest
 {
-    readonly Drive[] m_others = Drive.All.Where(d => d.Ports.Contains(0)).ToArray();
-    readonly Drive m_drive;
     readonly List<int> m_writes452 = new List<int>();
 
-    public PFDCStartupWizardTests()
+    public PFDCStartupWizardTests() : base("pfdc")
     {
-        foreach (Drive d in m_others) d.SetRegistered(false);
-        m_drive = Drive.Load("pfdc");
         m_drive.ParameterChanged += (s, e) => { if (e.Number == 452) m_writes452.Add(e.Value); };
-    }
-
-    public void Dispose()
-    {
-        m_drive.SetRegistered(false);
-        foreach (Drive d in m_others) d.SetRegistered(true);
-    }
-
-    static void Pump(int n = 10)
-    {
-        for (int i = 0; i < n; i++) { Application.DoEvents(); Thread.Sleep(20); }
-    }
-
-    static T Find<T>(Control c, string name) where T : Control
-    {
-        return (T)c.Controls.Find(name, true).Single();
-    }
-
-    static void Click(Wizard w, string button)
-    {
-        ((Button)typeof(TreeWizardForm).GetField(button, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(w)).PerformClick();
-        Pump();
     }
 
     static Wizard OpenAt(int page)
     {
-        Wizard w = new Wizard(new DeviceAccessDE(0, eClientApp.OEM));
-        w.Show();
-        Pump();
+        Wizard w = Shown(new Wizard(Access()));
         for (int i = 0; i < page; i++) Click(w, "nextButton");
         return w;
     }
@@ -60,7 +25,6 @@ public class PFDCStartupWizardTests : IDisposable
     [Fact]
     public void AnAnalogInputConfigShowsItsSwitchAndIsWrittenOnFinish()
     {
-        int value;
         using (Wizard w = OpenAt(2))
         {
             ComboBox config = Find<ComboBox>(w.CurrentPage, "AnalogIn1ConfigComboBox");
@@ -68,8 +32,7 @@ public class PFDCStartupWizardTests : IDisposable
             Assert.Equal("Analog input 2 is set for a current signal: set switch S2 on the control board to current.", w.WizardInfoProvider.GetError(config));
             Click(w, "finishButton");
         }
-        m_drive.Read(76, out value);
-        Assert.Equal(3, value);
+        Assert.Equal(3, Read(76));
     }
 
     [Fact]

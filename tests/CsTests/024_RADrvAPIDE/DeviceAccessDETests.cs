@@ -1,32 +1,12 @@
-using System;
-using System.Collections.Generic;
-using System.Diagnostics;
-using System.Windows.Forms;
-using DataEngineering;
+using CsTests;
 using DriveStub;
 using RADrvAPIDE;
 using Xunit;
 using ZenmeTro;
 
-public class DeviceAccessDETests
+public class DeviceAccessDETests : DeviceAccessTests
 {
-    static readonly Drive s_drive = Drive.ByPort(1) ?? Drive.Load("test");
-    readonly DeviceAccessDE m_da = new DeviceAccessDE(1, eClientApp.OEM);
-
-    [Fact]
-    public void WrittenValueReadsBackRawAndAsEngineeringString()
-    {
-        int raw;
-        string eng;
-        Assert.Equal(0, m_da.SetParameterValue(1, 41, 250));
-        Assert.Equal(0, m_da.GetParameterValue(1, 41, out raw));
-        Assert.Equal(0, m_da.GetParameterEngineerValueString(1, 41, out eng));
-        Assert.Equal(250, raw);
-        Assert.Equal(2.5.ToString("F2"), eng);
-        Assert.Equal(0, m_da.SetParameterEngineerValueString(1, 41, 3.75.ToString()));
-        m_da.GetParameterValue(1, 41, out raw);
-        Assert.Equal(375, raw);
-    }
+    public DeviceAccessDETests() : base(Drive.ByPort(1) ?? Drive.Load("test"), new DeviceAccessDE(1, eClientApp.OEM), 1) { }
 
     [Fact]
     public void OutOfRangeReadOnlyAndUnknownWritesAreRefused()
@@ -40,36 +20,6 @@ public class DeviceAccessDETests
         Assert.NotEqual(0, m_da.SetParameterValue(1, 41, 200));
         m_da.GetParameterValue(1, 41, out raw);
         Assert.Equal(100, raw);
-    }
-
-    [Fact]
-    public void EnumTextNamesTheValue()
-    {
-        string text;
-        Assert.Equal(0, m_da.GetEnumText(1, 90, 2, out text));
-        Assert.Equal("Preset Spd 1", text);
-    }
-
-    [Fact]
-    public void AcquisitionUpdateDeliversValueChangedOnDrive()
-    {
-        var got = new List<ParameterValue_ID>();
-        IRAAcquisitionUpdate au = m_da.GetNewAcquisitionUpdate(null);
-        try
-        {
-            au.ParametersUpdate += (s, e) => got.AddRange(e.ParameterInfo);
-            au.Parameters.AddUpdate(new List<ParameterID> { new ParameterID(1, 90, ParameterType.RealParameter) });
-            au.Parameters.StartUpdates(100, UpdatePriority.Normal);
-            s_drive.Set(s_drive.Find(90), 2);
-            var watch = Stopwatch.StartNew();
-            while (!got.Exists(v => v.InternalValue == 2) && watch.ElapsedMilliseconds < 5000)
-                Application.DoEvents();
-            Assert.Contains(got, v => v.InternalValue == 2 && v.ParameterID.Number == 90);
-        }
-        finally
-        {
-            au.Dispose();
-        }
     }
 
     [Fact]

@@ -1,19 +1,17 @@
-using System.Collections.Generic;
-using System.Diagnostics;
 using System.IO;
 using System.Linq;
-using System.Windows.Forms;
-using DataEngineering;
+using CsTests;
 using DriveStub;
 using GalroLia;
 using RADrvAPIDT;
 using Xunit;
 using ZenmeTro;
 
-public class DeviceAccessDTTests
+public class DeviceAccessDTTests : DeviceAccessTests
 {
     static readonly Drive s_drive = LoadDrive();
-    readonly DeviceAccessDT m_da = new DeviceAccessDT(s_drive.Instance, eClientApp.DriveTools);
+
+    public DeviceAccessDTTests() : base(s_drive, new DeviceAccessDT(s_drive.Instance, eClientApp.DriveTools), 0) { }
 
     static Drive LoadDrive()
     {
@@ -24,21 +22,6 @@ public class DeviceAccessDTTests
     }
 
     [Fact]
-    public void WrittenValueReadsBackRawAndAsEngineeringString()
-    {
-        int raw;
-        string eng;
-        Assert.Equal(0, m_da.SetParameterValue(0, 41, 250));
-        Assert.Equal(0, m_da.GetParameterValue(0, 41, out raw));
-        Assert.Equal(0, m_da.GetParameterEngineerValueString(0, 41, out eng));
-        Assert.Equal(250, raw);
-        Assert.Equal(2.5.ToString("F2"), eng);
-        Assert.Equal(0, m_da.SetParameterEngineerValueString(0, 41, 3.75.ToString()));
-        m_da.GetParameterValue(0, 41, out raw);
-        Assert.Equal(375, raw);
-    }
-
-    [Fact]
     public void OutOfRangeWriteIsRefusedWithMinusOne()
     {
         int raw;
@@ -46,36 +29,6 @@ public class DeviceAccessDTTests
         Assert.Equal(-1, m_da.SetParameterValue(0, 41, 36001));
         m_da.GetParameterValue(0, 41, out raw);
         Assert.Equal(100, raw);
-    }
-
-    [Fact]
-    public void EnumTextNamesTheValue()
-    {
-        string text;
-        Assert.Equal(0, m_da.GetEnumText(0, 90, 2, out text));
-        Assert.Equal("Preset Spd 1", text);
-    }
-
-    [Fact]
-    public void AcquisitionUpdateDeliversValueChangedOnDrive()
-    {
-        var got = new List<ParameterValue_ID>();
-        IRAAcquisitionUpdate au = m_da.GetNewAcquisitionUpdate(null);
-        try
-        {
-            au.ParametersUpdate += (s, e) => got.AddRange(e.ParameterInfo);
-            au.Parameters.AddUpdate(new List<ParameterID> { new ParameterID(0, 90, ParameterType.RealParameter) });
-            au.Parameters.StartUpdates(100, UpdatePriority.Normal);
-            s_drive.Set(s_drive.Find(90), 2);
-            var watch = Stopwatch.StartNew();
-            while (!got.Exists(v => v.InternalValue == 2) && watch.ElapsedMilliseconds < 5000)
-                Application.DoEvents();
-            Assert.Contains(got, v => v.InternalValue == 2 && v.ParameterID.Number == 90);
-        }
-        finally
-        {
-            au.Dispose();
-        }
     }
 }
 

@@ -1,33 +1,16 @@
-Imports DriveStub
-Imports RADrvAPIDE
-Imports ZenmeTro
 Imports PF4StartupWizard
 
 ''' <summary>The PF4 start-up wizard (005) on its stand-in drive.</summary>
 Public Class PF4WizardTests
-    Private ReadOnly m_Drive As Drive
+    Inherits WizardTests(Of PF4StartupWizard.PF4StartupWizard)
 
     Public Sub New()
-        Drive.Clear()
-        m_Drive = Drive.Load("pf4")
+        MyBase.New("pf4")
     End Sub
-
-    Private Function Open() As PF4StartupWizard.PF4StartupWizard
-        Dim w As New PF4StartupWizard.PF4StartupWizard(New DeviceAccessDE(0, eClientApp.OEM))
-        w.Show()
-        Application.DoEvents()
-        Return w
-    End Function
 
     <Fact>
     Public Sub StartSourceChoiceIsWrittenOnFinish()
-        Using w = Open()
-            WizardUi.Show(Of PF4_DigitalIn_Page)(w, "startComboBox").SelectedEnum = 2
-            WizardUi.Press(w, "Finish")
-            Dim value As Integer
-            m_Drive.Read(36, value)
-            Assert.Equal(2, value)
-        End Using
+        Assert.Equal(2, ChosenOnFinish(Of PF4_DigitalIn_Page)("startComboBox", 2, 36))
     End Sub
 
     <Fact>

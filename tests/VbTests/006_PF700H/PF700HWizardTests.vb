@@ -1,27 +1,12 @@
-Imports DriveStub
-Imports RADrvAPIDE
-Imports ZenmeTro
 Imports PF700HStartupWizard
 
 ''' <summary>The PF700H start-up wizard (006) on its stand-in drive.</summary>
 Public Class PF700HWizardTests
-    Private ReadOnly m_Drive As Drive
+    Inherits WizardTests(Of PF700HStartupWizard.PF700HStartupWizard)
 
     Public Sub New()
-        Drive.Clear()
-        m_Drive = Drive.Load("pf700h")
+        MyBase.New("pf700h")
     End Sub
-
-    Private Function Open() As PF700HStartupWizard.PF700HStartupWizard
-        Dim w As New PF700HStartupWizard.PF700HStartupWizard(New DeviceAccessDE(0, eClientApp.OEM))
-        w.Show()
-        Application.DoEvents()
-        Return w
-    End Function
-
-    Private Function Value(ByVal number As Integer) As Integer
-        m_Drive.Read(number, Value)
-    End Function
 
     <Fact>
     Public Sub BrowserListsAndLaunchesTheWizardForTheDrive()

@@ -1,28 +1,13 @@
-Imports DriveStub
-Imports RADrvAPIDE
 Imports SylaTec
-Imports ZenmeTro
 Imports PF70ECStartupWizard
 
 ''' <summary>The PF70EC start-up wizard (012) on its stand-in drive.</summary>
 Public Class PF70ECWizardTests
-    Private ReadOnly m_Drive As Drive
+    Inherits WizardTests(Of PF70ECStartupWizard.PF70ECStartupWizard)
 
     Public Sub New()
-        Drive.Clear()
-        m_Drive = Drive.Load("pf70ec")
+        MyBase.New("pf70ec")
     End Sub
-
-    Private Function Open() As PF70ECStartupWizard.PF70ECStartupWizard
-        Dim w As New PF70ECStartupWizard.PF70ECStartupWizard(New DeviceAccessDE(0, eClientApp.OEM))
-        w.Show()
-        Application.DoEvents()
-        Return w
-    End Function
-
-    Private Function Value(ByVal number As Integer) As Integer
-        m_Drive.Read(number, Value)
-    End Function
 
     <Fact>
     Public Sub EncoderChosenInVectorModeIsWrittenOnFinish()

@@ -1,26 +1,12 @@
-Imports DriveStub
-Imports RADrvAPIDE
 Imports SafeSpeedMonitorStartupWizard
 
 ''' <summary>The safe speed monitor wizard (029 with 015's welcome page) on its stand-in safety monitor.</summary>
 Public Class SafeSpeedMonitorWizardTests
-    Private ReadOnly m_Drive As Drive
+    Inherits WizardTests(Of SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard)
 
     Public Sub New()
-        Drive.Clear()
-        m_Drive = Drive.Load("SafeSpeedMonitor")
+        MyBase.New("SafeSpeedMonitor")
     End Sub
-
-    Private Function Open() As SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard
-        Dim w As New SafeSpeedMonitorStartupWizard.SafeSpeedMonitorStartupWizard(New DeviceAccessDE(0, ZenmeTro.eClientApp.DriveExplorer))
-        w.Show()
-        Application.DoEvents()
-        Return w
-    End Function
-
-    Private Function Value(ByVal number As Integer) As Integer
-        m_Drive.Read(number, Value)
-    End Function
 
     <Fact>
     Public Sub BrowserListsAndLaunchesTheWizardForTheSafetyMonitor()
@@ -29,7 +15,7 @@ Public Class SafeSpeedMonitorWizardTests
 
     <Fact>
     Public Sub SafetyModeChoiceReachesTheDriveOnFinish()
-        Using w = Open()
+        Using w = Open(ZenmeTro.eClientApp.DriveExplorer)
             WizardUi.Show(Of SafeSpeedMonitor_Safety_Mode_Page)(w, "StopType_SLS").Checked = True
             WizardUi.Press(w, "Finish")
             Assert.Equal(3, Value(21))
@@ -41,7 +27,7 @@ Public Class SafeSpeedMonitorWizardTests
     <InlineData(False, True)>
     Public Sub FinishIsShownOnlyForAnOfflineDevice(ByVal online As Boolean, ByVal shown As Boolean)
         m_Drive.Online = online
-        Using w = Open()
+        Using w = Open(ZenmeTro.eClientApp.DriveExplorer)
             Assert.Equal(shown, FindButton(w, "Finish").Visible)
         End Using
     End Sub
@@ -49,7 +35,7 @@ Public Class SafeSpeedMonitorWizardTests
     <Fact>
     Public Sub PendingChangesPageUnlocksAndLocksOnlyWithTheRightPassword()
         m_Drive.Online = True
-        Using w = Open(), closer As New ModalCloser()
+        Using w = Open(ZenmeTro.eClientApp.DriveExplorer), closer As New ModalCloser()
             Dim password = WizardUi.Show(Of SafeSpeedMonitor_Pending_Changes_Page)(w, "passwordTextBox")
             password.Text = "1111"
             WaitFor(Function() FindButton(w, "Unlock").Enabled)
