@@ -86,6 +86,8 @@ static class Host
 					r = args[0] == "dtwizard" ? wizard.Initialize_DT_1(drive.Instance, false) : args[0] == "idfwizard" ? wizard.Initialize_IDF(Idf(drive)) : wizard.Initialize_DE_1(drive.Ports[0], false);
 					if (r == 0) r = wizard.LaunchWizard(out ret, out again);
 					wizard.Dispose();
+					if (args[0] == "wizard")  // the host disconnects from the drive once the wizard is done with it
+						using (var de = new RADrvAPIDE.DeviceAccessDE(drive.Ports[0], ZenmeTro.eClientApp.OEM)) de.DriveExplorerDisconnected();
 					break;
 				}
 			case "adc":
