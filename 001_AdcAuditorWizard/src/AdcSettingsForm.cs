@@ -26,7 +26,7 @@ namespace AdcAuditorWizard
             m_grid.Columns.Add(new DataGridViewCheckBoxColumn { HeaderText = Resources.ColAdcEnabled });
             m_grid.Columns.Add(new DataGridViewCheckBoxColumn { HeaderText = Resources.ColFailOnError });
             m_grid.Columns.Add(new DataGridViewTextBoxColumn { HeaderText = Resources.ColPassword });
-            Button ok = PageLayout.Button(Resources.OK, delegate { ApplySettings(); DialogResult = DialogResult.OK; });
+            Button ok = PageLayout.Button(Resources.OK, delegate { if (ApplySettings()) DialogResult = DialogResult.OK; });
             Button cancel = PageLayout.Button(Resources.Cancel, null);
             cancel.DialogResult = DialogResult.Cancel;
             Button audit = PageLayout.Button(Resources.AuditButton, delegate { RunAuditor(); });
@@ -52,7 +52,9 @@ namespace AdcAuditorWizard
             }
         }
 
-        private void ApplySettings()
+        /// <summary>Takes the grid's settings; false, once the user is told, when a safety password is no number (its cell shows
+        /// the kept one again).</summary>
+        private bool ApplySettings()
         {
             m_grid.EndEdit();
             foreach (DataGridViewRow row in m_grid.Rows)
@@ -62,13 +64,21 @@ namespace AdcAuditorWizard
                 int password;
                 if (int.TryParse(Convert.ToString(row.Cells[4].Value), out password))
                     port.SafetyPassword = password;
+                else
+                {
+                    MessageBox.Show(this, string.Format(Resources.PasswordNotNumber, row.Cells[4].Value, port.PortNumber), Resources.SettingsTitle);
+                    row.Cells[4].Value = port.SafetyPassword.ToString();
+                    return false;
+                }
             }
+            return true;
         }
 
         /// <summary>Audits and downloads with the settings shown; what the auditor changed shows afterwards.</summary>
         private void RunAuditor()
         {
-            ApplySettings();
+            if (!ApplySettings())
+                return;
             if (m_adcInfo.FullDA == null)
                 m_adcInfo.FullDA = new RADrvAPIDT.DeviceAccessAdcDt(m_adcInfo.OfflineDA, m_adcInfo.OnlineDA);
             m_adcInfo.ResetDownload();

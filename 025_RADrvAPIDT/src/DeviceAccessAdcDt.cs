@@ -256,8 +256,14 @@ namespace RADrvAPIDT
         }
 
         public override int GetParameterValue(ParameterID parameterID, out int nParameterValue) { return Values(parameterID.Port).GetParameterValue(parameterID, out nParameterValue); }
-        public override int SetParameterValue(ParameterID parameterID, int nParameterValue) { return Values(parameterID.Port).SetParameterValue(parameterID, nParameterValue); }
-        public override int SetParameterValue(int nPortValue, int nParameterNumber, int nParameterValue) { return Values(nPortValue).SetParameterValue(nPortValue, nParameterNumber, nParameterValue); }
+
+        /// <summary>Refused (-1) when the value is outside the range of the device where it has the port.</summary>
+        public override int SetParameterValue(ParameterID parameterID, int nParameterValue)
+        {
+            return Descriptions(parameterID.Port).IsParameterInRange(parameterID, nParameterValue) ? Values(parameterID.Port).SetParameterValue(parameterID, nParameterValue) : -1;
+        }
+
+        public override int SetParameterValue(int nPortValue, int nParameterNumber, int nParameterValue) { return SetParameterValue(new ParameterID(nPortValue, nParameterNumber, ParameterType.RealParameter), nParameterValue); }
         public override int GetParameterLinkValue(ParameterID parameterID, out int nLinkValue) { return Values(parameterID.Port).GetParameterLinkValue(parameterID, out nLinkValue); }
         public override int GetParameterLinkValue(int nPortValue, int nParameterNumber, out int nLinkValue) { return Values(nPortValue).GetParameterLinkValue(nPortValue, nParameterNumber, out nLinkValue); }
         public override int GetPortDeviceType(int nPortValue, out bool bCurrentNodeConnection, out bool bHasRealPort, out bool bHasVirtualPort) { return Values(nPortValue).GetPortDeviceType(nPortValue, out bCurrentNodeConnection, out bHasRealPort, out bHasVirtualPort); }

@@ -166,10 +166,18 @@ namespace DriveStub
             DriveParameter p = Find(number, kind);
             if (p == null) return UnknownParameter;
             if (!p.Writable || Locked(p)) return ReadOnly;
-            if (!p.InRange(value)) return OutOfRange;
+            if (!InRange(p, value)) return OutOfRange;
             Set(p, value);
             Written(p);
             return Ok;
+        }
+
+        /// <summary>In the parameter's range and, where the description names them ("minparam=", "maxparam="), not below or above
+        /// the value of its minimum or maximum parameter.</summary>
+        public bool InRange(DriveParameter p, int value)
+        {
+            DriveParameter min = Find(p.LimitParameter(false), p.Kind), max = Find(p.LimitParameter(true), p.Kind);
+            return p.InRange(value) && p.InRange(value, min == null ? p.Min : min.Value, max == null ? p.Max : max.Value);
         }
 
         bool Locked(DriveParameter p)

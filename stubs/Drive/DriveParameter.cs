@@ -63,10 +63,20 @@ namespace DriveStub
 
         double Number_(int raw) { return Float ? BitsFloat(raw) : Unsigned ? (double)(uint)raw : raw; }
 
-        public bool InRange(int raw)
+        public bool InRange(int raw) { return InRange(raw, Min, Max); }
+
+        /// <summary>Between min and max, raw values of this parameter's type.</summary>
+        public bool InRange(int raw, int min, int max)
         {
             double v = Number_(raw);
-            return v >= Number_(Min) && v <= Number_(Max);
+            return v >= Number_(min) && v <= Number_(max);
+        }
+
+        /// <summary>The number of the parameter whose value is this one's minimum ("minparam=N") or maximum ("maxparam=N"), 0 when none.</summary>
+        public int LimitParameter(bool max)
+        {
+            string s;
+            return Extras.TryGetValue(max ? "maxparam" : "minparam", out s) ? Drive.ParseInt(s) : 0;
         }
 
         /// <summary>Bit enums read as one 0/1 digit per bit, the lowest last; enumerated values as their enum text. Engineering value = (raw + offset) * multiplier * base / (divisor * 10^decimals), as text without units (current culture unless given).</summary>

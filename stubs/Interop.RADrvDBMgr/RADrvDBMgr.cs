@@ -168,11 +168,13 @@ namespace Interop.RADrvDBMgr
 
         protected void EnumText(int nSchema, int nNumber, uint uValue, out string strText) { strText = Item(nSchema, nNumber).EnumText((int)uValue) ?? ""; }
 
-        /// <summary>2 decimals, 5 old data type (6 real, 1 bits, 3 word, 4 double word), 17 floating point decimals; others 0.</summary>
+        /// <summary>2 decimals, 5 old data type (6 real, 1 bits, 3 word, 4 double word), 14/15 the minimum/maximum parameter,
+        /// 17 floating point decimals; others 0.</summary>
         protected void Attribute(int nSchema, int nNumber, int nAttribute, out int nValue)
         {
             DriveParameter p = Item(nSchema, nNumber);
             nValue = nAttribute == 2 ? p.Decimals : nAttribute == 17 ? (p.Float ? p.Decimals : 0)
+                : nAttribute == 14 || nAttribute == 15 ? p.LimitParameter(nAttribute == 15)
                 : nAttribute == 5 ? (p.Float ? 6 : p.BitEnum ? 1 : Is16Bit(p) ? 3 : 4) : 0;
         }
 
@@ -218,8 +220,9 @@ namespace Interop.RADrvDBMgr
 
         public void IsValueInRange(int nSchema, int nNumber, uint uValue, out int nInRange)
         {
-            DriveParameter p = DriveOf(nSchema).Find(nNumber, m_kind);
-            nInRange = p != null && p.InRange((int)uValue) ? 1 : 0;
+            Drive d = DriveOf(nSchema);
+            DriveParameter p = d.Find(nNumber, m_kind);
+            nInRange = p != null && d.InRange(p, (int)uValue) ? 1 : 0;
         }
 
         public void ConvertInternalToEngineering(int nSchema, int nNumber, uint uValue, out string strValue) { strValue = Eng(Item(nSchema, nNumber), (int)uValue); }

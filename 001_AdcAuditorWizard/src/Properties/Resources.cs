@@ -59,6 +59,7 @@ namespace AdcAuditorWizard.Properties
         internal static string ColAdcEnabled { get { return S(); } }
         internal static string ColFailOnError { get { return S(); } }
         internal static string ColPassword { get { return S(); } }
+        internal static string PasswordNotNumber { get { return S(); } }
         internal static string AuditButton { get { return S(); } }
         internal static string OK { get { return S(); } }
         internal static string Cancel { get { return S(); } }

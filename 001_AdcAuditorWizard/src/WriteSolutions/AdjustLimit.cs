@@ -28,9 +28,9 @@ namespace AdcAuditorWizard.WriteSolutions
         public virtual void Init(WriteFailureItem itemFailure)
         {
             m_itemFailure = itemFailure;
-            Label label = new Label { Text = m_LabelText, Location = new Point(0, 0), AutoSize = true, MaximumSize = new Size(Width, 0) };
+            Label label = new Label { Text = m_LabelText, Location = new Point(0, 0), Size = TextRenderer.MeasureText(m_LabelText, Font, new Size(Width, 0), TextFormatFlags.WordBreak) };
             Controls.Add(label);
-            Button button = new Button { Text = m_buttonText, AutoSize = true, Location = new Point(0, label.PreferredHeight + 6) };
+            Button button = new Button { Text = m_buttonText, AutoSize = true, Location = new Point(0, label.Bottom + 6) };
             Controls.Add(button);
             Height = button.Bottom + 4;
             button.Click += delegate

@@ -1,9 +1,11 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using AdcAuditorWizard;
+using AdcAuditorWizard.WriteSolutions;
 using CsTests;
 using DriveStub;
 using RADrvAPIDT;
@@ -15,6 +17,7 @@ public class AdcAuditorTests : IDisposable
 {
     static readonly List<Drive> s_loaded = new List<Drive>();
     readonly Drive m_project = Load(0x82, 36000, "generic: 19 0 3 00");
+    Exception m_error;
 
     /// <summary>The drives loaded here leave port 0 to the other tests' drives.</summary>
     public void Dispose()
@@ -24,12 +27,12 @@ public class AdcAuditorTests : IDisposable
         s_loaded.Clear();
     }
 
-    /// <summary>A drive at port 0 whose P41 (project value 2.50 s) takes at most maxAccel.</summary>
+    /// <summary>A drive at port 0 whose P41 (project value 2.50 s) takes at most maxAccel; extra lines follow (and replace lines).</summary>
     static Drive Load(int family, int maxAccel, string extra = "")
     {
         string path = Path.GetTempFileName();
-        File.WriteAllText(path, "port: 0\nvendor: 1\nfamily: " + family + "\nrevision: 1.001\nfamilytext: ADC Test Drive\n" + extra +
-            "\n41 | Accel Time 1 | Secs | 0 | " + maxAccel + " | 250 | 2 | wu\n");
+        File.WriteAllText(path, "port: 0\nvendor: 1\nfamily: " + family + "\nrevision: 1.001\nfamilytext: ADC Test Drive\n" +
+            "41 | Accel Time 1 | Secs | 0 | " + maxAccel + " | 250 | 2 | wu\n" + extra + "\n");
         Drive drive = Drive.Load(path);
         s_loaded.Add(drive);
         return drive;
@@ -57,11 +60,27 @@ public class AdcAuditorTests : IDisposable
         }
     }
 
-    static int Read(Drive drive)
+    static int Read(Drive drive, int number = 41)
     {
         int value;
-        drive.Read(41, out value);
+        drive.Read(number, out value);
         return value;
+    }
+
+    /// <summary>Runs the step on the dialog of type T once it shows (from a timer, in the dialog's own loop); one that throws closes it.</summary>
+    void OnShown<T>(Action<T> step) where T : Form
+    {
+        System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
+        timer.Tick += delegate
+        {
+            T form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Modal);
+            if (form == null)
+                return;
+            timer.Dispose();
+            try { step(form); }
+            catch (Exception e) { m_error = m_error ?? e; form.Close(); }
+        };
+        timer.Start();
     }
 
     [Fact]
@@ -107,6 +126,7 @@ public class AdcAuditorTests : IDisposable
         Assert.Equal(250, Read(device));
     }
 
+    /// <summary>The edit is checked against the device's range (2.00 s), not the project's.</summary>
     [Fact]
     public void ARefusedWriteIsListedWithAnEditThatFixesItInTheProject()
     {
@@ -118,7 +138,9 @@ public class AdcAuditorTests : IDisposable
             Download(form);
             Assert.Same(form.WriteErrorPage, form.CurrentPage);
             Assert.Equal((byte)41, info.PortInfo[0].FailedMessages[0].Instance);
-            Assert.NotNull(FindEditor(form.WriteErrorPage));
+            Assert.NotNull(Find<EditValue>(form.WriteErrorPage));
+            form.GetCachedParameter(new ParameterID(0, 41, ParameterType.RealParameter)).SetValue(3.ToString("F2"));
+            Assert.False(form.WriteErrorPage.HasEdits);
             form.GetCachedParameter(new ParameterID(0, 41, ParameterType.RealParameter)).SetValue(1.5.ToString("F2"));
             Assert.True(form.WriteErrorPage.HasEdits);
             Download(form);
@@ -131,11 +153,54 @@ public class AdcAuditorTests : IDisposable
         Assert.Equal(150, Read(m_project));
     }
 
-    static AdcAuditorWizard.WriteSolutions.EditValue FindEditor(Control parent)
+    /// <summary>P41's minimum is P40's value; the project's P40 (3.00 s) was raised above its P41, so the device refuses P41
+    /// after P40 is written. The problems page offers to lower P40 in the project; after that the download passes.</summary>
+    [Fact]
+    public void ShowAuditorOffersToLowerTheLimitingParameterAndDownloadsAfterIt()
+    {
+        const string limit = "generic: 19 0 3 00\n40 | Min Accel Time | Secs | 0 | 36000 | 300 | 2 | w\n41 | Accel Time 1 | Secs | 0 | 36000 | 250 | 2 | wu | minparam=40";
+        Drive project = Load(0x82, 36000, limit), device = Load(0x82, 36000, limit);
+        string settings = "0,1,1,0;";
+        int result;
+        bool offered = false, passed = false;
+        OnShown<AdcSettingsForm>(settingsForm =>
+        {
+            OnShown<AdcAuditorForm>(form =>
+            {
+                try
+                {
+                    Download(form);
+                    AdjustLimitMin remedy = Find<AdjustLimitMin>(form.WriteErrorPage);
+                    offered = remedy != null;
+                    Find<Button>(remedy, "Change P40").PerformClick();
+                    form.GetCachedParameter(new ParameterID(0, 40, ParameterType.RealParameter)).SetValue(2.ToString("F2"));
+                    Download(form);
+                    passed = form.FinishSuccessful;
+                }
+                finally
+                {
+                    form.WriteErrorPage.HasEdits = false;
+                    form.Close();
+                }
+            });
+            Find<Button>(settingsForm, "Download to Device...").PerformClick();
+            Find<Button>(settingsForm, "OK").PerformClick();
+        });
+        new CoCOMAdcAuditLauncher().ShowAuditor(0, project.Instance, project.Instance, device.Instance, ref settings, 0, 0, out result);
+        Assert.True(offered);
+        Assert.Null(m_error);
+        Assert.True(passed);
+        Assert.Equal(1, result);
+        Assert.Equal(200, Read(device, 40));
+        Assert.Equal(250, Read(device));
+        Assert.Equal(200, Read(project, 40));
+    }
+
+    static T Find<T>(Control parent, string text = null) where T : Control
     {
         foreach (Control c in parent.Controls)
         {
-            var found = c as AdcAuditorWizard.WriteSolutions.EditValue ?? FindEditor(c);
+            T found = c is T && (text == null || c.Text.Replace("&", "") == text) ? (T)c : Find<T>(c, text);
             if (found != null)
                 return found;
         }
