@@ -109,6 +109,7 @@ namespace RADrvAPIDE
         int Describe(int nPort, int nNumber, char kind, out structFullParameterInfo info)
         {
             info = default(structFullParameterInfo);
+            info.strName = info.strUnit = "";
             int nResult;
             DriveParameter p = Find(nPort, nNumber, kind, out nResult);
             if (p == null) return nResult;
@@ -289,7 +290,7 @@ namespace RADrvAPIDE
             int nResult;
             DriveParameter p = Find(parameterID.Port, parameterID.Number, Kind(parameterID.Type), out nResult);
             strEnumText = p == null ? "" : p.EnumText(nEnumValue) ?? "";
-            return p == null ? nResult : p.EnumText(nEnumValue) == null ? Drive.NotSupported : Drive.Ok;
+            return nResult;
         }
 
         public override int ReadZeroText(ParameterID parameterID, out string strParameterEngineerValue)

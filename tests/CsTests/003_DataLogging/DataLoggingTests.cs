@@ -24,7 +24,7 @@ public class DataLoggingTests : IDisposable
     static string Description()
     {
         string path = Path.GetTempFileName();
-        File.WriteAllText(path, "port: 3\nfamily: 155\n3 | Motor Vel Fdbk | Hz | -40000 | 40000 | 0 | 2 |\n220 | Digital In Sts | | 0 | 63 | 0 | 0 | ub\n");
+        File.WriteAllText(path, "port: 3\nfamily: 155\n3 | Motor Vel Fdbk | Hz | -40000 | 40000 | 0 | 2 |\n125 | Pri Vel Fdbk Sel | | 0 | 65535 | 0 | 0 | u\n220 | Digital In Sts | | 0 | 63 | 0 | 0 | ub\n");
         return path;
     }
 
@@ -110,6 +110,23 @@ public class DataLoggingTests : IDisposable
     }
 
     [Fact]
+    public void TheDriveListNamesTheDriveParametersAndNoOthers()
+    {
+        ListView list = Field<ListView>(Field<ParameterSelector>(Choice(m_wizard), "parameterSelector1"), "ParameterList");
+        for (int i = 0; i < 500 && list.Items.Count > 3; i++)
+            Pump(1);
+        Assert.Equal(new[] { "3 Motor Vel Fdbk", "125 Pri Vel Fdbk Sel", "220 Digital In Sts" }, list.Items.Cast<ListViewItem>().Select(x => x.Text + " " + x.SubItems[1].Text));
+    }
+
+    [Fact]
+    public void AnUnsignedParameterIsChosenWithItsBits()
+    {
+        Choose(125);
+        Assert.Equal(new[] { 125 }, m_wizard.m_AllParametersToRead.Select(p => p.ParameterInformation.ParameterID.Number));
+        Assert.Equal("0: Bit 0", m_wizard.m_AllParametersToRead[0].ParameterInformation.BitEnumValues[1]);
+    }
+
+    [Fact]
     public void ASavedChoiceOpensBack()
     {
         Choose(3);
@@ -141,6 +158,7 @@ public class DataLoggingTests : IDisposable
         {
             OpenFile(m_wizard, dlw);
             Assert.Equal(2, closer.Closed);
+            Assert.EndsWith("Port number 3, Parameter number 9999", closer.LastText);
         }
         Assert.Equal(new[] { 3 }, m_wizard.m_AllParametersToRead.Select(p => p.ParameterInformation.ParameterID.Number));
     }

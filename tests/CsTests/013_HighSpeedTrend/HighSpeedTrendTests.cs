@@ -45,7 +45,9 @@ public class HighSpeedTrendTests
         try
         {
             using (HighSpeedTrendForm w = new HighSpeedTrendForm(new DeviceAccessDE(0, eClientApp.OEM)))
-            using (new ModalCloser("Save"))
+            // Only Mono's file dialog and message boxes are answered: the upload's progress dialog is left to close itself.
+            using (new ModalCloser("Save", typeof(CommonDialog).GetNestedType("DialogForm", BindingFlags.NonPublic)))
+            using (new ModalCloser(null, typeof(MessageBox).GetNestedType("MessageBoxForm", BindingFlags.NonPublic)))
             {
                 w.Show();
                 w.SetCurrentPage(1);

@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 
 namespace CsTests
@@ -9,6 +10,7 @@ namespace CsTests
     {
         private readonly Timer m_timer = new Timer { Interval = 200 };
         public int Closed { get; private set; }
+        /// <summary>The last dialog's title, or a message box's message (Mono's message box keeps it in msgbox_text).</summary>
         public string LastText { get; private set; }
 
         public ModalCloser(string button = null, Type formType = null)
@@ -18,7 +20,7 @@ namespace CsTests
                 foreach (Form f in Application.OpenForms.Cast<Form>().ToArray())
                 {
                     if (!f.Modal || (formType != null && !formType.IsInstanceOfType(f))) continue;
-                    LastText = f.Text;
+                    LastText = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic | BindingFlags.Instance)?.GetValue(f) as string ?? f.Text;
                     Button b = button == null ? null : AllControls(f).OfType<Button>().FirstOrDefault(x => x.Text.Replace("&", "") == button);
                     if (b != null) b.PerformClick(); else f.Close();
                     Closed++;
