@@ -216,13 +216,7 @@ namespace SylaTec
         {
             if (page == null || page == m_CurrentPage || !m_Pages.Contains(page))
                 return;
-            WizardPage old = m_CurrentPage;
-            if (old != null)
-            {
-                old.OnPageUnshow();
-                old.Visible = false;
-                OnWizardPageWasUpdated(old, PageChange.Unshown);
-            }
+            UnshowCurrentPage();
             m_CurrentPage = page;
             if (!pagePanel.Controls.Contains(page))
             {
@@ -230,11 +224,38 @@ namespace SylaTec
                 page.Dock = DockStyle.Fill;
                 pagePanel.Controls.Add(page);
             }
-            page.Visible = true;
+            try
+            {
+                // A page loads when first shown. Its window made beforehand, Mono loads it in this call rather than inside a
+                // window message (whose handler would take the page's exception and end the program).
+                IntPtr handle = page.Handle;
+                page.Visible = true;
+            }
+            catch (Exception ex) when (ex.HelpLink != null)
+            {
+                // The page refuses to load (e.g. while the drive runs): its Message is the text, its HelpLink the caption.
+                MessageBox.Show(this, ex.Message, ex.HelpLink, MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                m_CurrentPage = null;
+                DialogResult = DialogResult.Cancel;
+                Close();
+                return;
+            }
             page.BringToFront();
             page.WizardPageShown = true;
             page.OnPageShow();
             UpdateNavigation();
+        }
+
+        /// <summary>Leaves the current page (its OnPageUnshow runs); no page is current until the next SetCurrentPage.</summary>
+        private void UnshowCurrentPage()
+        {
+            WizardPage old = m_CurrentPage;
+            if (old == null)
+                return;
+            old.OnPageUnshow();
+            old.Visible = false;
+            OnWizardPageWasUpdated(old, PageChange.Unshown);
+            m_CurrentPage = null;
         }
 
         public TreeNode FindWizardPageTreeNode(WizardPage page)
@@ -405,7 +426,7 @@ namespace SylaTec
             {
                 if (DeviceAccessObj.ReadOnlyMode)
                     MessageBox.Show(this, My.Resources.WizardControlsResource.no_finish_read_only, Text, MessageBoxButtons.OK, MessageBoxIcon.Information);
-                else if (ShowWriteErrors(ApplyChanges()))
+                else if (WritePages(false))
                     return;
             }
             m_bFinished = true;
@@ -415,8 +436,20 @@ namespace SylaTec
 
         protected virtual void OnApply()
         {
-            ShowWriteErrors(ApplyChanges());
+            WritePages(true);
             UpdateNavigation();
+        }
+
+        /// <summary>Leaves the current page as Next does, so that its OnPageUnshow settles its values, and writes every page;
+        /// the page comes back when the wizard stays or a write fails (the page that failed, if known). True when there were errors.</summary>
+        private bool WritePages(bool stay)
+        {
+            WizardPage page = m_CurrentPage;
+            UnshowCurrentPage();
+            bool errors = ShowWriteErrors(ApplyChanges());
+            if (m_CurrentPage == null && (stay || errors))
+                SetCurrentPage(page);
+            return errors;
         }
 
         /// <summary>Writes every loaded page's pending changes through RADrvAPIForm; stops at a major error.</summary>

@@ -335,8 +335,9 @@ namespace PF755_StartupWizard
                     //Stop reading again
                     DriveUpdateThread.Interrupt();
 
-                    //Kill it from another thread
-                    DriveUpdateThread.Abort();
+                    //Kill it from another thread if the interrupt did not end it (an abort meeting the interrupt of its sleep aborts Mono)
+                    if (!DriveUpdateThread.Join(250))
+                        DriveUpdateThread.Abort();
                 }
                 catch (Exception)
                 {

@@ -1,5 +1,6 @@
 using System;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using GalroLia;
 using PF755_StartupWizard;
@@ -56,6 +57,20 @@ public class PF755StartupWizardTests : PF755Drive
             Assert.Equal(2, BitConverter.ToInt16(data, 0));
             Assert.EndsWith("|UTC+01:00 Central Europe", shown);
         }
+    }
+
+    [Fact]
+    public void CancelEndsTheClockThreadWithoutAbortingIt()
+    {
+        System.Threading.Thread clock = null;
+        int ret = Launch<Wizard>(w =>
+        {
+            for (int i = 0; i < 50 && Find<TextBox>(w, "textBox2").Text == ""; i++) Pump(); // the clock read once, its thread sleeps
+            clock = (System.Threading.Thread)typeof(PF755_DateTime).GetField("DriveUpdateThread", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(w.Pages[0]);
+            Click(w, "cancelBtn");
+        });
+        Assert.Equal((int)DialogResult.Cancel, ret);
+        Assert.Equal(System.Threading.ThreadState.Stopped, clock.ThreadState);
     }
 
     [Fact]

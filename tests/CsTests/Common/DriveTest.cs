@@ -43,6 +43,31 @@ namespace CsTests
             return browser;
         }
 
+        /// <summary>The browser lists the wizard T and launches it as for the host (past the trust prompt); 'act' runs on the
+        /// wizard once it shows. The wizard's dialog result.</summary>
+        protected static int Launch<T>(Action<T> act) where T : Form
+        {
+            CompatibleWizard[] listed;
+            BrowserForm browser = Browser(out listed);
+            CompatibleWizard cw = listed.Single(x => x.Class == typeof(T).FullName);
+            var timer = new System.Windows.Forms.Timer { Interval = 300 };
+            timer.Tick += (s, e) =>
+            {
+                T w = Application.OpenForms.OfType<T>().FirstOrDefault();
+                if (w == null) return;
+                timer.Stop();
+                act(w);
+            };
+            int ret;
+            using (timer)
+            using (new ModalCloser("Run", typeof(RADrvWizardConfirm)))
+            {
+                timer.Start();
+                Xunit.Assert.Equal(0, browser.LaunchModalFormHWND(0, cw.Assembly, cw.Class, out ret));
+            }
+            return ret;
+        }
+
         protected int Read(int number)
         {
             int value;

@@ -16,6 +16,15 @@ Public Class PF523WizardTests
         AssertFinishRefusedWhileTheDriveRuns(Of PF523_RelayOut_Page)("cmbFunction", 76)
     End Sub
 
+    <Fact>
+    Public Sub ARunningDriveIsRefusedByTheWelcomePagesMessageAndTheWizardCloses()
+        m_Drive.SetCommandAndReference(2, 100)
+        Using closer As New ModalCloser("Run")
+            Assert.Equal(CInt(DialogResult.Cancel), HostBrowser.Launch(GetType(PF523Startup)))
+            Assert.Contains("Drive Running", closer.Texts)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(eClientApp.RMF, False)>
     <InlineData(eClientApp.OEM, True)>
