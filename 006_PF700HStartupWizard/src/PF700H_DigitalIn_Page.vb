@@ -91,6 +91,8 @@ Public Class PF700H_DigitalIn_Page
         preset7TextBox.OverrideParameterBounds = True
 
         MyBase.OnLoad(e)
+        ' The inputs were checked as each loaded (In6 first), before In1 held its value: check them again.
+        SetType2Error()
         SetMinMax(preset1TextBox, Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue)
         SetMinMax(preset2TextBox, Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue)
         SetMinMax(preset3TextBox, Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue)

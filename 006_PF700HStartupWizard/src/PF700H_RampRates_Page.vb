@@ -60,6 +60,8 @@ Public Class PF700H_RampRates_Page
 
             ' Limits are derived from the cached P79 and P82 before the base load runs.
             Call ModifyMinMax()
+            ' Max speed was checked as it loaded, before these limits: check it again against them.
+            Me.maxspeedTextBox.IsValid()
 
             MyBase.OnLoad(e)
         End If

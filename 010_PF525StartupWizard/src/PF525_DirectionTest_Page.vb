@@ -490,7 +490,7 @@ Public Class PF525_DirectionTest_Page
         currentlyStopping = True
     End Sub
 
-    Protected Sub driveControl_ReceivedStatusMessage(ByVal sender As Object, ByVal e As StatusFeedbackEventArgs) Handles driveControl.ReceivedStatusMessage
+    Protected Sub driveControl_ReceivedStatusMessage(ByVal sender As Object, ByVal e As System.EventArgs) Handles driveControl.ReceivedStatusMessage
         If Me.speedReferenceComboBox.Visible Then
             ' The combo is enabled only when feedback reads 0 and the last action was a stop or
             ' jog release.

@@ -36,7 +36,6 @@ namespace Kinetix3_Configuration_Wizard
                 Group(Res.UserUnitsGroup, String(894, 8), pos = StringFloat(890), String(906, 8), vel = StringFloat(902), String(918, 8), acl = StringFloat(914))));
             AddPage(new K3Page(this, Res.MotionPage, Float(960, ParamUnitType.VelocityUnit), Float(961, ParamUnitType.AccelerationUnit),
                 Float(962, ParamUnitType.PositionUnit), Float(963, ParamUnitType.VelocityUnit), Int(964)));
-            AddPage(new PendingChangesPage());
 
             motorType.Written += p => m_scaleUnitManager.SetMotorType(p.Value);
             displayType.Written += p => m_scaleUnitManager.SetDisplayUnitType(p.Value);

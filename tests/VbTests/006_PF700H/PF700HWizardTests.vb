@@ -24,6 +24,17 @@ Public Class PF700HWizardTests
     End Sub
 
     <Fact>
+    Public Sub RampRatesAndDigitalInputsOpenWithoutErrors()
+        Using w = Open()
+            Dim maxSpeed As Control = WizardUi.Show(Of PF700H_RampRates_Page)(w, "maxspeedTextBox")
+            Assert.Equal("", w.WizardErrorProvider.GetError(maxSpeed))
+            Dim terminals As Control = WizardUi.Show(Of PF700H_DigitalIn_Page)(w, "TerminalBlock")
+            Assert.Equal("", w.WizardErrorProvider.GetError(terminals))
+            Assert.True(w.CanFinish())
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MotorDataEntryIsWrittenOnFinish()
         Using w = Open()
             WizardUi.Enter(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox"), 400.0.ToString("F1"))

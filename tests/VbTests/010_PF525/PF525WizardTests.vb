@@ -12,4 +12,15 @@ Public Class PF525WizardTests
     Public Sub LanguageChoiceIsWrittenOnFinish()
         Assert.Equal(3, ChosenOnFinish(Of PF525_Language_Page)("cmbLanguage", 3, 30))
     End Sub
+
+    <Fact>
+    Public Sub DirectionTestShowsTheDriveStatusAndFeedback()
+        Using w = Open()
+            Dim status As TextBox = WizardUi.Show(Of PF525_DirectionTest_Page)(w, "statusTextBox")
+            Dim feedback As TextBox = w.CurrentPage.Controls.Find("fdbckTextBox", True)(0)
+            WaitFor(Function() status.Text <> "")
+            Assert.NotEqual("", status.Text)
+            Assert.NotEqual("", feedback.Text)
+        End Using
+    End Sub
 End Class

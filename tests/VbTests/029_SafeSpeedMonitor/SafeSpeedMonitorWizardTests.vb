@@ -51,14 +51,6 @@ Public Class SafeSpeedMonitorWizardTests
         End Using
     End Sub
 
-    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(5)
-        While Not condition() AndAlso Date.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-    End Sub
-
     Private Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
         Return c.Controls.Cast(Of Control)().Select(Function(x) If(TypeOf x Is Button AndAlso x.Text.Replace("&", "") = text, DirectCast(x, Button), FindButton(x, text))).FirstOrDefault(Function(b) b IsNot Nothing)
     End Function

@@ -23,6 +23,15 @@ Public MustInherit Class WizardTests(Of TWizard As SylaTec.TreeWizardForm)
         Return w
     End Function
 
+    ''' <summary>Runs the message loop until the condition holds, five seconds at most.</summary>
+    Protected Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim until As Date = Date.Now.AddSeconds(5)
+        While Not condition() AndAlso Date.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
     Protected Function Value(ByVal number As Integer) As Integer
         m_Drive.Read(number, Value)
     End Function
