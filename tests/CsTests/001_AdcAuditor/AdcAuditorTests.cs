@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Linq;
 using System.Threading;
 using System.Windows.Forms;
 using AdcAuditorWizard;
@@ -17,7 +16,6 @@ public class AdcAuditorTests : IDisposable
 {
     static readonly List<Drive> s_loaded = new List<Drive>();
     readonly Drive m_project = Load(0x82, 36000, "generic: 19 0 3 00");
-    Exception m_error;
 
     /// <summary>The drives loaded here leave port 0 to the other tests' drives.</summary>
     public void Dispose()
@@ -65,22 +63,6 @@ public class AdcAuditorTests : IDisposable
         int value;
         drive.Read(number, out value);
         return value;
-    }
-
-    /// <summary>Runs the step on the dialog of type T once it shows (from a timer, in the dialog's own loop); one that throws closes it.</summary>
-    void OnShown<T>(Action<T> step) where T : Form
-    {
-        System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 200 };
-        timer.Tick += delegate
-        {
-            T form = Application.OpenForms.OfType<T>().FirstOrDefault(f => f.Modal);
-            if (form == null)
-                return;
-            timer.Dispose();
-            try { step(form); }
-            catch (Exception e) { m_error = m_error ?? e; form.Close(); }
-        };
-        timer.Start();
     }
 
     [Fact]
@@ -163,9 +145,9 @@ public class AdcAuditorTests : IDisposable
         string settings = "0,1,1,0;";
         int result;
         bool offered = false, passed = false;
-        OnShown<AdcSettingsForm>(settingsForm =>
+        using (new WhenShown<AdcSettingsForm>(settingsForm =>
         {
-            OnShown<AdcAuditorForm>(form =>
+            using (new WhenShown<AdcAuditorForm>(form =>
             {
                 try
                 {
@@ -182,13 +164,12 @@ public class AdcAuditorTests : IDisposable
                     form.WriteErrorPage.HasEdits = false;
                     form.Close();
                 }
-            });
-            Find<Button>(settingsForm, "Download to Device...").PerformClick();
+            }))
+                Find<Button>(settingsForm, "Download to Device...").PerformClick();
             Find<Button>(settingsForm, "OK").PerformClick();
-        });
-        new CoCOMAdcAuditLauncher().ShowAuditor(0, project.Instance, project.Instance, device.Instance, ref settings, 0, 0, out result);
+        }))
+            new CoCOMAdcAuditLauncher().ShowAuditor(0, project.Instance, project.Instance, device.Instance, ref settings, 0, 0, out result);
         Assert.True(offered);
-        Assert.Null(m_error);
         Assert.True(passed);
         Assert.Equal(1, result);
         Assert.Equal(200, Read(device, 40));

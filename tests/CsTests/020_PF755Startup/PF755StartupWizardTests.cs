@@ -14,18 +14,8 @@ public class PF755StartupWizardTests : PF755Drive
     static string PressAndAnswer(Wizard w, string button, Action<Form> answer)
     {
         for (int i = 0; i < 50 && Find<TextBox>(w, "textBox2").Text == ""; i++) Pump();
-        var timer = new Timer { Interval = 200 };
-        timer.Tick += (s, e) =>
-        {
-            Form dlg = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Modal);
-            if (dlg == null) return;
-            timer.Stop();
-            answer(dlg);
-            dlg.AcceptButton.PerformClick();
-        };
-        timer.Start();
-        Find<Button>(w, button).PerformClick();
-        timer.Dispose();
+        using (new CsTests.WhenShown<Form>(dlg => { answer(dlg); dlg.AcceptButton.PerformClick(); }))
+            Find<Button>(w, button).PerformClick();
         for (int i = 0; i < 20; i++) Pump();
         return Find<TextBox>(w, "CurrentTimeTB").Text + "|" + Find<TextBox>(w, "textBox2").Text;
     }

@@ -50,21 +50,10 @@ namespace CsTests
             CompatibleWizard[] listed;
             BrowserForm browser = Browser(out listed);
             CompatibleWizard cw = listed.Single(x => x.Class == typeof(T).FullName);
-            var timer = new System.Windows.Forms.Timer { Interval = 300 };
-            timer.Tick += (s, e) =>
-            {
-                T w = Application.OpenForms.OfType<T>().FirstOrDefault();
-                if (w == null) return;
-                timer.Stop();
-                act(w);
-            };
             int ret;
-            using (timer)
+            using (new WhenShown<T>(act))
             using (new ModalCloser("Run", typeof(RADrvWizardConfirm)))
-            {
-                timer.Start();
                 Xunit.Assert.Equal(0, browser.LaunchModalFormHWND(0, cw.Assembly, cw.Class, out ret));
-            }
             return ret;
         }
 
