@@ -502,6 +502,7 @@ Public Class PF525_DirectionTest_Page
         End If
         Dim actualConnectedPort As Integer
         Dim expectedStartSource As Integer
+        Dim currentStartSource As Integer
         Dim deviceStatusString As String
         'Set control enable status based on control status
         Dim running As Boolean = (driveControl.DriveLogicStatus And 2) <> 0
@@ -513,9 +514,9 @@ Public Class PF525_DirectionTest_Page
 
         DeviceAccessObj.GetConnectedPortValue(actualConnectedPort)
         expectedStartSource = GetStartSourceEnumForConnectedPort()
-        StartSource = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 46).InternalValue
+        currentStartSource = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 46).InternalValue
 
-        If (StartSource <> expectedStartSource) Then
+        If (currentStartSource <> expectedStartSource) Then
             startSourceEnumForConnectedPort = False
         Else
             startSourceEnumForConnectedPort = True

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports PF525StartupWizard
 
 ''' <summary>The PF525 start-up wizard (010) on its stand-in drive.</summary>
@@ -22,5 +23,27 @@ Public Class PF525WizardTests
             Assert.NotEqual("", status.Text)
             Assert.NotEqual("", feedback.Text)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub DirectionTestPutsTheStartSourceBackOnLeavingThePage()
+        Using w = Open(), closer As New ModalCloser("Yes")
+            Dim status As TextBox = WizardUi.Show(Of PF525_DirectionTest_Page)(w, "statusTextBox")
+            WaitFor(Function() status.Text <> "")
+            Push(w, "startBtn")
+            status.Text = ""
+            WaitFor(Function() status.Text <> "")
+            Push(w, "stopBtn")
+            WizardUi.Press(w, "Next >")
+            Assert.Equal(1, Value(46))
+        End Using
+    End Sub
+
+    ''' <summary>Presses and releases the page's button (the page acts on MouseDown and MouseUp).</summary>
+    Private Shared Sub Push(ByVal w As SylaTec.TreeWizardForm, ByVal button As String)
+        Dim b As Control = w.CurrentPage.Controls.Find(button, True)(0)
+        For Each e As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(Control).GetMethod(e, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(b, {New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0)})
+        Next
     End Sub
 End Class
