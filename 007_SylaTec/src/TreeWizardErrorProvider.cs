@@ -6,7 +6,7 @@ namespace SylaTec
 {
     /// <summary>
     /// The wizard's error provider: it keeps the controls that show an error, so the wizard can tell which pages
-    /// have errors and how many there are.
+    /// have errors and how many there are; the wizard's buttons follow each error that comes or goes.
     /// </summary>
     public class TreeWizardErrorProvider : ErrorProvider
     {
@@ -21,6 +21,9 @@ namespace SylaTec
             m_ControlsWithError.Remove(control);
             if (!string.IsNullOrEmpty(value))
                 m_ControlsWithError.Add(control);
+            TreeWizardForm form = ContainerControl as TreeWizardForm;
+            if (form != null)
+                form.UpdateNavigation();
         }
 
         [Browsable(false)]

@@ -501,7 +501,7 @@ namespace SylaTec
         }
 
         /// <summary>Brings the buttons, the tree selection and the title in line with the current page.</summary>
-        private void UpdateNavigation()
+        internal void UpdateNavigation()
         {
             int index = m_Pages.IndexOf(m_CurrentPage);
             backButton.Enabled = !m_bLockInCurrentPage && index >= 0 && NextShowable(index, -1) != null;

@@ -17,6 +17,7 @@ public class TreeWizardFormTests : IDisposable
     {
         public Wizard(DeviceAccess da) : base(da) { }
         public void Click(string button) { ((Button)typeof(TreeWizardForm).GetField(button, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).GetValue(this)).PerformClick(); Pump(); }
+        public bool FinishEnabled { get { return finishButton.Enabled; } }
     }
     class Page<T> : WizardPage where T : Control
     {
@@ -103,11 +104,22 @@ public class TreeWizardFormTests : IDisposable
             m_wizard.Click("nextButton");
             Assert.Same(m_text, m_wizard.CurrentPage);
             m_wizard.Click("finishButton");
-            Assert.Equal(2, closer.Closed);
+            Assert.Equal(1, closer.Closed);
         }
         int value;
         s_drive.Read(41, out value);
         Assert.Equal(100, value);
+    }
+
+    [Fact]
+    public void FinishFollowsAnErrorThatComesAndGoesOnThePage()
+    {
+        Assert.True(m_wizard.FinishEnabled);
+        m_text.Box.Text = "999";
+        m_text.Box.IsValid();
+        Assert.False(m_wizard.FinishEnabled);
+        m_text.Box.Text = 5.ToString("F2");
+        Assert.True(m_wizard.FinishEnabled);
     }
 
     [Fact]

@@ -48,7 +48,7 @@ Public Class PF700HWizardTests
         Using w = Open(), closer As New ModalCloser()
             WizardUi.Enter(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox"), 500.0.ToString("F1"))
             WizardUi.Press(w, "Finish")
-            Assert.Equal(1, closer.Texts.Count)
+            Assert.Empty(closer.Texts)
             Assert.Equal(4600, Value(41))
         End Using
     End Sub
