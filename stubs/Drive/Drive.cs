@@ -26,6 +26,7 @@ namespace DriveStub
         readonly object m_lock = new object();
         readonly Dictionary<string, DriveParameter> m_params = new Dictionary<string, DriveParameter>();
         readonly Dictionary<string, byte[]> m_objects = new Dictionary<string, byte[]>();
+        bool m_jogging;
 
         /// <summary>1-based load order; the DT/IDF stand-ins use it as schema instance / module number.</summary>
         public int Instance { get; private set; }
@@ -225,7 +226,7 @@ namespace DriveStub
 
         /// <summary>Common logic command bits: 1 stop, 2 start, 4 jog, 8 clear fault, 0x10 forward, 0x20 reverse.
         /// Status: 1 ready, 2 running, 4 commanded forward, 8 actual forward, 0x80 faulted, 0x100 at speed.
-        /// The feedback follows the reference while running and is 0 when stopped.</summary>
+        /// The feedback follows the reference while running and is 0 when stopped. Start latches until stop; a drive jog started stops at a command without jog.</summary>
         public void SetCommandAndReference(int command, int reference)
         {
             int old;
@@ -234,8 +235,9 @@ namespace DriveStub
                 old = Status ^ Feedback;
                 int s = Status;
                 if ((command & 8) != 0) s &= ~0x80;
-                if ((command & 1) != 0) s &= ~0x102;
+                if ((command & 1) != 0 || (m_jogging && (command & 6) == 0)) s &= ~0x102;
                 else if ((command & 6) != 0 && (s & 0x80) == 0) s |= 0x102;
+                m_jogging = (s & 2) != 0 && (command & 2) == 0 && (m_jogging || (Status & 2) == 0);
                 if ((command & 0x30) == 0x10) s |= 0xC;
                 else if ((command & 0x30) == 0x20) s &= ~0xC;
                 Command = command; Reference = reference; Status = s;
