@@ -28,6 +28,7 @@ namespace DataLoggingWizard
 			Text = ((WizardDescTipAttribute)Attribute.GetCustomAttribute(GetType(), typeof(WizardDescTipAttribute))).WizardDescription;
 			WritePagesOnFinish = false;
 			WarnIfStepsNotCompleted = false;
+			ClientSize = new System.Drawing.Size(850, 500);
 			AddPage(new WelcomePage());
 			AddPage(new ParamChoice(this));
 			AddPage(m_ProgressPage = new ProgressPage(this));
