@@ -21,11 +21,7 @@ Public Class PF4WizardTests
             For Each p14 As Integer In {2, 1}
                 m_Drive.Set(m_Drive.Find(14), p14)
                 Dim lit As PictureBox = If(p14 = 1, lamp1, lamp2), dark As PictureBox = If(p14 = 1, lamp2, lamp1)
-                Dim until As Date = Date.Now.AddSeconds(3)
-                Do While lit.BackColor <> Drawing.Color.LimeGreen AndAlso Date.Now < until
-                    Application.DoEvents()
-                    Threading.Thread.Sleep(20)
-                Loop
+                WaitFor(Function() lit.BackColor = Drawing.Color.LimeGreen, 3)
                 Assert.Equal(Drawing.Color.LimeGreen, lit.BackColor)
                 Assert.Equal(Drawing.Color.Silver, dark.BackColor)
             Next

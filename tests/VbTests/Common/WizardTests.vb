@@ -23,9 +23,9 @@ Public MustInherit Class WizardTests(Of TWizard As SylaTec.TreeWizardForm)
         Return w
     End Function
 
-    ''' <summary>Runs the message loop until the condition holds, five seconds at most.</summary>
-    Protected Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
-        Dim until As Date = Date.Now.AddSeconds(5)
+    ''' <summary>Runs the message loop until the condition holds, five seconds (or the seconds given) at most.</summary>
+    Protected Shared Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 5)
+        Dim until As Date = Date.Now.AddSeconds(seconds)
         While Not condition() AndAlso Date.Now < until
             Application.DoEvents()
             Threading.Thread.Sleep(20)
