@@ -13,7 +13,7 @@ public class PF755StartupWizardTests : PF755Drive
     /// <summary>Shows the wizard, presses a button of the date/time page, answers its dialog, then waits for the page to read the drive again.</summary>
     static string PressAndAnswer(Wizard w, string button, Action<Form> answer)
     {
-        for (int i = 0; i < 50 && Find<TextBox>(w, "textBox2").Text == ""; i++) Pump();
+        for (int i = 0; i < 50 && w.Controls.Find("textBox2", true).All(t => t.Text == ""); i++) Pump(); // the page may load a little later
         using (new CsTests.WhenShown<Form>(dlg => { answer(dlg); dlg.AcceptButton.PerformClick(); }))
             Find<Button>(w, button).PerformClick();
         for (int i = 0; i < 20; i++) Pump();
