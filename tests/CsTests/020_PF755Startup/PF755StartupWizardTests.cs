@@ -13,11 +13,17 @@ public class PF755StartupWizardTests : PF755Drive
     /// <summary>Shows the wizard, presses a button of the date/time page, answers its dialog, then waits for the page to read the drive again.</summary>
     static string PressAndAnswer(Wizard w, string button, Action<Form> answer)
     {
-        for (int i = 0; i < 50 && w.Controls.Find("textBox2", true).All(t => t.Text == ""); i++) Pump(); // the page may load a little later
+        WaitForTheClock(w);
         using (new CsTests.WhenShown<Form>(dlg => { answer(dlg); dlg.AcceptButton.PerformClick(); }))
             Find<Button>(w, button).PerformClick();
         for (int i = 0; i < 20; i++) Pump();
         return Find<TextBox>(w, "CurrentTimeTB").Text + "|" + Find<TextBox>(w, "textBox2").Text;
+    }
+
+    /// <summary>Lets the date/time page load (a little later at times) and read the drive's clock once.</summary>
+    static void WaitForTheClock(Wizard w)
+    {
+        for (int i = 0; i < 50 && w.Controls.Find("textBox2", true).All(t => t.Text == ""); i++) Pump();
     }
 
     [Fact]
@@ -55,7 +61,7 @@ public class PF755StartupWizardTests : PF755Drive
         System.Threading.Thread clock = null;
         int ret = Launch<Wizard>(w =>
         {
-            for (int i = 0; i < 50 && Find<TextBox>(w, "textBox2").Text == ""; i++) Pump(); // the clock read once, its thread sleeps
+            WaitForTheClock(w); // the clock read once, its thread sleeps
             clock = (System.Threading.Thread)typeof(PF755_DateTime).GetField("DriveUpdateThread", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(w.Pages[0]);
             Click(w, "cancelBtn");
         });
