@@ -39,7 +39,7 @@ namespace AdcAuditorWizard
                 foreach (string item in adcStrings)
                 {
                     // Each entry must hold at least four fields; fewer throws inside the try, and
-                    // the swallowing catch ends the call with cancel.
+                    // the catch reports it and ends the call with cancel.
                     string[] settings = item.Split(new char[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
                     byte port = byte.Parse(settings[0]);
                     int adcEnabled = int.Parse(settings[1]);
@@ -88,18 +88,20 @@ namespace AdcAuditorWizard
                                     item.Value.SafetyPassword);
                             }
                         }
-                        adcSettings = sb.ToString();
                         // Copies the edited clone back into a fresh offline access object,
                         // committing the wizard's changes only after OK.
                         using (RADrvAPIDT.DeviceAccessDT da = new RADrvAPIDT.DeviceAccessDT(offlineSchema, offlineDisplaySchema, ZenmeTro.eClientApp.Setup))
                         {
                             da.CopyDataFrom(adcInfo.OfflineDA);
                         }
+                        adcSettings = sb.ToString();
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                dialogResult = 2;
+                MessageBox.Show(ex.Message, Properties.Resources.SettingsTitle, MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             finally
             {
