@@ -79,8 +79,10 @@ namespace AdcAuditorWizard.WriteSolutions
 
 			ParameterID pid = itemFailure.Parameter;
 
+			if (m_cp != null)
+				m_cp.ParameterValue_IDChangeEvent -= new SylaTec.ParameterValue_IDChangeEventHandler(this.ParameterValue_IDChangeEvent);
 			m_cp = wizForm.GetCachedParameter(pid);
-			// Dispose removes this handler; each call to Init adds one more.
+			// Dispose removes this handler; a later call to Init removes it from the earlier parameter first.
 			m_cp.ParameterValue_IDChangeEvent += new SylaTec.ParameterValue_IDChangeEventHandler(this.ParameterValue_IDChangeEvent);
 
 			mainDesc.Text = string.Format(AdcAuditorWizard.Properties.Resources.EditValue_Desc, m_cp.pi.strName.Trim(), m_cp.piEng.strEngMinValue, m_cp.piEng.strEngMaxValue);
