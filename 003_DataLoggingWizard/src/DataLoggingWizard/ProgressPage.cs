@@ -81,6 +81,8 @@ namespace DataLoggingWizard
 			DateTime TempTime = DateTime.Now;
 			ListViewItem l_buf = new ListViewItem(TempTime.ToString("d") + " " + TempTime.ToString("h:mm:ss.fff"));
 
+			lock (this.m_SyncObject)
+			{
 			// For values put in string file
 			m_StringFile.Append("\"" + TempTime.ToString("dd-MMM-yyyy") + "\",");	// For excel to read as character
 			m_StringFile.Append(TempTime.ToString("T") + ",");	// local
@@ -132,11 +134,9 @@ namespace DataLoggingWizard
 					this.m_StringFile.Append("\"" + ReadResult + "\",");	// For excel to read as character
 				}
 			}
-			lock (this.m_SyncObject)
-			{
-				AddToLoggedList(l_buf);
 				m_StringFile.Append("\r\n");	// For excel to read correctly
 			}
+			AddToLoggedList(l_buf);
 		}
 
 		protected void commLostEventHandler(Object sender, CommLostEventArgs e)
@@ -245,7 +245,7 @@ namespace DataLoggingWizard
 			else
 			{
 				// So we don't double up on calls to OnOpen (dialog causes 2nd call to enter)
-				m_EnteredPage = false;
+				m_EnteredPage = true;
 			}
 
 			// Let whoever is calling us back that we are starting the logging, so they can disable buttons
@@ -279,6 +279,7 @@ namespace DataLoggingWizard
 						status += ex.Message;
 
 						MessageBox.Show(m_Wizard, status);
+						m_EnteredPage = false;
 						return;
 					}
 					// Turn off AutoFlush, the data is flushed at every save interval
@@ -361,6 +362,7 @@ namespace DataLoggingWizard
 			else
 			{
 				// Go back reset wizard, 'cause we didn't actually start acquiring
+				m_EnteredPage = false;
 				m_Wizard.SetCurrentPage(1);
 			}
 		}
