@@ -242,6 +242,7 @@ namespace DiagramWizard
 
                 FileInfo fi = new FileInfo(filename);
                 m_HelpFilePath = fi.DirectoryName + "\\";
+                return;
             }
 
             // The designer sets the key path and the value name one after another; the lookup
@@ -343,6 +344,11 @@ namespace DiagramWizard
         /// </summary>
         public void RequestHelp(Control control)
         {
+            if (!IsHelpAvailable(control))
+            {
+                return;
+            }
+
             extendee_HelpRequested(control, null);
         }
 
