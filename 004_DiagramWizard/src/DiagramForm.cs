@@ -210,7 +210,7 @@ namespace DiagramWizard
         {
             if (!IsDisposed)
             {
-                Dispose(true);
+                Dispose(false);
             }
         }
 
@@ -245,8 +245,8 @@ namespace DiagramWizard
             {
                 if (UInt32.TryParse(config.AppSettings.Settings[setting].Value, out width))
                 {
-                    // The splitter position is clamped to the form width that was just restored.
-                    splitContainer1.SplitterDistance = Math.Min((Int32)width, Width);
+                    // The splitter position is clamped so the second panel keeps its minimum size.
+                    splitContainer1.SplitterDistance = Math.Min((Int32)width, splitContainer1.Width - splitContainer1.Panel2MinSize - splitContainer1.SplitterWidth);
                 }
             }
 
