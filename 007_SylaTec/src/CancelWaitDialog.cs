@@ -37,6 +37,7 @@ namespace SylaTec
 			// always create the dialog as always on top
 			// and show it in another thread
 			m_Dialog = new WaitForm(true, ref tlp);
+			m_CancelButtonText = CancelButtonText;
 			
             // setup the texts for the dialog
 			m_Dialog.m_CancelButtonPressedText = CancelButtonPressedText;
@@ -126,6 +127,18 @@ namespace SylaTec
                 }
             }
 
+            if (m_Dialog.InvokeRequired)
+            {
+                // The form belongs to the dialog thread, so it is shown again from there.
+                m_Dialog.Invoke(new MethodInvoker(delegate
+                {
+                    m_Dialog.Location = InitialLocation;
+                    m_Dialog.m_CancelButton.Enabled = true;
+                    m_Dialog.Visible = true;
+                }));
+                return;
+            }
+
             m_Dialog.Location = InitialLocation;
             m_Dialog.m_CancelButton.Enabled = true;
 
@@ -154,6 +167,12 @@ namespace SylaTec
         /// </summary>
         public void CloseForm()
         {
+            // Wait until the dialog thread has created the handle, so the hide runs on that thread.
+            while (m_Thread != null && m_Thread.IsAlive && !m_Dialog.IsHandleCreated)
+            {
+                Thread.Sleep(10);
+            }
+
             if (m_Dialog.InvokeRequired)
             {
                 // Re-enters on the dialog's own thread, because the form may only be touched from
@@ -190,11 +209,18 @@ namespace SylaTec
         {
             try
             {
-                //only close the form if its still on screen
-                if (m_Dialog != null && m_Dialog.Visible)
+                //close the form if its still on screen or its thread is still running
+                if (m_Dialog != null && (m_Dialog.Visible || (m_Thread != null && m_Thread.IsAlive)))
                 {
                     m_Dialog.AllowClose = true;
-                    m_Dialog.Close();
+                    if (m_Dialog.InvokeRequired)
+                    {
+                        m_Dialog.Invoke(new MethodInvoker(m_Dialog.Close));
+                    }
+                    else
+                    {
+                        m_Dialog.Close();
+                    }
                 }
 
                 //wait until the thread closes or 1.5 seconds has passed
@@ -223,7 +249,9 @@ namespace SylaTec
             if (m_Dialog.InvokeRequired && m_Dialog.IsHandleCreated )
             {
                 label = null;
-                m_Dialog.Invoke(new AddLabel_del(this.AddLabel), new object[] { LabelText, label }); 
+                object[] args = new object[] { LabelText, label };
+                m_Dialog.Invoke(new AddLabel_del(this.AddLabel), args);
+                label = (Label)args[1];
                 return;
             }
 
