@@ -10,6 +10,7 @@ namespace SylaTec
     {
         private bool m_bShow_GraphScale = false;
         private bool m_bGraphsTiled = false;
+        private bool m_bShow_ZoomTrackBar = false;
         private int m_Xscale_Margin = 40;
         private int m_Yscale_Margin = 20;
         private int m_scrollbarWidth = 17;
@@ -164,6 +165,7 @@ namespace SylaTec
             set
             {
                 this.m_ZoomTrackBar.Visible = value;
+                this.m_bShow_ZoomTrackBar = value;
                 this.Invalidate();
             }
         }
@@ -479,13 +481,14 @@ namespace SylaTec
             if (this.Tiled)
             {
                 // The zoom slider drives m_Graph only, so it is hidden while tiles are shown.
-                this.Show_ZoomTrackBar = false;
+                this.m_ZoomTrackBar.Visible = false;
             }
             else
             {
                 // Leaving tiled mode may follow a resize that only moved the tiles, so the main
                 // graph rescales on its next paint.
                 this.m_Graph.RecalculateScaleOnPaint();
+                this.m_ZoomTrackBar.Visible = this.m_bShow_ZoomTrackBar;
             }
             this.Invalidate();
         }
@@ -638,8 +641,8 @@ namespace SylaTec
                                         if (yaxisrecorigin.Contains(pt2))
                                             g.DrawString(values[yScaleCount].ToString(), f, b, new PointF(yaxisrecorigin.Location.X, ypos));
                                         // Each further visible curve's label for the same tick
-                                        // moves down by a full tile plus its title band.
-                                        ypos += (this.graphs[0].Height+17);  //mimic the boilerplate code from the original generation
+                                        // is stacked 11 px below the previous one.
+                                        ypos += 11;  //mimic the boilerplate code from the original generation
                                     }
                                 }
                             }
@@ -772,14 +775,21 @@ namespace SylaTec
             //for the tiling function
             if (this.graphs.Count != 0)
             {
-                // Here the height is shared among all tiles, hidden ones too; UpdateTiledGraph
-                // shares it among visible tiles only.
-                int height = this.m_Graph.Height / this.graphs.Count;
-                for (int i = 0; i < this.graphs.Count; i++)
+                // While tiled, UpdateTiledGraph shares the height among visible tiles only;
+                // otherwise it is shared among all tiles.
+                if (this.Tiled)
                 {
-                    this.graphs[i].Height = height - 17;
-                    this.graphs[i].Width = this.m_Graph.Width;
-                    this.graphs[i].Location = new Point(this.m_Graph.Location.X, (i * height) + 17);
+                    this.UpdateTiledGraph();
+                }
+                else
+                {
+                    int height = this.m_Graph.Height / this.graphs.Count;
+                    for (int i = 0; i < this.graphs.Count; i++)
+                    {
+                        this.graphs[i].Height = height - 17;
+                        this.graphs[i].Width = this.m_Graph.Width;
+                        this.graphs[i].Location = new Point(this.m_Graph.Location.X, (i * height) + 17);
+                    }
                 }
             }
 
