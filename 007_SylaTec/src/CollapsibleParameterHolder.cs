@@ -91,6 +91,10 @@ namespace SylaTec
 		public bool IsValid()
 		{
 			bool retVal = true;
+			if (m_CollapsibleControl == null)
+				return retVal;
+			if (SDKForm == null)
+				return m_bIsexpanded || ((IParameterControl)m_CollapsibleControl).IsValid();
 			// Only the collapsed holder mirrors the editor's error onto itself; while expanded the
 			// error is cleared and true is returned, because the editor is on screen with its own
 			// error.
@@ -237,6 +241,10 @@ namespace SylaTec
 
 		private void Uninitialize()
 		{
+			if (m_CollapsibleControl is Control)
+			{
+				GroupBox1.Controls.Remove((Control)m_CollapsibleControl);
+			}
 			if (m_CollapsibleControl != null && m_CollapsibleControl is ILinkedControl)
 			{
 				((ILinkedControl)m_CollapsibleControl).ParameterLinkChangeEvent -= new ParameterLinkEventHandler(iLinkedControl_ParameterLinkChangeEvent);
