@@ -372,7 +372,7 @@ namespace SylaTec
 				
 				g.DrawLine(vrtLine.oPen, nXWidth, nYStart, nXWidth, nYEnd);
 				
-				if(vrtLine.sLabel.Length > 0)
+				if(vrtLine.sLabel != null && vrtLine.sLabel.Length > 0)
 				{
 					VrtLineLabelSizeF = g.MeasureString(vrtLine.sLabel, Font);
 					// A label centred on a line near the left edge would start before the axis, so
@@ -412,6 +412,8 @@ namespace SylaTec
 			{
 				/* Find the First Mark */
 				nIndex = m_VerticalLines.IndexOfKey(rngXLabel.sName1VerticalLine);
+				if(nIndex < 0)
+					continue;
 				vrtLine1 = (VerticalLine)m_VerticalLines.GetByIndex(nIndex);
 				// A referenced line that carries a null label is not used as a range end, and the
 				// range label is skipped.
@@ -420,6 +422,8 @@ namespace SylaTec
 
 				/* Find the Second Mark */
 				nIndex = m_VerticalLines.IndexOfKey(rngXLabel.sName2VerticalLine);
+				if(nIndex < 0)
+					continue;
 				vrtLine2 = (VerticalLine)m_VerticalLines.GetByIndex(nIndex);
 				if(vrtLine2.sLabel == null)
 					continue;
