@@ -101,7 +101,7 @@ namespace SylaTec
         #region BackgroundProcess methods
         /// <summary>
         /// Groups are numbered 1 to groupCount and added one by one as they are found. The expected
-        /// count is raised only after all of them are added.
+        /// count is raised before any of them are added.
         /// </summary>
         public static void AddItemsToParent(object o)
         {
@@ -109,21 +109,18 @@ namespace SylaTec
             int groupCount = 0;
             if (initData.Parent.DeviceAccess != null)
             {
-                if (initData.Parent.DeviceAccess.GetGroupCount(initData.Port, initData.Type, initData.File, out groupCount) == 0
-                    && groupCount > 0)
-                {
-                    for (int x = 1; x <= groupCount; x++)
-                    {
-                        initData.Parent.AddChildNode(
-                            new DTN_GroupDoc(initData.Parent.MainID, initData.Port, initData.Type, initData.File, x, initData.Parent));
-                    }
-                }
-                else
+                if (!(initData.Parent.DeviceAccess.GetGroupCount(initData.Port, initData.Type, initData.File, out groupCount) == 0
+                    && groupCount > 0))
                     groupCount = 0;
             }
             // Also reached with 0 when the device access is null, so the parent never waits for
             // groups.
             initData.Parent.AddToExpectedChildren(groupCount);
+            for (int x = 1; x <= groupCount; x++)
+            {
+                initData.Parent.AddChildNode(
+                    new DTN_GroupDoc(initData.Parent.MainID, initData.Port, initData.Type, initData.File, x, initData.Parent));
+            }
         }
 
         public override void Initialize(object o)
