@@ -243,6 +243,7 @@ namespace SylaTec
             // Resets the cached values so the next start does not resend an old command or speed.
             m_Command = 0;
             m_Reference = 0;
+            m_RefText = "";
         } // StopDriveControl
         //------------------------------------------
         // DriveLogicCommand
