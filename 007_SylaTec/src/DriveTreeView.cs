@@ -737,11 +737,15 @@ namespace SylaTec
                     opt.SearchForward = true;
                     opt.SearchSiblings = false;
                     opt.Reversible = true;
+                    FindSelectableData searchData;
                     lock (m_SelectableSearchLock)
                     {
-                        m_CurrentSelectableSearch = new FindSelectableData(value, opt);
+                        searchData = new FindSelectableData(value, opt);
+                        m_CurrentSelectableSearch = searchData;
                     }
-                    TryFindSelectableTreeNode(value, out node, out furtherInitNeeded);
+                    TryFindSelectableTreeNode(searchData);
+                    furtherInitNeeded = searchData.SearchIncomplete;
+                    node = searchData.EndNode;
                     if (furtherInitNeeded)
                     {
                         node = null;
@@ -1035,6 +1039,8 @@ namespace SylaTec
                             // worker.
                             m_bInitializationThreadReady = false;
                             bFinished = true;
+                            RemoveNonMainDAs();
+                            ThreadID_Worker = null;
                         }
                         else
                         {
@@ -1067,13 +1073,16 @@ namespace SylaTec
             }
             finally
             {
-                // Runs on every exit path. It disposes this thread's clones and resets the flag
-                // even if the loop died unexpectedly.
-                RemoveNonMainDAs();
-                ThreadID_Worker = null;
-                lock (AsyncObject)
+                // Runs on every exit path. If the loop died unexpectedly, it disposes this
+                // thread's clones and resets the flag.
+                if (!bFinished)
                 {
-                    m_bInitializationThreadReady = false; //in case we managed to die some other way
+                    lock (AsyncObject)
+                    {
+                        m_bInitializationThreadReady = false; //in case we managed to die some other way
+                        RemoveNonMainDAs();
+                        ThreadID_Worker = null;
+                    }
                 }
             }
         }
