@@ -482,9 +482,9 @@ namespace SylaTec
             /// <returns></returns>
             public bool IsPointReadOnly(PointF point)
             {
-                // Returns true when the point is not in the list, or when it sits exactly at
+                // Returns true when the point is not in the list, or when it sits at or below
                 // ReadOnlyPointIndex. Every other stored point is editable.
-                if (m_Points.IndexOf(point) != -1 && m_Points.IndexOf(point) != m_ReadOnlyPointIndex)
+                if (m_Points.IndexOf(point) != -1 && m_Points.IndexOf(point) > m_ReadOnlyPointIndex)
                     return false;
 
                 return true;
@@ -1120,7 +1120,7 @@ namespace SylaTec
             foreach (GraphDataObject obj in graph.m_DataObjectDictionary.Values)
             {
                 // Types are matched by class name. A copied curve keeps its function but not its
-                // BufferFunction or its own scale, and copied point lists get no scale here.
+                // BufferFunction or its own scale; every copy is given the new graph's scale below.
                 if (obj.GetType().Name == GraphDataObjectType.Curve.ToString())
                 {
                     Curve curve = obj as Curve;
@@ -1134,6 +1134,8 @@ namespace SylaTec
             }
 
             m_Scale = new GraphScale(graph.Graph_Scale);
+            foreach (GraphDataObject obj in m_DataObjectDictionary.Values)
+                obj.Graph_Scale = m_Scale;
             m_MouseState = graph.m_MouseState;
             m_YAxisScaleTicks = new List<float>();
             m_YAxisScaleTicks = graph.m_YAxisScaleTicks;
@@ -1532,7 +1534,8 @@ namespace SylaTec
 
                         if ((ur as PointEvent).PointAdded)
                         {
-                            RemovePoint(obj_id, point);
+                            GetPointList(obj_id).AddPoint(point);
+                            Invalidate();
                         }
                         else
                         {
@@ -1842,11 +1845,11 @@ namespace SylaTec
             xscale = Math.Round(xscale, 2);
             yscale = Math.Round(yscale, 2);
 
-            Graph_Scale.X_Min *= yscale;
-            Graph_Scale.X_Max *= yscale;
+            Graph_Scale.X_Min *= xscale;
+            Graph_Scale.X_Max *= xscale;
 
-            Graph_Scale.Y_Min *= xscale;
-            Graph_Scale.Y_Max *= xscale;
+            Graph_Scale.Y_Min *= yscale;
+            Graph_Scale.Y_Max *= yscale;
 
             //also updating the scale in our internal objects is necessary so that we don't
             //need to update the objects visual values that they need for their particular
@@ -1885,6 +1888,7 @@ namespace SylaTec
 
             //Raise our scale changed event
             RaiseGraphScaleChangeEvent();
+            RecalculateScaleOnPaint();
             Invalidate();
         }
 
@@ -1910,6 +1914,7 @@ namespace SylaTec
 
             //Raise our scale changed event
             RaiseGraphScaleChangeEvent();
+            RecalculateScaleOnPaint();
             Invalidate();
         }
         #endregion
