@@ -107,6 +107,23 @@ namespace SylaTec
                             {
                                 ((Control) ((StepInformation) this.m_AllStepInfo[step]).OrganizedControls[line]).Invalidated -= new InvalidateEventHandler(this.ActionControl_Invalidate);
                                 base.Controls.Remove((Control) ((StepInformation) this.m_AllStepInfo[step]).OrganizedControls[line]);
+                                ulong location = ((ulong) step) + (((ulong) line) << 0x20);
+                                foreach (ParameterID removedID in ((StepInformation) this.m_AllStepInfo[step]).OrganizedParameters[line])
+                                {
+                                    if (this.m_ParamControls.ContainsKey(removedID))
+                                    {
+                                        this.m_ParamControls[removedID].Remove(location);
+                                        if (this.m_ParamControls[removedID].Count == 0)
+                                        {
+                                            CachedParameter cached = (this.SDKForm != null) ? this.SDKForm.GetCachedParameter(removedID) : null;
+                                            if (cached != null)
+                                            {
+                                                cached.ParameterValue_IDChangeEvent -= new ParameterValue_IDChangeEventHandler(this.cp_ParameterValueChangeEvent);
+                                            }
+                                            this.m_ParamControls.Remove(removedID);
+                                        }
+                                    }
+                                }
                             }
                         }
                         this.m_AllStepInfo.RemoveRange(value, this.m_NumSteps - value);
@@ -727,9 +744,9 @@ namespace SylaTec
                 }
                 else
                 {
-                    // The width is worked out before X is set. This subtraction uses the old width
-                    // minus the new X.
-                    float width = this.m_Graph_View.Rect_View_Width - value;
+                    // The width is worked out before X is set. This subtraction uses the old right
+                    // edge minus the new X.
+                    float width = this.m_Graph_View.Rect_View_Right - value;
                     this.m_Graph_View.Override_X_View = true;
                     this.m_Graph_View.Rect_View_X = value;
                     this.m_Graph_View.Rect_View_Width = width;
@@ -791,7 +808,7 @@ namespace SylaTec
                 }
                 else
                 {
-                    float height = this.m_Graph_View.Rect_View_Height - value;
+                    float height = this.m_Graph_View.Rect_View_Bottom - value;
                     this.m_Graph_View.Override_Y_View = true;
                     this.m_Graph_View.Rect_View_Y = value;
                     this.m_Graph_View.Rect_View_Height = height;
@@ -1897,6 +1914,7 @@ namespace SylaTec
                     // The width takes the fractional part of left, so columns meet with no gaps
                     // even though positions are rounded.
                     control.Width = (int) (this.m_ActionStepWidth + (left - Math.Floor(left)));
+                    ((StepInformation) this.m_AllStepInfo[i]).OrganizedControlsImages[j].Dispose();
                     ((StepInformation) this.m_AllStepInfo[i]).OrganizedControlsImages[j] = new Bitmap(control.Width, control.Height);
                     this.ActionControl_UpdateImage(i, j);
                     if (i == this.m_CurrentStep)
@@ -2772,7 +2790,7 @@ namespace SylaTec
         {
             if (((p.X >= this.m_GraphRect.Left) && (p.X <= this.m_GraphRect.Right)) && (p.Y <= this.m_GraphRect.Bottom))
             {
-                double total = 0.0;
+                double total = this.m_StartingTime;
                 this.m_Graph_View.ScreenToXY(ref p, false);
                 double x = p.X;
                 for (int i = 0; i < this.m_NumSteps; i++)
@@ -3333,7 +3351,7 @@ namespace SylaTec
                         {
                             // The first use of a parameter subscribes to its change event. Any
                             // later use only adds its location to the existing list.
-                            parameter = this.SDKForm.GetCachedParameter(paramID);
+                            parameter = (this.SDKForm != null) ? this.SDKForm.GetCachedParameter(paramID) : null;
                             if (parameter != null)
                             {
                                 this.m_ParamControls.Add(paramID, new List<ulong>());
