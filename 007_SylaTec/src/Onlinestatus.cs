@@ -179,7 +179,9 @@ namespace SylaTec
             }
             else
             {
-                if (m_comm_lost)
+                if (m_Update == null)
+                    SetAnimationFrame(avi_disabled);
+                else if (m_comm_lost)
                     SetAnimationFrame(avi_disconnected);
                 else
                 {
