@@ -148,6 +148,7 @@ namespace SylaTec
                     // because Uninitialize looks up the cache entry by the current ID.
                     Uninitialize();
                     m_parameterID = new ParameterID(m_parameterID.Port, value, m_parameterID.Type);
+                    m_bFullyLoaded = false;
                     // A reinitialize happens only on a loaded page; otherwise Initialize runs
                     // later through DeviceContextSet.
                     if (wizardPage != null && wizardPage.WizardPageLoaded)
@@ -172,6 +173,7 @@ namespace SylaTec
                 {
                     Uninitialize();
                     m_parameterID = new ParameterID(value, m_parameterID.Number, m_parameterID.Type);
+                    m_bFullyLoaded = false;
                     if (wizardPage != null && wizardPage.WizardPageLoaded)
                         Initialize();
                 }
@@ -195,6 +197,7 @@ namespace SylaTec
                 {
                     Uninitialize();
                     m_parameterID = value;
+                    m_bFullyLoaded = false;
                     if (wizardPage != null && wizardPage.WizardPageLoaded)
                         Initialize();
                 }
@@ -566,8 +569,7 @@ namespace SylaTec
                     bReturnValue = false;
                 }
             if (bReturnValue)
-                if (this.SDKForm.WizardErrorProvider != null)
-                    SetError("");
+                SetError("");
 
             // An error set elsewhere, such as a failed write, makes the control invalid until
             // validation clears it. This covers the case where the range checks pass but m_Error
@@ -629,7 +631,7 @@ namespace SylaTec
                     {
                         this.Items.Clear();
                         newIndex = this.Items.Add(new EnumeratedParameterItem(cp.piEng.strEngValue, cp.pi.nValue));
-                        this.SelectedIndex = newIndex;
+                        base.SelectedIndex = newIndex;
                         Cursor.Current = Cursors.Default; this.populatingComboBox = false; this.EndUpdate();
                         throw (new Exception(this.SDKForm.DeviceAccessObj.LastError));
                     }
@@ -720,7 +722,17 @@ namespace SylaTec
             // The list may be rebuilt here, which can move the selected index; the value is read
             // after loading so it matches the new list.
             if (!m_bFullyLoaded)
-                LoadParameterComboBox();
+            {
+                try
+                {
+                    LoadParameterComboBox();
+                }
+                catch
+                {
+                    processingOnSelectedIndexChanged = false;
+                    throw;
+                }
+            }
 
             // only read if the form is loaded
             bool bIsLoaded = false;
