@@ -407,10 +407,16 @@ namespace SylaTec
                 if (m_parameterID.Port < 0 || m_parameterID.Port >= ZenmeTro.DeviceAccess.PortCount)
                 { bOk = false; }
             }
-            CachedParameter cp = this.SDKForm.GetCachedParameter(m_parameterID);
+            CachedParameter cp = bOk ? this.SDKForm.GetCachedParameter(m_parameterID) : null;
 
             if (bOk && (cp == null))
             { bOk = false; }
+            if (!bOk)
+            {
+                IsValid();
+                initializing = false;
+                return false;
+            }
 
             m_fullParamInfo = new structFullParameterInfo();
             // This description supplies the digital-selector flag that decides whether the bit row
