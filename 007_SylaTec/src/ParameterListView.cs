@@ -355,7 +355,7 @@ namespace SylaTec
         }
         protected override void OnItemSelectionChanged(ListViewItemSelectionChangedEventArgs e)
         {
-            if (!m_bBitEnumerated && m_bItemsLoaded && !m_bUpdating_NonRecursive)
+            if (!m_bBitEnumerated && m_bItemsLoaded && !m_bUpdating_NonRecursive && !m_bReadOnly)
             {
                 int original = m_nValue;
                 UpdateValueFromControl();
@@ -960,7 +960,7 @@ namespace SylaTec
                 for (int i = 0; i < m_nNumBits; ++i)
                 {
                     sb.Append((mask & m_nValue) != 0 ? "1" : "0");
-                    mask = mask >> 1;
+                    mask = (int)((uint)mask >> 1);
                 }
 
                 return SDKForm.GetPendingChangesForParameter(m_parameterID, sb.ToString());
@@ -1024,6 +1024,8 @@ namespace SylaTec
         protected virtual bool LoadEnumText(int Enum)
         {
             int item = FindEnum(Enum);
+            if (item < 0)
+                return false;
 
             string enumText;
 
