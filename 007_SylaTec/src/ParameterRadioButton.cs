@@ -541,6 +541,7 @@ namespace SylaTec
             // A number below 1 changes nothing and returns false.
             if (nParameterNumber >= 1)
             {
+                Uninitialize ();
                 this.m_parameterID = new ParameterID (this.m_parameterID.Port, 
                     nParameterNumber, this.m_parameterID.Type);
 
