@@ -529,6 +529,8 @@ namespace SylaTec
             if (nParameterNumber < 1)
                 return (false);
 
+            Uninitialize();
+
             m_parameterID = new ParameterID(m_parameterID.Port, nParameterNumber, m_parameterID.Type);
 
             return (Initialize());
@@ -545,6 +547,8 @@ namespace SylaTec
         {
             if (nParameterNumber < 1)
                 return (false);
+
+            Uninitialize();
 
             m_parameterID = new ParameterID(nPortNumber, nParameterNumber, m_parameterID.Type);
 
@@ -1215,6 +1219,7 @@ namespace SylaTec
         {
             if (m_parameterID.Number > 0)
             {
+                Uninitialize();
                 Initialize();
             }            
         } // end DeviceContextSet()
