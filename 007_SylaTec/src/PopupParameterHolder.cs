@@ -74,7 +74,7 @@ namespace SylaTec
 			Point parentCoordinate = this.PointToClient(Cursor.Position);
 			if (this.m_PopupForm.Visible)
 			{
-				if (((this.m_PopupForm.ContainsFocus == false ||
+				if (((this.m_PopupForm.ContainsFocus == false &&
 							this.ClientRectangle.Contains(parentCoordinate) == false)))
 				{
 					if (this.ContainsFocus == false)
