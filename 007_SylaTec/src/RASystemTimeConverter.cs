@@ -91,6 +91,13 @@ namespace SylaTec
 				}
 			}
 
+			uint yearLength = DateTime.IsLeapYear((int)Year) ? SECONDS_IN_LEAP_YEAR : SECONDS_IN_NON_LEAP_YEAR;
+			if (offsetInSeconds < 0 && Seconds >= yearLength)
+			{
+				Seconds -= yearLength;
+				Year++;
+			}
+
 			byte Month = GetMonth(ref Seconds, DateTime.IsLeapYear((int)Year));
 
 			byte Day = (byte)(Seconds / SECONDS_IN_DAY + 1);
@@ -168,6 +175,13 @@ namespace SylaTec
 				{
 					Seconds += SECONDS_IN_NON_LEAP_YEAR;
 				}
+			}
+
+			uint yearLength = DateTime.IsLeapYear((int)pYear) ? SECONDS_IN_LEAP_YEAR : SECONDS_IN_NON_LEAP_YEAR;
+			if (offsetInSeconds < 0 && Seconds >= yearLength)
+			{
+				Seconds -= yearLength;
+				pYear++;
 			}
 
 			pMonth = GetMonth(ref Seconds, DateTime.IsLeapYear((int)pYear));
