@@ -148,20 +148,20 @@ namespace SylaTec
                             // A break, not a continue, leaves the foreach over the copied list, so
                             // the remaining selectors are picked up again on the next pass of the
                             // outer loop.
-                            SelectorsToUpdate.Remove(selector);
+                            lock (AsyncLockObject) SelectorsToUpdate.Remove(selector);
                             break;
                         }
                         //why updating a control if its not even showing...
                         if (!tempSelector.Visible)
                         {
-                            SelectorsToUpdate.Remove(selector);
+                            lock (AsyncLockObject) SelectorsToUpdate.Remove(selector);
                             break;
 
                         }
                         //we go there is we are updaing the collection, and are no longer on that page
                         if (tempSelector.m_AllParameterInfo.StopAllUpdates)
                         {
-                            SelectorsToUpdate.Remove(selector);
+                            lock (AsyncLockObject) SelectorsToUpdate.Remove(selector);
                             break;
                         }
 
@@ -170,7 +170,7 @@ namespace SylaTec
                         {
                             if (tempSelector.UnreadItems.Count == 0)
                             {
-                                SelectorsToUpdate.Remove(selector);
+                                lock (AsyncLockObject) SelectorsToUpdate.Remove(selector);
                                 break;
                             }
                             // Reading goes round the list as a ring: it resumes at
@@ -203,7 +203,7 @@ namespace SylaTec
                         {
                             if (tempSelector.m_AllParameterInfo.ThreadDA == null)
                             {
-                                SelectorsToUpdate.Remove(selector);
+                                lock (AsyncLockObject) SelectorsToUpdate.Remove(selector);
                                 break;
                             }
                             tempSelector.m_AllParameterInfo.ThreadDA.GetNonValueOnlineParameterInfo(par, out tempInfo);
@@ -240,7 +240,7 @@ namespace SylaTec
                                     if (tempSelector.m_AllParameterInfo.ParameterInfo[par].Hidden)
                                         nextPar = (short)tempInfo.nNextParameterNumber;
                                     else
-                                        nextPar = (short)(temp.Value.Number);
+                                        nextPar = (short)(par.Number);
 
                                     //these go backwards, previous->endpoint
                                     LinkedListNode<ParameterID> spot = tempSelector.CurrentItemToRead.Previous;
