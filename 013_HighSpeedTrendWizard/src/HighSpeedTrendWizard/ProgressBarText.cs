@@ -39,7 +39,6 @@ namespace HighSpeedTrendWizard
 			{
 				// The text is drawn straight onto the window after the base paint, so it must be
 				// redrawn on every paint message, or the bar's own repaint covers it.
-				Refresh();
 				this.DoPaint();
 			}
 		}
