@@ -60,6 +60,8 @@ namespace HighSpeedTrendWizard
 
             // ReadBytes returns fewer bytes when the stream ends early.
             byte[] bytes = reader.ReadBytes(size);
+            if (bytes.Length < size)
+                throw new EndOfStreamException();
 
             return GetStruct<T>(bytes);
         }
