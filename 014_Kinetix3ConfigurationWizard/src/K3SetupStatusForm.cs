@@ -162,12 +162,15 @@ namespace Kinetix3_Configuration_Wizard
 
             bool bRt = false;
             m_isInitFlag = true;
-            for (int i = 0; i < StatusTreeView.Nodes.Count; i++)
+            if (m_currentPage.K3Statuses.Count >= StatusTreeView.Nodes.Count)
             {
-                bool b = SetSatusItemHidden(StatusTreeView.Nodes[i], m_currentPage.K3Statuses[i]);
-                if (bRt == false)
+                for (int i = 0; i < StatusTreeView.Nodes.Count; i++)
                 {
-                    bRt = b;
+                    bool b = SetSatusItemHidden(StatusTreeView.Nodes[i], m_currentPage.K3Statuses[i]);
+                    if (bRt == false)
+                    {
+                        bRt = b;
+                    }
                 }
             }
             m_isInitFlag = false;
