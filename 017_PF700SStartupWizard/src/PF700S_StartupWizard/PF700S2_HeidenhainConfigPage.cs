@@ -246,9 +246,9 @@ namespace PF700S_StartupWizard
 				// Clears bits 10-12 and puts in the combo index, leaving the other bits of 263 as
 				// cached. Index 3 gives 3 << 10 = 0xC00.
 				parameterValue = parameterValue & ~(7 << 10);
-				// The combo has sixteen items but the field is three bits wide: index 9 (binary
-				// 1001) sets bit 13 as well, and reading back only gives 1.
-				parameterValue = parameterValue | (heidenhainFilterSampleSizeComboBox.SelectedIndex << 10);
+				// The combo has sixteen items but the field is three bits wide, so the index is
+				// kept to three bits and never reaches bit 13.
+				parameterValue = parameterValue | ((heidenhainFilterSampleSizeComboBox.SelectedIndex & 7) << 10);
 
 				internalParameter.SetInternalValue(parameterValue);
 
