@@ -410,6 +410,10 @@ protected override void Dispose(bool disposing)
                                 // it.
                                 case (int)Defines.ENCODER_TYPE.eStegmanHiperfaceLinear:
                                     {
+                                        if (port1FeedbackDeviceConfigPage != null)
+                                        {
+                                            Wizard.RemovePage(port1FeedbackDeviceConfigPage);
+                                        }
                                         port1FeedbackDeviceConfigPage = new PF700S2_LinearConfigPage();
 
                                         if (primaryFeedbackDeviceConfigPage == null)
