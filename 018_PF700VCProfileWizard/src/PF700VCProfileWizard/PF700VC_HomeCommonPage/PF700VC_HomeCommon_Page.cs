@@ -650,10 +650,11 @@ namespace PF700VCProfileWizard.PF700VC_HomeCommonPage
 
         private void UnitCalcToolButton_Click(object sender, EventArgs e)
         {
-            if (m_UCT == null)
+            if (m_UCT != null)
             {
-                m_UCT = new UnitCalcTool(this.DeviceAccessObj, Wizard.GetCachedParameter(EncPPRTextBox.PortNumber, EncPPRTextBox.ParameterNumber).InternalValue);
+                m_UCT.Dispose();
             }
+            m_UCT = new UnitCalcTool(this.DeviceAccessObj, Wizard.GetCachedParameter(EncPPRTextBox.PortNumber, EncPPRTextBox.ParameterNumber).InternalValue);
 
             if (m_UCT.ShowDialog(Wizard) == DialogResult.OK)
             {
