@@ -87,7 +87,7 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(InternalDBOHLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             paramNumberStatus = 212;
-            bit = 17;
+            bit = 13;
             paramNameStatus = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNumberStatus).pi.strName;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
             ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ProfileStepConflictLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
