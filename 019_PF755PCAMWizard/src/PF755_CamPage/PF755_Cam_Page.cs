@@ -331,8 +331,8 @@ namespace PF755_PCAMWizard.PF755_CamPage
                         if (!IsPointValid(corresponding_index))
                         {
                             m_MasterPointList[corresponding_index] = e.NewPoint;
-                            dataGridView1[1, corresponding_index].Value = m_MasterPointList[corresponding_index - 1].X;
-                            dataGridView1[2, corresponding_index].Value = m_MasterPointList[corresponding_index - 1].Y;
+                            dataGridView1[1, corresponding_index].Value = e.NewPoint.X;
+                            dataGridView1[2, corresponding_index].Value = e.NewPoint.Y;
                         }
                         else
                         {
@@ -2192,9 +2192,11 @@ namespace PF755_PCAMWizard.PF755_CamPage
                         if (xPosition <= maxXDelta)
                         {
                             // Acceleration of a cubic segment is linear in t, so a straight line
-                            // between the two ends is enough. Both ends go through
-                            // CalculateAcceleration's own segment search.
-                            PointF p1 = new PointF(active_cam_points[index].X, (float)CalculateAcceleration(xPosition));
+                            // between the two ends is enough. The start value is computed for this
+                            // segment at t = 0; the end goes through CalculateAcceleration's own
+                            // segment search.
+                            double startRange = (maxXDelta - xPosition <= 0) ? 0.01 : (maxXDelta - xPosition);
+                            PointF p1 = new PointF(active_cam_points[index].X, (float)((-6.0 * active_cam_points[index].Y + 6.0 * active_cam_points[i].Y) / startRange - 4.0 * SlopeList[index] - 2.0 * SlopeList[i]));
                             PointF p2 = new PointF(active_cam_points[i].X, (float)CalculateAcceleration(maxXDelta));
                             PointF[] buffer = new PointF[2];
                             ClipLine(ref p1, ref p2,
