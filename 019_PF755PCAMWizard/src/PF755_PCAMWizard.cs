@@ -59,8 +59,8 @@ namespace PF755_PCAMWizard
                 return;  // If in DeisgMode the return is very important.  
             }
 
-            // Any exception here is swallowed, so a failed load leaves m_AllCamInfo or the common
-            // settings unset without notice.
+            // Any exception here is passed on to the caller, so the wizard does not open with
+            // m_AllCamInfo or the common settings unset.
             try
             {
                 // AllCamInfo is created before base.OnLoad so pages loading during it can read
@@ -88,6 +88,7 @@ namespace PF755_PCAMWizard
             }
             catch (Exception)
             {
+                throw;
             }
 
         }
