@@ -830,13 +830,14 @@ namespace PF755_StartupWizard
                     delayButtonClick = null;
                 }
 
-                // Index 0 or a list shorter than the index is treated as "list not ready". The
+                // A list that does not yet hold the active index is treated as "list not ready". The
                 // click is retried every 250 ms on a System.Timers.Timer, and the running timer is
                 // disposed first so that only one retry is pending.
-                if ((m_ActiveTimeZoneIndex == 0) || (m_pTimeZoneArray.Count < m_ActiveTimeZoneIndex))
+                if (m_pTimeZoneArray.Count <= m_ActiveTimeZoneIndex)
                 {
                     //Time zone doesn't exist yet
                     delayButtonClick = new System.Timers.Timer(250);
+                    delayButtonClick.SynchronizingObject = this;
                     delayButtonClick.Elapsed += new ElapsedEventHandler(SetTimeZoneButton_Click);
                     delayButtonClick.Enabled = true;
                     return;
