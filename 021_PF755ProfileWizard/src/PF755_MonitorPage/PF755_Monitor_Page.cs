@@ -10,7 +10,7 @@ using ZenmeTro;
 namespace PF755ProfileWizard.PF755_MonitorPage
 {
     /// <summary>
-    /// Wizard page that shows live drive status. An acquisition polls parameters 1210, 1212, 3 and
+    /// Wizard page that shows live drive status. An acquisition polls parameters 1210, 1212, 3, 730 and
     /// 935 while the page is visible, and each status bit is shown as a small coloured box with a
     /// label beside it.
     /// </summary>
@@ -92,6 +92,7 @@ namespace PF755ProfileWizard.PF755_MonitorPage
             parameterList.Add(new ParameterID(portNumber, 1212, ParameterType.Int32));
             parameterList.Add(new ParameterID(portNumber, 3, ParameterType.Int32));
             parameterList.Add(new ParameterID(portNumber, 935, ParameterType.Int32));
+            parameterList.Add(new ParameterID(portNumber, 730, ParameterType.Int32));
             // Parameters registered here are the only ones the handlers below will ever receive. A
             // new indicator needs its parameter added to this list as well as a case in the
             // handler.
@@ -205,12 +206,15 @@ namespace PF755ProfileWizard.PF755_MonitorPage
         // Any of the acquired parameters will call this
         private void m_AcqUpdate_ParametersUpdate(object sender, ZenmeTro.Parameters_ValIDEventArgs e)
         {
-            // One update can carry several parameters. Only 935 and 1210 are handled here; 1212
+            // One update can carry several parameters. Only 730, 935 and 1210 are handled here; 1212
             // and 3 reach their text boxes through the cached parameter delegates added in OnLoad.
             for (int i = 0; i < e.ParameterInfo.Count; i++)
             {
                 switch (e.ParameterInfo[i].ParameterID.Number)
                 {
+                    case 730:
+                        SetBackColorPicBox(sts3Indicator, (e.ParameterInfo[i].InternalValue & (1 << 3)) != 0);
+                        break;
                     case 935:
                         // Each bit of 935 is tested on its own, so several indicators can be lit
                         // at once. For example, 1 << 27 is 0x8000000.
@@ -226,7 +230,16 @@ namespace PF755ProfileWizard.PF755_MonitorPage
                         // The active step is the low five bits of 1210, so it ranges from 0 to 31.
                         // For example, 291 (0x123) & 0x1F gives step 3. The bits above are read
                         // separately as status flags.
-                        ActiveStepTextBox.Text = (e.ParameterInfo[i].InternalValue & 0x1F).ToString();
+                        string stepText = (e.ParameterInfo[i].InternalValue & 0x1F).ToString();
+                        if (ActiveStepTextBox.InvokeRequired)
+                        {
+                            if (IsHandleCreated)
+                                Invoke(new MethodInvoker(delegate { ActiveStepTextBox.Text = stepText; }));
+                        }
+                        else
+                        {
+                            ActiveStepTextBox.Text = stepText;
+                        }
                         // Bits 8 to 19 of the same value drive one indicator each. A flag is on
                         // when its single-bit mask is set. For example, 1 << 19 is 0x80000.
                         SetBackColorPicBox(sts08Indicator, (e.ParameterInfo[i].InternalValue & (1 << 8)) != 0);
@@ -366,8 +379,9 @@ namespace PF755ProfileWizard.PF755_MonitorPage
                 // another page is shown.
                 m_AcqUpdate.Parameters.StopUpdates();
             }
-            // Runs on every exit from the page, whether or not anything was written.
-            m_ProfileWizard.InitializeValues();
+            // Runs on every exit from the page once loaded, whether or not anything was written.
+            if (m_ProfileWizard != null)
+                m_ProfileWizard.InitializeValues();
             base.OnPageUnshow();
         }
 
