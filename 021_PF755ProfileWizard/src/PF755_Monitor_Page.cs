@@ -208,7 +208,17 @@ namespace PF755ProfileWizard
                         // 0..31; for example a status value of 0x00000123 shows step 3, and bit 8
                         // of that same value also lights sts08Indicator.
                         int activeStep = e.ParameterInfo[i].InternalValue & 0x1f;   // lower 5 bits hold the current step number.
-                        ActiveStepTextBox.Text = activeStep.ToString();
+                        if (ActiveStepTextBox.InvokeRequired)
+                        {
+                            if (IsHandleCreated)
+                            {
+                                this.Invoke((MethodInvoker)delegate { ActiveStepTextBox.Text = activeStep.ToString(); });
+                            }
+                        }
+                        else
+                        {
+                            ActiveStepTextBox.Text = activeStep.ToString();
+                        }
 
                         // Bits 8 through 19 of the trajectory status drive the indicators. Bits 5
                         // to 7 fall outside both the step mask and these indicators.
