@@ -219,9 +219,9 @@ namespace PF755ProfileWizard.PF755_TuneSummaryPage
                     {
                         for (int i = 0; i < this.dataGridView1.Columns.Count; i++)
                         {
-                            // A null cell value throws here. The finally block still closes the
-                            // file.
-                            fStream.Write("\"" + this.dataGridView1[m_IndexLookup[i], j].Value.ToString() + "\",");
+                            // A null cell value is written as an empty field. The finally block
+                            // still closes the file.
+                            fStream.Write("\"" + Convert.ToString(this.dataGridView1[m_IndexLookup[i], j].Value) + "\",");
                         }
                         fStream.Write("\r\n");
                     }
