@@ -719,7 +719,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
                         // makes later timeouts count for nothing.
                         CurrentStepInTuning = TuningSteps.NoTuning;
                         StopTuneDlg.EditControlMember(SelfTuneButton, "Text", BindingFlags.SetProperty, My.Resources.PFDC_SpeedRegTune_Page2.Go);
-                        SelfTuneButton.Enabled = true;
+                        Invoke((noArgDel)delegate { SelfTuneButton.Enabled = true; });
                         CloseStopForm();
 
                         // UpdateAbleToRun touches page controls, so it is marshalled to the UI
