@@ -128,7 +128,7 @@ namespace DataEngineering
             ParameterID parameterID = value as ParameterID;
             // A value whose type is named ParameterID but is not this class is read field by field
             // through reflection.
-            if ((parameterID == null) && (value.GetType().Name == "ParameterID"))
+            if ((parameterID == null) && (value != null) && (value.GetType().Name == "ParameterID"))
             {
                 // Remembered on the converter instance, so later InstanceDescriptor lookups look
                 // for their constructor on this type.
@@ -289,7 +289,7 @@ namespace DataEngineering
 
             if (m_parameterIDType != null)
             {
-                m_parameterIDType.InvokeMember(null, BindingFlags.CreateInstance, null, null, new object[] { port, number, parameterType });
+                return m_parameterIDType.InvokeMember(null, BindingFlags.CreateInstance, null, null, new object[] { port, number, parameterType });
             }
 
             parameterID = new ParameterID();
