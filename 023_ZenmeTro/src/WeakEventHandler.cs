@@ -127,11 +127,17 @@ public class WeakEventHandler<T> where T : EventArgs
                 return;
             }
             // The listener is gone, so the entry is dropped under the same lock that Invoke and
-            // the queues use.
-            lock (owner.Owner.m_DelInfo)
+            // the queues use. If that lock is busy, Invoke drops the entry later.
+            if (!Monitor.TryEnter(owner.Owner.m_DelInfo))
+                return;
+            try
             {
                 GC.SuppressFinalize(owner);
                 owner.Owner.m_DelInfo.Remove(owner);
+            }
+            finally
+            {
+                Monitor.Exit(owner.Owner.m_DelInfo);
             }
         }
     }
@@ -272,7 +278,7 @@ public class WeakEventHandler<T> where T : EventArgs
     /// </summary>
     private void DoTryRemove()
     {
-        if (!Monitor.TryEnter(m_DelInfo))
+        if (Monitor.IsEntered(m_DelInfo) || !Monitor.TryEnter(m_DelInfo))
             return;
 
         try
