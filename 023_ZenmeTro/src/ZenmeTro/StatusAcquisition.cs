@@ -238,9 +238,9 @@ namespace ZenmeTro
                }
                else
                {
-                   // The text is shifted by the decimals, then cut to an integer. For example,
+                   // The text is shifted by the decimals, then rounded to an integer. For example,
                    // "12.34" with 2 decimals gives 1234.
-                   float fValue = (Int32)(dvalue * Math.Pow(10, decimals));
+                   float fValue = (Int32)Math.Round(dvalue * Math.Pow(10, decimals), MidpointRounding.AwayFromZero);
 
                    // Raw value = shifted × divisor / multiplier / base − offset. The casts to
                    // ushort make negative scale factors count as large positive values.
@@ -309,13 +309,12 @@ namespace ZenmeTro
 
             if (isSIConnection)
             {
-               // The float equivalent of the integer formula: adding half the divisor before
-               // dividing rounds the result.
+               // The float equivalent of the integer formula. Float division keeps the fraction,
+               // so the rounding is left to the format.
                f = (((ConvertIntToFloatBitwise(nReference) + 
                         Last_ReferenceAndFeedbackInfo.nRefOffset) *
                         (ushort)Last_ReferenceAndFeedbackInfo.nRefMultiplier *
-                        (ushort)Last_ReferenceAndFeedbackInfo.nRefBase) +
-                        ((ushort)Last_ReferenceAndFeedbackInfo.nRefDivisor / 2)) /
+                        (ushort)Last_ReferenceAndFeedbackInfo.nRefBase)) /
                         (ushort)Last_ReferenceAndFeedbackInfo.nRefDivisor;
                 result = f;
             }
@@ -378,8 +377,7 @@ namespace ZenmeTro
                f = (((ConvertIntToFloatBitwise(nFeedback) +
                         Last_ReferenceAndFeedbackInfo.nFeedbackOffset) *
                         (ushort)Last_ReferenceAndFeedbackInfo.nFeedbackMutiplier *
-                        (ushort)Last_ReferenceAndFeedbackInfo.nFeedbackBase) +
-                        ((ushort)Last_ReferenceAndFeedbackInfo.nFeedbackDivisor / 2)) /
+                        (ushort)Last_ReferenceAndFeedbackInfo.nFeedbackBase)) /
                         (ushort)Last_ReferenceAndFeedbackInfo.nFeedbackDivisor;
 
                result = f;
