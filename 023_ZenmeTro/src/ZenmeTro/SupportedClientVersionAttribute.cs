@@ -29,9 +29,8 @@ namespace ZenmeTro
 			foreach (string s in strArray)
 			{
 				string strTrimmed = s.Trim(); //trim whitespace
-				// Entries of one character or less are dropped, so a one-digit version such as "5"
-				// never reaches the list.
-				if (strTrimmed.Length > 1)
+				// Empty entries are dropped.
+				if (strTrimmed.Length > 0)
 					ArrayTemp.Add(strTrimmed);
 			}
 
