@@ -498,7 +498,7 @@ namespace ZenmeTro
                     {
                         remainingTime = finishTime - DateTime.UtcNow;
                         if (remainingTime.TotalMilliseconds < 0)
-                            return false;
+                            remainingTime = TimeSpan.Zero;
                     }
 
                     if (!wh.WaitOne(remainingTime))
@@ -523,7 +523,7 @@ namespace ZenmeTro
             // them and yield a null return value.
             if (this.Equals(ThreadInvoker.Current))
             {
-                method.DynamicInvoke(args);
+                retValue = method.DynamicInvoke(args);
                 return true;
             }
 
