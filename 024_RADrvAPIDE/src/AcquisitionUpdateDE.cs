@@ -1060,10 +1060,10 @@ namespace RADrvAPIDE
         /// <returns>Error code</returns>
         public override int SetLogicCommandAndReference(int nLogicCommand, string strReference)
         {
-            // Unlike the integer overload, this one does not update the stored command and
-            // reference, so the timer keeps re-sending the previous values.
+            // Goes through the integer overload, so the stored command and reference are
+            // updated the same way and the timer re-sends the new values.
             int refInt = StatusAcq.TextToReference(strReference, m_bIsSIConnection);
-            return m_AcqUpdateDE.SetLogicCommandAndReference(this.PortNumber, nLogicCommand, refInt);
+            return SetLogicCommandAndReference(nLogicCommand, refInt);
         }
 
 
