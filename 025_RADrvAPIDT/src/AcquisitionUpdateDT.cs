@@ -402,7 +402,8 @@ namespace RADrvAPIDT
         }
         protected delegate void del_ReadLink_ValueSet(List<ParameterID> parameters);
         /// <summary>
-        /// Runs on the UI thread without locking m_ParameterUpdates (see the note in the caller).
+        /// Runs on the UI thread; m_ParameterUpdates is locked only around dictionary access, not
+        /// during the link read (see the note in the caller).
         /// Only parameters whose link read returns 0 are marked complete.
         /// </summary>
         protected void ReadLink_ValueSet(List<ParameterID> parameters)
@@ -411,20 +412,31 @@ namespace RADrvAPIDT
 
             foreach (ParameterID parameter in parameters)
             {
-                if (m_ParameterUpdates.ContainsKey(parameter))
+                bool bContains;
+                lock (m_ParameterUpdates)
                 {
-                    ParameterValue_ID value = m_ParameterUpdates[parameter];
+                    bContains = m_ParameterUpdates.ContainsKey(parameter);
+                }
+                if (bContains)
+                {
                     int nLinkValue; if (0 == m_DeviceAccessObj.GetParameterLinkValue(parameter, out nLinkValue))
                     {
-                        value = new ParameterValue_ID(parameter, value.EngineeringValue, value.InternalValue,
-                            new ParameterID(parameter.Port, nLinkValue, parameter.Type)
-                        );
-                        m_ParameterUpdates[parameter] = value;
+                        lock (m_ParameterUpdates)
+                        {
+                            if (m_ParameterUpdates.ContainsKey(parameter))
+                            {
+                                ParameterValue_ID value = m_ParameterUpdates[parameter];
+                                value = new ParameterValue_ID(parameter, value.EngineeringValue, value.InternalValue,
+                                    new ParameterID(parameter.Port, nLinkValue, parameter.Type)
+                                );
+                                m_ParameterUpdates[parameter] = value;
 
-                        m_NeedHaveParams.SetHave(parameter, true);
-                        // The flag means at least one link was read, not that every parameter is
-                        // complete; the worker checks completeness itself.
-                        bHaveAll = true;
+                                m_NeedHaveParams.SetHave(parameter, true);
+                                // The flag means at least one link was read, not that every parameter is
+                                // complete; the worker checks completeness itself.
+                                bHaveAll = true;
+                            }
+                        }
                     }
                 }
             }
