@@ -711,7 +711,7 @@ namespace RADrvAPIDT
 				structFullParameterOffline.nDefaultValue = (int)nDefaultValue;
 				structFullParameterOffline.nDefautParameterInstance = (short)nDefaultIndex;
 				structFullParameterOffline.nDivisor = (short)nFormulaDivisor;
-				structFullParameterOffline.nDivisorParameterInstance = (short)nDefaultIndex;
+				structFullParameterOffline.nDivisorParameterInstance = (short)nFormulaDivisorInstance;
 				// The formula number keeps only its low 8 bits, so 300 becomes 44.
 				structFullParameterOffline.nFormulaNumber = (byte)nFormulaNumber;
 				structFullParameterOffline.nHelpInstance = nHelp;
