@@ -73,7 +73,7 @@ namespace TalroMex
         public override int StopControl()
         {
             // Set LogicCommand and Reference to 0
-            SetLogicCommandAndReference(0, 0);
+            int zeroResult = SetLogicCommandAndReference(0, 0);
 
             // Stop status(feedback) updates
             (m_AcqUpdate.Status[PortNumber] as StatusAcqIdfDpi).StopControlUpdates();
@@ -85,7 +85,7 @@ namespace TalroMex
                         
             // A failed StopControl still leaves command and reference written as 0 and control
             // polling stopped.
-            if (!response.ResultInfo.IsSuccess)
+            if (!response.ResultInfo.IsSuccess || zeroResult != 0)
             {
                 return -1;
             }
@@ -170,8 +170,16 @@ namespace TalroMex
         {
             [System.Diagnostics.DebuggerStepThrough()]
             get { return (int)m_commandInfo.LastWritten.Value_Data; }
-            // Any write failure is ignored here, unlike the Reference setter.
-            set { m_commandInfo.SynchronousWrite((uint)value); }
+            // A write failure throws here, like the Reference setter.
+            set
+            {
+                ResultInfo resultInfo = m_commandInfo.SynchronousWrite((uint)value).ResultInfo;
+
+                if (!resultInfo.IsSuccess)
+                {
+                    throw new Exception(resultInfo.ErrorMessage.Message);
+                }
+            }
         }
 
         /// <summary>
@@ -190,7 +198,7 @@ namespace TalroMex
             // Check the result
             if (!response.ResultInfo.IsSuccess)
             {
-                // The zero-value call in StopControl ignores this result.
+                // The zero-value call in StopControl reports this result too.
                 return -1;
             }            
 
