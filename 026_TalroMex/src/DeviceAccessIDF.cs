@@ -79,9 +79,9 @@ namespace TalroMex
             {
                 if (IsModuleTypeDPI(idfModule, out dpiVersion))
                 {
-                    // Any DPI version above 1 builds the version 1 DPI variant here. The overload
-                    // with a host picks the version 2 variant instead.
-                    if (dpiVersion > 1)
+                    // Any DPI version builds the version 1 DPI variant here. The overload with a
+                    // host picks the version 2 variant instead.
+                    if (dpiVersion >= 1)
                     {
                         return new DeviceAccessIDFDpi(idfModule, New_eClientApp);
                     }
