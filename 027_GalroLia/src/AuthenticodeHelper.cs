@@ -75,16 +75,17 @@ namespace GalroLia
             caName = signedCms.SignerInfos[0].Certificate.GetNameInfo(X509NameType.SimpleName, true);
             publisherName = signedCms.SignerInfos[0].Certificate.GetNameInfo(X509NameType.SimpleName, false);
 
-            SignerInfo timestampSignerInfo = signedCms.SignerInfos[0].CounterSignerInfos[0];
+            SignerInfo timestampSignerInfo = signedCms.SignerInfos[0].CounterSignerInfos.Count > 0 ?
+                signedCms.SignerInfos[0].CounterSignerInfos[0] : null;
 
             X509Chain chain = new X509Chain();
 
             chain.ChainPolicy.VerificationFlags = X509VerificationFlags.IgnoreNotTimeValid |
-                X509VerificationFlags.AllowUnknownCertificateAuthority | X509VerificationFlags.IgnoreEndRevocationUnknown;
+                X509VerificationFlags.IgnoreEndRevocationUnknown;
 
             chain.ChainPolicy.RevocationMode = X509RevocationMode.NoCheck;
 
-            bool chainResult = chain.Build(timestampSignerInfo.Certificate);
+            bool chainResult = timestampSignerInfo != null && chain.Build(timestampSignerInfo.Certificate);
 
             signingTimeValid = false;
 
@@ -202,8 +203,9 @@ namespace GalroLia
             if (BitConverter.ToUInt16(fileblock, peOffset) != 0x4550)
                 return false;
 
-            dirSecurityOffset = BitConverter.ToInt32(fileblock, peOffset + 152);
-            dirSecuritySize = BitConverter.ToInt32(fileblock, peOffset + 156);
+            int dirOffset = BitConverter.ToUInt16(fileblock, peOffset + 24) == 0x20b ? 168 : 152;
+            dirSecurityOffset = BitConverter.ToInt32(fileblock, peOffset + dirOffset);
+            dirSecuritySize = BitConverter.ToInt32(fileblock, peOffset + dirOffset + 4);
 
             return true;
         }
@@ -257,8 +259,9 @@ namespace GalroLia
             //skip the checksum
             offset += 4;
 
-            hash.TransformBlock(fileblock, offset, 60, fileblock, offset); // 4 * 15 = 60
-            offset += 68;
+            int skipped = BitConverter.ToUInt16(fileblock, peOffset + 24) == 0x20b ? 76 : 60;
+            hash.TransformBlock(fileblock, offset, skipped, fileblock, offset); // up to the security directory
+            offset += skipped + 8;
 
             if (bytesLeft == 0)
             {
