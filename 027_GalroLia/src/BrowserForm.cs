@@ -996,7 +996,7 @@ namespace GalroLia
                 // exist. The exception leaves GetCompatibleWizards and reaches its caller.
                 System.Diagnostics.FileVersionInfo vi = System.Diagnostics.FileVersionInfo.GetVersionInfo(strInstallPath);
                 nDEMajRev = vi.ProductMajorPart;
-                nDEMinRev = vi.ProductBuildPart;
+                nDEMinRev = vi.ProductMinorPart;
             }
 
             nReqDEMajRev = 0;
