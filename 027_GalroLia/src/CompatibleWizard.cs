@@ -344,8 +344,8 @@ namespace GalroLia {
                 // turn a neutral culture into a specific one. An unknown LCID throws and gives -1.
                 System.Globalization.CultureInfo ci = new System.Globalization.CultureInfo(nLCID);
                 ci = System.Globalization.CultureInfo.CreateSpecificCulture(ci.Name);
-                // Only the UI culture of the calling thread changes. Wizards started on other
-                // threads, such as the modeless thread, do not inherit it.
+                // Only the UI culture of the calling thread changes. The modeless thread copies it
+                // when launched; other threads do not inherit it.
                 Thread.CurrentThread.CurrentUICulture = ci;
             } catch {
                 return -1;
@@ -358,8 +358,10 @@ namespace GalroLia {
             // Returns 0 as soon as the thread has started. Later errors inside the wizard are
             // never reported to the caller.
             try {
-                // The thread's apartment state is never set before Start.
+                // The thread runs in a single-threaded apartment and uses the caller's UI culture.
                 Thread aTemp = new Thread(new ParameterizedThreadStart(DoLaunchWindowModeless));
+                aTemp.SetApartmentState(ApartmentState.STA);
+                aTemp.CurrentUICulture = Thread.CurrentThread.CurrentUICulture;
                 aTemp.Name = "modeless Diagram";
                 ModelessData modelData = new ModelessData();
                 modelData.nParentHwnd = nParentHwnd;
