@@ -91,7 +91,8 @@ namespace GalroLia
             }
             finally
             {
-                bw.Close();
+                if (bw != null)
+                    bw.Close();
             }
 		}
 		public bool IsTrusted(string itemName)
