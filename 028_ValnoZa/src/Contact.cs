@@ -164,9 +164,9 @@ public class Contact : Control, IDiagramControl
 
     public bool SetZoomScale(SizeF scale, Font font)
     {
-        // Skips all work when neither scale nor font changed; m_Document_LocationChanged relies on
-        // the location comparison below, so a move with the same scale is still applied only if
-        // the scale check passes.
+        // Skips all work when neither scale nor font changed; m_Document_LocationChanged resets
+        // m_OldScale first, so a move with the same scale still reaches the location comparison
+        // below.
         if ((scale.Equals(m_OldScale) && Font == font)) {
             return true;
         }
@@ -459,7 +459,9 @@ public class Contact : Control, IDiagramControl
     private void m_Document_LocationChanged(object sender, EventArgs e)
     {
         // Re-runs layout with the current scale so a new document location moves the control.
-        SetZoomScale(m_OldScale, Font);
+        SizeF scale = m_OldScale;
+        m_OldScale = new SizeF(-1, -1);
+        SetZoomScale(scale, Font);
     }
 
     private void m_Document_EnabledChanged(object sender, EnableChangeEventArgs e)
