@@ -339,6 +339,7 @@ namespace ValnoZa
             // does not cause repaints.
             if (m_bRequireUI_Update_Changed || bwasActive != Contact_IsActive || bwasClosed != Contact_IsClosed)
             {
+                m_bRequireUI_Update_Changed = false;
                 OnContact_InfoChanged(new System.EventArgs());
             }
 
