@@ -175,9 +175,9 @@ namespace ValnoZa
             float height = 0;
             foreach (var current in m_DiagramControls)
             {
-                // The font argument is not passed on; each child is measured with this control's
-                // Font.
-                SizeF tmpSize = current.GetMinimumScaling(Font, g);
+                // The font argument is passed on; each child is measured with the given
+                // font.
+                SizeF tmpSize = current.GetMinimumScaling(font, g);
                 width = Math.Max(tmpSize.Width, width);
                 height = Math.Max(tmpSize.Height, height);
             }
@@ -200,7 +200,7 @@ namespace ValnoZa
                 {
                     foreach (var current in m_DiagramControls)
                     {
-                        tmpSize = current.GetMinimumScaling(Font, g);
+                        tmpSize = current.GetMinimumScaling(font, g);
                         width = Math.Max(tmpSize.Width, width);
                         height = Math.Max(tmpSize.Height, height);
                     }
