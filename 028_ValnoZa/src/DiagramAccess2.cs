@@ -75,7 +75,7 @@ namespace ValnoZa
             // the same code. For example, 0x0409 and 0x0809 both become 0x9.
             lcid &= 0x3FF;
             if (lcid == 0x9)
-                this.m_Language = 1;
+                this.m_Language = 0;
             else if (lcid == 0xC)
                 this.m_Language = 1;
             else if (lcid == 0xA)
