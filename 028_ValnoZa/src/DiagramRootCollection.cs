@@ -275,7 +275,7 @@ namespace ValnoZa
 			if (level == 0)
 			{	//Notify only if true at bottom, else deadlocks
 				if (bGoodRemove)
-				{	m_diagramSet.OnDiagramsRemoved(new DiagramSetCollectionChange(m_RemovedRoots)) ;
+				{	m_diagramSet.OnDiagramsRemoved(new DiagramSetCollectionChange(new List<DiagramRootID>(m_RemovedRoots))) ;
 				}
 				m_RemovedRoots.Clear() ;
 			}
@@ -391,11 +391,11 @@ namespace ValnoZa
 		//		Find objects using a parameter
 		//-----------------------------
 		public List<DiagramObjectID> FindObjects(DeviceAccess deviceAccess, ParameterID parameter)
-		{	Dictionary<DiagramRootID,IDiagramTreeNode>.ValueCollection values ;
+		{	List<IDiagramTreeNode> values ;
 			List<DiagramObjectID>	list = new List<DiagramObjectID>() ;
 			lock(m_diagramSet)
-			{	values = m_Dict.Values ;	}
-			// values is a live view of the dictionary, read here outside the lock.
+			{	values = new List<IDiagramTreeNode>(m_Dict.Values) ;	}
+			// values is a copy taken under the lock, read here outside the lock.
 			foreach (IDiagramTreeNode node in values)
 			{	if (node != null)
 				if (node.DiagramDoc.DeviceAccess == deviceAccess)
