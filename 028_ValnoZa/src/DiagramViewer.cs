@@ -65,6 +65,8 @@ namespace ValnoZa
                     m_DiagramSet.DiagramsRemoved -= m_DiagramSet_DiagramsRemoved;
                 }
                 Controls.Clear();
+                m_Diagrams.Clear();
+                m_VisibleDiagram = null;
 
                 m_DiagramSet = value;
 
