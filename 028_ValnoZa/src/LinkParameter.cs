@@ -105,8 +105,8 @@ namespace ValnoZa
         /// <summary>
         /// Returns the zoom factors needed to fit the unclipped name and link text. For example, a
         /// 150 px name gives (150 + 8) / 133, about 1.19, with the unscaled width of 133. The
-        /// height factor uses the bottom of the link box. When link data is hidden that box is
-        /// empty, so only the buffer counts.
+        /// height factor uses the bottom of the link box, or of the value row when link data is
+        /// hidden.
         /// </summary>
         public SizeF GetMinimumScaling(Font font, Graphics g)
         {
@@ -115,7 +115,7 @@ namespace ValnoZa
 
             int UnscaledWidth = Math.Max(NameRectangle.Width, LinkBoxRectangle.Width) + (2 * ClientRectBuffer);
 
-            return new SizeF((float)UnscaledWidth / m_UnscaledCurrentSize.Width, (float)(LinkBoxRectangle.Bottom + ClientRectBuffer) / m_UnscaledCurrentSize.Height);
+            return new SizeF((float)UnscaledWidth / m_UnscaledCurrentSize.Width, (float)(Math.Max(LinkBoxRectangle.Bottom, NameRectangle.Bottom + font.Height) + ClientRectBuffer) / m_UnscaledCurrentSize.Height);
         }
 
         /// <summary>
@@ -142,7 +142,7 @@ namespace ValnoZa
         protected override void OnResize(EventArgs e)
         {
             // Only size changes made by this class are allowed to stand. Any other resize is
-            // replaced by m_UnscaledCurrentSize. The flag is set first because assigning Size
+            // replaced by m_UnscaledCurrentSize at the current zoom. The flag is set first because assigning Size
             // raises OnResize again, and that nested call must fall through to base.OnResize
             // instead of looping.
             if (!m_bSelfSizing)
@@ -152,7 +152,7 @@ namespace ValnoZa
                 {
                     // Waits up to three minutes for the diagram's thread invoker to apply the size
                     // on its thread.
-                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetSize_del(delegate(Control c, Size s) { c.Size = s; }), this, m_UnscaledCurrentSize);
+                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetSize_del(delegate(Control c, Size s) { c.Size = s; }), this, new Size((int)Math.Round((double)(m_UnscaledCurrentSize.Width * m_OldScale.Width)), (int)Math.Round((double)(m_UnscaledCurrentSize.Height * m_OldScale.Height))));
                 }
                 finally
                 {
@@ -169,14 +169,14 @@ namespace ValnoZa
         {
 
             // Same guard as OnResize. An outside move is replaced by the document's
-            // UnscaledLocation, and the nested OnMove raised by that assignment reaches
+            // UnscaledLocation at the current zoom, and the nested OnMove raised by that assignment reaches
             // base.OnMove.
             if (!m_bSelfSizing)
             {
                 m_bSelfSizing = true;
                 try
                 {
-                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetLocation_del(delegate(Control c, Point p) { c.Location = p; }), new object[] { this, m_Document.UnscaledLocation});
+                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetLocation_del(delegate(Control c, Point p) { c.Location = p; }), new object[] { this, new Point((int)Math.Round((double)(m_Document.UnscaledLocation.X * m_OldScale.Width)), (int)Math.Round((double)(m_Document.UnscaledLocation.Y * m_OldScale.Height)))});
                 }
                 finally
                 {
@@ -209,7 +209,7 @@ namespace ValnoZa
         {
             lock (this)
             {
-                if (m_Document.Active_Parameter.Number > 0)
+                if (m_Document.Active_Parameter != null && m_Document.Active_Parameter.Number > 0)
                     m_Document.DiagramDocOwner.DeviceAccess.ShowParameterPropertiesWindow(m_Document.Active_Parameter);
             }
         }
@@ -281,6 +281,9 @@ namespace ValnoZa
                     m_ParamNumName = My.Resources.Resources.noParam;
                     m_UnitsText = "";
                     m_ValueText = "";
+                    m_LinkNumName = "";
+                    m_OldParameter = null;
+                    m_OldParameterValue = null;
                 }
                 else
                 {
@@ -468,7 +471,7 @@ namespace ValnoZa
 
                 // Parameter numbers of zero or below mean no parameter, so the value area is
                 // hatched.
-                if (m_Document.Active_Parameter.Number <= 0)
+                if (m_Document.Active_Parameter == null || m_Document.Active_Parameter.Number <= 0)
                 {
                     using (Brush Hatch = new HatchBrush(HatchStyle.BackwardDiagonal, SystemColors.WindowText, Color.Transparent))
                     {
@@ -478,7 +481,7 @@ namespace ValnoZa
 
                 // Until parameter reads are handled, the whole control is hatched over the drawn
                 // content. The ParametersRead_HandledChanged event repaints it.
-                if (!m_Document.ParametersUpdated_Handled && m_Document.Active_Parameter.Number != 0)
+                if (!m_Document.ParametersUpdated_Handled && m_Document.Active_Parameter != null && m_Document.Active_Parameter.Number != 0)
                 {
                     using (Brush Hatch = new HatchBrush(HatchStyle.BackwardDiagonal, SystemColors.WindowText, Color.Transparent))
                     {
@@ -505,6 +508,8 @@ namespace ValnoZa
             //Set Name Stuff
             TextSize = graphics.MeasureString(m_ParamNumName, font, Size.Empty, TextSF);
             NameRectangle = new Rectangle(ClientRectBuffer, CurrentOffset + ClientRectBuffer, (int)Math.Ceiling(TextSize.Width), font.Height);
+            CurrentOffset += font.Height;
+            //Value row
             CurrentOffset += font.Height;
 
             if (m_Document.LinkParam_ShowLinkData)
