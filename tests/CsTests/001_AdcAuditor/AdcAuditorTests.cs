@@ -82,6 +82,20 @@ public class AdcAuditorTests : IDisposable
         Assert.Equal("0,1;", bad);
     }
 
+    /// <summary>A malformed entry is told to the user; the call still ends with cancel.</summary>
+    [Fact]
+    public void AMalformedSettingsEntryIsReported()
+    {
+        int result;
+        string bad = "0,1;";
+        using (ModalCloser closer = new ModalCloser())
+        {
+            new CoCOMAdcAuditLauncher().ShowAuditor(0, m_project.Instance, m_project.Instance, 0, ref bad, 0, 0, out result);
+            Assert.Equal(1, closer.Closed);
+        }
+        Assert.Equal(2, result);
+    }
+
     [Fact]
     public void ValidateDeviceTellsAMatchingDriveFromAMismatchedOne()
     {
