@@ -570,6 +570,7 @@ namespace SylaTec
 
             if (nParameterNumber >= 1)
             {
+                Uninitialize ();
                 // The new parameter number is kept even if the bit number is then rejected.
                 this.m_parameterID = new ParameterID (this.m_parameterID.Port, 
                     nParameterNumber, this.m_parameterID.Type);
@@ -612,6 +613,7 @@ namespace SylaTec
                 {
                     this.BitNumber = (int)uBitNumber;
 
+                    Uninitialize ();
                     this.m_parameterID = new ParameterID ( nPortNumber, 
                         nParameterNumber, this.m_parameterID.Type);
 
