@@ -242,7 +242,9 @@ namespace SylaTec
         public bool Initialize(int nParameterNumber)
         {
             if (nParameterNumber < 1) return (false);
+            Uninitialize();
             m_parameterID = new ParameterID(m_parameterID.Port, nParameterNumber, m_parameterID.Type);
+            m_bFullyLoaded = false;
             return (Initialize());
         }
 
@@ -254,7 +256,9 @@ namespace SylaTec
         public bool Initialize(int nParameterNumber, int nPortNumber)
         {
             if (nParameterNumber < 1) return (false);
+            Uninitialize();
             m_parameterID = new ParameterID(nPortNumber, nParameterNumber, m_parameterID.Type);
+            m_bFullyLoaded = false;
             return (Initialize());
         }
 
