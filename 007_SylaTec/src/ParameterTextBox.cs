@@ -871,13 +871,13 @@ namespace SylaTec
                 bRet = false;
             }
 
-            if (bRet && SDKForm.WizardErrorProvider != null)
+            if (bRet)
             {
                 SetError("");
             }
 
             // Legal text still fails while a write error set by WriteToParameter remains. That
-            // error is cleared only when the range check passes with an error provider present.
+            // error is cleared only when the range check passes.
             return (bRet && (String.IsNullOrEmpty(this.m_Error)));
         } // end IsLegal()
 
