@@ -1096,10 +1096,7 @@ namespace SylaTec
             }
             else
             {
-                if (SDKForm.WizardErrorProvider != null)
-                {
-                    SetError ( "");
-                }
+                SetError ( "");
             }
 
             // False also while a regular error is still stored, for example one left by a failed
