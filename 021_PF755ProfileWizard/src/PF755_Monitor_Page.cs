@@ -44,6 +44,7 @@ namespace PF755ProfileWizard
             updateList.Add(new ParameterID(portNumber, UnitsTraveledParam, ParameterType.RealParameter));
             updateList.Add(new ParameterID(portNumber, FeedbackVelocityParam, ParameterType.RealParameter));
             updateList.Add(new ParameterID(portNumber, SystemStatusParam, ParameterType.RealParameter));
+            updateList.Add(new ParameterID(portNumber, ActivePDisableParam, ParameterType.RealParameter));
             // Units traveled and feedback velocity are acquired here but not drawn by this page's
             // handler. Lines 51 and 52 pass them to the cached parameters that feed the bound text
             // boxes.
@@ -201,6 +202,10 @@ namespace PF755ProfileWizard
                         SetBackColorPicBox(sts20Indicator, ((e.ParameterInfo[i].InternalValue & (1 << 20)) != 0));
                         SetBackColorPicBox(sts26Indicator, ((e.ParameterInfo[i].InternalValue & (1 << 26)) != 0));
                         SetBackColorPicBox(sts27Indicator, ((e.ParameterInfo[i].InternalValue & (1 << 27)) != 0));
+                        break;
+
+                    case ActivePDisableParam:
+                        SetBackColorPicBox(sts3Indicator, ((e.ParameterInfo[i].InternalValue & (1 << 3)) != 0));
                         break;
 
                     case TrajectoryStatusParam:
