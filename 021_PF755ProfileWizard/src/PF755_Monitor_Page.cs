@@ -377,7 +377,8 @@ namespace PF755ProfileWizard
             }
 
             // This call uses m_ProfileWizard, which is set only in OnLoad.
-            m_ProfileWizard.InitializeValues();
+            if (m_ProfileWizard != null)
+                m_ProfileWizard.InitializeValues();
             base.OnPageUnshow();
         }
     }
