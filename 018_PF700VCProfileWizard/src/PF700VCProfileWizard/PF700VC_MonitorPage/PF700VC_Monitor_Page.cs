@@ -142,7 +142,15 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
                             // status flags, so only the low five bits are shown. For example
                             // 0x0123 shows step 3, and bit 8 is also set.
                             int internalVal01_05 = internalVal700 & 0x1F;
-                            ActiveStepTextBox.Text = internalVal01_05.ToString();
+                            if (ActiveStepTextBox.InvokeRequired)
+                            {
+                                if (IsHandleCreated)
+                                    Invoke(new MethodInvoker(delegate { ActiveStepTextBox.Text = internalVal01_05.ToString(); }));
+                            }
+                            else
+                            {
+                                ActiveStepTextBox.Text = internalVal01_05.ToString();
+                            }
                             // Bits 8 to 15 each drive one lamp in order. Mask 0x100 is bit 8 for
                             // Sts08 and 0x8000 is bit 15 for Sts15, which matches the bit numbers
                             // used for the Sts tooltips in OnLoad.
