@@ -56,6 +56,16 @@ public class PF755StartupWizardTests : PF755Drive
     }
 
     [Fact]
+    public void TheTimeZoneDialogAlsoOpensWhenTheFirstZoneIsActive()
+    {
+        byte[] id = new byte[2];
+        int size = 2;
+        m_drive.SendGeneric(1, 24, 0, 7, ref id, ref size);
+        using (Wizard w = Shown(new Wizard(Access())))
+            Assert.EndsWith("|UTC+01:00 Central Europe", PressAndAnswer(w, "b1SetTimeZoneButton", dlg => dlg.Controls.OfType<ComboBox>().Single().SelectedIndex = 2));
+    }
+
+    [Fact]
     public void CancelEndsTheClockThreadWithoutAbortingIt()
     {
         System.Threading.Thread clock = null;
