@@ -1,3 +1,4 @@
+using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using PF755ProfileWizard;
@@ -56,6 +57,18 @@ public class PF755ProfileWizardTests : PF755Drive
             Assert.Equal(new[] { 2, 3, 5 }, w.StepsInformation.Steps.Where(s => s.IsStepUsed).Select(s => s.Step));
             Assert.True(w.StepsInformation.Steps[4].IsStepParamUsed(6));
             Assert.False(w.StepsInformation.Steps[2].IsStepParamUsed(6));
+        }
+    }
+
+    [Fact]
+    public void TheMonitorLightsThePositionDisabledLampFromBit3OfP730()
+    {
+        m_drive.Set(m_drive.Find(730), 1 << 3);
+        using (Wizard w = Shown(new Wizard(Access())))
+        {
+            w.SetCurrentPage(20);
+            Pump(75);
+            Assert.Equal(Color.LimeGreen, Find<PictureBox>(w, "sts3Indicator").BackColor);
         }
     }
 }
