@@ -54,7 +54,7 @@ namespace TalroMex
         public override int StopControl()
         {
             // Set LogicCommand and Reference to 0
-            SetLogicCommandAndReference(0, 0);
+            int zeroResult = SetLogicCommandAndReference(0, 0);
 
             // Stop status(feedback) updates
             (m_AcqUpdate.Status[PortNumber] as StatusAcqIdfDsi).StopControlUpdates();
@@ -66,7 +66,7 @@ namespace TalroMex
 
             // Zero command and reference, plus stopping control polling, happen even when this
             // fails.
-            if (!response.ResultInfo.IsSuccess)
+            if (!response.ResultInfo.IsSuccess || zeroResult != 0)
             {
                 return -1;
             }
@@ -154,9 +154,17 @@ namespace TalroMex
         {
             [System.Diagnostics.DebuggerStepThrough()]
             get { return (int)m_commandInfo.LastWritten.Value_Data; }
-            // Any failure of this write is ignored.
+            // A write failure throws here, like the Reference setter.
             [System.Diagnostics.DebuggerStepThrough()]
-            set { m_commandInfo.SynchronousWrite((uint)value); }
+            set
+            {
+                ResultInfo resultInfo = m_commandInfo.SynchronousWrite((uint)value).ResultInfo;
+
+                if (!resultInfo.IsSuccess)
+                {
+                    throw new Exception(resultInfo.ErrorMessage.Message);
+                }
+            }
         }
 
         /// <summary>
