@@ -59,15 +59,15 @@ namespace TalroMex
         {
             // Zero command and zero reference are written first, while control packets still flow,
             // so the drive receives the stop values before control ends.
-            SetLogicCommandAndReference(0, 0);
+            int zeroResult = SetLogicCommandAndReference(0, 0);
 
             (m_AcqUpdate.Status[this.PortNumber] as StatusAcqIdfDsi).StopControlUpdates();
 
-            // Control is ended even if the zero write failed. Only the outcome of StopControl
-            // decides the return value.
+            // Control is ended even if the zero write failed. A failed zero write or StopControl
+            // gives -1.
             ResponseMessage response = m_controlInfo.StopControl();
 
-            if (!response.ResultInfo.IsSuccess)
+            if (!response.ResultInfo.IsSuccess || zeroResult != 0)
             {
                 return -1;
             }
@@ -165,7 +165,11 @@ namespace TalroMex
 
             set
             {
-                (m_commandInfo as IWritableValue<DsiNetworkCommands>).SynchronousWrite((DsiNetworkCommands)((UInt16)value), MessagePriority.High);
+                ResultInfo result = (m_commandInfo as IWritableValue<DsiNetworkCommands>).SynchronousWrite((DsiNetworkCommands)((UInt16)value), MessagePriority.High).ResultInfo;
+                if (!result.IsSuccess)
+                {
+                    throw new Exception(result.ErrorMessage.Message);
+                }
             }
         }
 
