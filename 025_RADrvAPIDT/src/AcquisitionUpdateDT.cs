@@ -495,13 +495,18 @@ namespace RADrvAPIDT
         protected delegate void del_ReadValues_LinkClear(ParameterID parameter);
         /// <summary>
         /// Runs on the UI thread and reads the value directly from the drive; the entry is left
-        /// unchanged if either the read or the conversion fails.
+        /// unchanged if either the read or the conversion fails. m_ParameterUpdates is locked
+        /// only around dictionary access, not during the read.
         /// </summary>
         protected void ReadValues_LinkClear(ParameterID parameter)
         {
-            if (m_ParameterUpdates.ContainsKey(parameter))
+            bool bContains;
+            lock (m_ParameterUpdates)
             {
-                ParameterValue_ID val = m_ParameterUpdates[parameter];
+                bContains = m_ParameterUpdates.ContainsKey(parameter);
+            }
+            if (bContains)
+            {
                 string strEngineeringValue;
                 int nInternalValue;
                 if (
@@ -511,11 +516,18 @@ namespace RADrvAPIDT
                         parameter, nInternalValue, out strEngineeringValue))
                     )
                 {
-                    val = new ParameterValue_ID(val.ParameterID, strEngineeringValue, nInternalValue, val.ParameterLink);
+                    lock (m_ParameterUpdates)
+                    {
+                        if (m_ParameterUpdates.ContainsKey(parameter))
+                        {
+                            ParameterValue_ID val = m_ParameterUpdates[parameter];
+                            val = new ParameterValue_ID(val.ParameterID, strEngineeringValue, nInternalValue, val.ParameterLink);
 
-                    m_ParameterUpdates[parameter] = val;
-                    m_NeedHaveParams.SetHave(parameter, true);
-                    m_UpdateParams.Set();
+                            m_ParameterUpdates[parameter] = val;
+                            m_NeedHaveParams.SetHave(parameter, true);
+                            m_UpdateParams.Set();
+                        }
+                    }
                 }
             }
         }
@@ -743,8 +755,8 @@ namespace RADrvAPIDT
         private delegate void del_InitialOfflineRead(List<ParameterID> parameters);
         /// <summary>
         /// Reads value, engineering text and link for each parameter; a parameter failing any of
-        /// the three reads is skipped and stays incomplete. Runs on the UI thread without locking
-        /// m_ParameterUpdates.
+        /// the three reads is skipped and stays incomplete. Runs on the UI thread; m_ParameterUpdates
+        /// is locked only around dictionary access, not during the reads.
         /// </summary>
         private void InitialOfflineRead(List<ParameterID> parameters)
         {
@@ -761,15 +773,18 @@ namespace RADrvAPIDT
                 {
                     v = new ParameterValue_ID(pid, s, i, new ParameterID(pid.Port, j, pid.Type));
 
-                    if (m_ParameterUpdates.ContainsKey(pid))
+                    lock (m_ParameterUpdates)
                     {
-                        m_ParameterUpdates[pid] = v;
+                        if (m_ParameterUpdates.ContainsKey(pid))
+                        {
+                            m_ParameterUpdates[pid] = v;
+                        }
+                        else
+                        {
+                            m_ParameterUpdates.Add(pid, v);
+                        }
+                        m_NeedHaveParams.SetHave(pid, true);
                     }
-                    else
-                    {
-                        m_ParameterUpdates.Add(pid, v);
-                    }
-                    m_NeedHaveParams.SetHave(pid, true);
                 }
             }
             m_UpdateParams.Set();
