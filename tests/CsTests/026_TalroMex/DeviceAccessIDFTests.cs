@@ -115,4 +115,22 @@ public class DeviceAccessIDFTests
             au.Dispose();
         }
     }
+
+    [Theory, InlineData("dsi"), InlineData("dpi")]
+    public void CommandWritesThatFailAreReported(string family)
+    {
+        IRAAcquisitionUpdate au = Open(family).GetNewAcquisitionUpdate(null);
+        try
+        {
+            Assert.ThrowsAny<Exception>(() => au.Control[0].LogicCommand = Command_PF70.Start);
+            Assert.Equal(0, au.Control[0].StartControl());
+            s_drive.Online = false;
+            Assert.Equal(-1, au.Control[0].StopControl());
+        }
+        finally
+        {
+            s_drive.Online = true;
+            au.Dispose();
+        }
+    }
 }
