@@ -1,6 +1,7 @@
 using System;
 using System.IO;
 using System.Linq;
+using System.Threading;
 using System.Windows.Forms;
 using CsTests;
 using DriveStub;
@@ -27,6 +28,14 @@ namespace GalroLiaTests
     public class OfflineWizard : TestWizard { public OfflineWizard(DeviceAccess da) : base(da) { } }
     [CompatibleDevices(BrandCodes.ALL_BRANDS, SupportedConnections.ON_OFF_LINE, AccessModes.READ_WRITE, "128:1.0"), SupportedClientLevels(ClientLevelFlags.SupportsLevel2)]
     public class Level2Wizard : TestWizard { public Level2Wizard(DeviceAccess da) : base(da) { } }
+    /// <summary>Notes the culture and apartment the wizard would be made on, then makes none.</summary>
+    public class ModelessProbe : CoCOMWizard
+    {
+        public string Culture; public ApartmentState Apartment; public readonly ManualResetEvent Made = new ManualResetEvent(false);
+        protected override void CreateWizard(out ICOMCompatibleWizard wizard, out DeviceAccess clone)
+        { Culture = Thread.CurrentThread.CurrentUICulture.Name; Apartment = Thread.CurrentThread.GetApartmentState(); wizard = null; clone = null; Made.Set(); }
+        protected override void DestroyWizard(ICOMCompatibleWizard wizard) { }
+    }
 }
 
 public class BrowserFormTests
@@ -103,5 +112,21 @@ public class BrowserFormTests
             Assert.Equal(-1, new CoWizardBrowseDriveExplorer().LaunchWizardHWND(host.Handle.ToInt32(), 99, s_file, typeof(FitWizard).FullName, false, out ret));
             Assert.Equal(1, closer.Closed);
         }
+    }
+
+    [Fact]
+    public void AModelessWizardRunsInTheLanguageTheHostSetOnASingleThreadedApartment()
+    {
+        System.Globalization.CultureInfo was = Thread.CurrentThread.CurrentUICulture;
+        ModelessProbe w = new ModelessProbe();
+        try
+        {
+            Assert.Equal(0, w.SetWizardLCID(0x407));
+            Assert.Equal(0, w.LaunchWizardModeless(0));
+        }
+        finally { Thread.CurrentThread.CurrentUICulture = was; }
+        Assert.True(w.Made.WaitOne(5000));
+        Assert.Equal("de-DE", w.Culture);
+        Assert.Equal(ApartmentState.STA, w.Apartment);
     }
 }
