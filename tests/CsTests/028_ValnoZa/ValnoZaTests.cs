@@ -123,4 +123,30 @@ public class ValnoZaTests : IDisposable
         Assert.True(set.DiagramExists(m_da, 7));
         Assert.Equal(0, set.DiagramRoots.Count);
     }
+
+    [Fact]
+    public void ViewerTakesTheSameDiagramSetAgain()
+    {
+        WriteFile();
+        var set = LoadSet();
+        using (var viewer = new DiagramViewer())
+        {
+            viewer.DiagramSet = set;
+            viewer.DiagramSet = set;
+            Assert.Equal(2, viewer.Controls.OfType<Diagram>().Count());
+        }
+    }
+
+    [Fact]
+    public void EnglishUserInterfaceDoesNotTakeTheFrenchFolder()
+    {
+        string path = WriteFile(), name = Path.GetFileName(path);
+        string french = Path.GetDirectoryName(path).Replace("L_0000", "L_0001");
+        Directory.CreateDirectory(french);
+        File.Move(path, Path.Combine(french, name.Substring(0, 4) + "0001" + name.Substring(8)));
+        var culture = Thread.CurrentThread.CurrentUICulture;
+        Thread.CurrentThread.CurrentUICulture = new System.Globalization.CultureInfo("en-US");
+        try { Assert.False(new DiagramSet(new Container()).DiagramExists(m_da, 7)); }
+        finally { Thread.CurrentThread.CurrentUICulture = culture; }
+    }
 }
