@@ -84,7 +84,7 @@ namespace SylaTec
 		/// </summary>
 		/// <param name="portNumber">port that this parameter belongs to</param>
 		/// <param name="parameterNumber">index of this parameter</param>
-		/// <param name="apiForm">the LanviNixAPIform that wraps this device object</param>
+		/// <param name="apiForm">the RADrvAPIForm that wraps this device object</param>
 		public CachedParameter(int portNumber, int parameterNumber, RADrvAPIForm apiForm)
 		{
 			InitializeFromConstructor(new ParameterID(portNumber, parameterNumber, ParameterType.RealParameter), apiForm);

@@ -8,7 +8,7 @@ using System.Diagnostics;
 namespace ValnoZa
 {
     [ToolboxBitmapAttribute(typeof(DiagramSet), "DiagramSet.bmp")]
-    public class DiagramSet : System.ComponentModel.Component, LanviNixAPI.IDiagramSet
+    public class DiagramSet : System.ComponentModel.Component, ZenmeTro.IDiagramSet
     {
         private ToolTip m_ToolTip = null;
 
@@ -17,7 +17,7 @@ namespace ValnoZa
         /// shared across threads. Every read and write of this map is done under a lock on the map
         /// itself.
         /// </summary>
-        internal Dictionary<LanviNixAPI.DeviceAccess, Dictionary<ThreadID, DA_Acq>> m_ThreadDeviceAccess = new Dictionary<LanviNixAPI.DeviceAccess, Dictionary<ThreadID,DA_Acq>>();
+        internal Dictionary<ZenmeTro.DeviceAccess, Dictionary<ThreadID, DA_Acq>> m_ThreadDeviceAccess = new Dictionary<ZenmeTro.DeviceAccess, Dictionary<ThreadID,DA_Acq>>();
 
         /// <summary>
         /// Per-thread pair of a DeviceAccess and its acquisition update. AcqUpdate stays null until
@@ -25,8 +25,8 @@ namespace ValnoZa
         /// </summary>
         internal class DA_Acq
         {
-            public LanviNixAPI.DeviceAccess DeviceAccess;
-            public LanviNixAPI.IRAAcquisitionUpdate AcqUpdate;
+            public ZenmeTro.DeviceAccess DeviceAccess;
+            public ZenmeTro.IRAAcquisitionUpdate AcqUpdate;
         }
 
         private ThreadInvoker m_mainInvoker;
@@ -38,13 +38,13 @@ namespace ValnoZa
         private DiagramRootCollection m_DiagramCollection = null;
         [ System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden),
         System.ComponentModel.Browsable(false) ]
-        public LanviNixAPI.IDiagramRootCollection DiagramRoots { [DebuggerStepThrough] get { return m_DiagramCollection; } }
+        public ZenmeTro.IDiagramRootCollection DiagramRoots { [DebuggerStepThrough] get { return m_DiagramCollection; } }
 
-        private LanviNixAPI.IDiagramDoc m_SelectedDiagramDoc = null;
-        public LanviNixAPI.IDiagramDoc SelectedDiagram { [DebuggerStepThrough] get { return m_SelectedDiagramDoc; } }
+        private ZenmeTro.IDiagramDoc m_SelectedDiagramDoc = null;
+        public ZenmeTro.IDiagramDoc SelectedDiagram { [DebuggerStepThrough] get { return m_SelectedDiagramDoc; } }
         [ System.ComponentModel.DesignerSerializationVisibilityAttribute(System.ComponentModel.DesignerSerializationVisibility.Hidden),
         System.ComponentModel.Browsable(false) ]
-        public void GetSelectedDiagramID(out LanviNixAPI.DiagramID diagramID)
+        public void GetSelectedDiagramID(out ZenmeTro.DiagramID diagramID)
         {
             diagramID = null;
             if (m_SelectedDiagramDoc != null)
@@ -60,12 +60,12 @@ namespace ValnoZa
         public bool CancelDiagramAdd { [DebuggerStepThrough] get { return m_bCancelDiagramAdd; } [DebuggerStepThrough] set { m_bCancelDiagramAdd = value; } }
 
         //============================
-        internal LanviNixAPI.DeviceAccess GetDeviceAccess(LanviNixAPI.DeviceAccess mainThreadDA)
+        internal ZenmeTro.DeviceAccess GetDeviceAccess(ZenmeTro.DeviceAccess mainThreadDA)
         {
             // A fresh ThreadID is built on each call and used as a dictionary key, so it has to
             // compare equal for calls made on the same thread.
             ThreadID myID = new ThreadID();
-            LanviNixAPI.DeviceAccess ret;
+            ZenmeTro.DeviceAccess ret;
 
             lock (m_ThreadDeviceAccess)
             {
@@ -91,10 +91,10 @@ namespace ValnoZa
             return ret;
         }
 
-        internal LanviNixAPI.IRAAcquisitionUpdate GetAcquisitionUpdate(LanviNixAPI.DeviceAccess mainThreadDA)
+        internal ZenmeTro.IRAAcquisitionUpdate GetAcquisitionUpdate(ZenmeTro.DeviceAccess mainThreadDA)
         {
             ThreadID myID = new ThreadID();
-            LanviNixAPI.IRAAcquisitionUpdate acquisitionUpdate;
+            ZenmeTro.IRAAcquisitionUpdate acquisitionUpdate;
 
             lock (m_ThreadDeviceAccess)
             {
@@ -156,7 +156,7 @@ namespace ValnoZa
             }
         }
 
-        internal void SetMainThreadDA(LanviNixAPI.DeviceAccess mainThreadDA, ThreadID mainThreadID)
+        internal void SetMainThreadDA(ZenmeTro.DeviceAccess mainThreadDA, ThreadID mainThreadID)
         {
             // Null is rejected here because the access is used as a dictionary key and the key
             // lookup would fail on it.
@@ -182,7 +182,7 @@ namespace ValnoZa
                 }
                 else
                 {
-                    LanviNixAPI.DeviceAccess oldMainThreadDA = daDict[mainThreadID].DeviceAccess;
+                    ZenmeTro.DeviceAccess oldMainThreadDA = daDict[mainThreadID].DeviceAccess;
 
                     // A live, undisposed main-thread access is kept, and the new one is ignored.
                     if (oldMainThreadDA != null && (!oldMainThreadDA.IsDisposed))
@@ -206,7 +206,7 @@ namespace ValnoZa
 
         private Dictionary<ParameterID, structFullParameterInfo> m_CachedNonValueFullInfo = new Dictionary<ParameterID, structFullParameterInfo>();
 
-        public structFullParameterInfo GetNonValueFullInfo(LanviNixAPI.IDiagramControl control, ParameterID parameter)
+        public structFullParameterInfo GetNonValueFullInfo(ZenmeTro.IDiagramControl control, ParameterID parameter)
         {
             // The cache is keyed by ParameterID only, so the first device asked decides the info
             // for every later caller.
@@ -233,9 +233,9 @@ namespace ValnoZa
         //=====================================================
         //  Select Diagram
         //=====================================================
-        public bool SetSelectedDiagramID(LanviNixAPI.DiagramID diagramID)
+        public bool SetSelectedDiagramID(ZenmeTro.DiagramID diagramID)
         {
-            LanviNixAPI.IDiagramDoc selectedDoc=null;
+            ZenmeTro.IDiagramDoc selectedDoc=null;
             // Only the lookup is done under the lock. The selection change and the events after it
             // run outside the lock.
             lock (this)
@@ -246,7 +246,7 @@ namespace ValnoZa
 
             // selectedDoc may be null, either because the ID was null or because no diagram
             // matched it. Listeners can cancel the change before anything is stopped.
-            LanviNixAPI.DiagramSetCancelEventArgs e = new LanviNixAPI.DiagramSetCancelEventArgs(selectedDoc);
+            ZenmeTro.DiagramSetCancelEventArgs e = new ZenmeTro.DiagramSetCancelEventArgs(selectedDoc);
             OnBeforeSelect(e);
 
             if (e.Cancel) return false;
@@ -278,17 +278,17 @@ namespace ValnoZa
             {
                 m_SelectedDiagramDoc.HandleUpdates = true;
                 if (m_SelectedDiagramDoc.AcquisitionUpdate != null)
-                    m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Normal);
+                    m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, ZenmeTro.UpdatePriority.Normal);
             }
 
-            LanviNixAPI.DiagramSetEventArgs d = new LanviNixAPI.DiagramSetEventArgs(selectedDoc);
+            ZenmeTro.DiagramSetEventArgs d = new ZenmeTro.DiagramSetEventArgs(selectedDoc);
             OnAfterSelect(d);
             return true;
         }
         //=====================================================
         //  Diagram Scan
         //=====================================================
-        private bool DiagramExists_v2(LanviNixAPI.DeviceAccess deviceAccess, int port)
+        private bool DiagramExists_v2(ZenmeTro.DeviceAccess deviceAccess, int port)
         {
             DiagramAccess2 diaglist = null;
             try
@@ -302,20 +302,20 @@ namespace ValnoZa
             }
         }
 
-        public bool DiagramExists(LanviNixAPI.DeviceAccess deviceAccess, int port)
+        public bool DiagramExists(ZenmeTro.DeviceAccess deviceAccess, int port)
         {
             return DiagramExists_v2(deviceAccess, port);
         }
 
         //===========================================================================================
-        public event EventHandler<LanviNixAPI.DiagramSetCancelEventArgs> BeforeSelect;
-        public event EventHandler<LanviNixAPI.DiagramSetEventArgs> AfterSelect;
+        public event EventHandler<ZenmeTro.DiagramSetCancelEventArgs> BeforeSelect;
+        public event EventHandler<ZenmeTro.DiagramSetEventArgs> AfterSelect;
 
-        protected void OnBeforeSelect(LanviNixAPI.DiagramSetCancelEventArgs e)
+        protected void OnBeforeSelect(ZenmeTro.DiagramSetCancelEventArgs e)
         {
             ThreadInvoker.InvokeEvent(BeforeSelect, this, e);
         }
-        protected void OnAfterSelect(LanviNixAPI.DiagramSetEventArgs e)
+        protected void OnAfterSelect(ZenmeTro.DiagramSetEventArgs e)
         {
             ThreadInvoker.InvokeEvent(AfterSelect, this, e);
         }
@@ -346,7 +346,7 @@ namespace ValnoZa
                     // Entries whose access is the main-thread key itself are skipped, since that
                     // access is not disposed here. Clones and their updates are disposed and then
                     // nulled.
-                    foreach (LanviNixAPI.DeviceAccess mda in m_ThreadDeviceAccess.Keys)
+                    foreach (ZenmeTro.DeviceAccess mda in m_ThreadDeviceAccess.Keys)
                         foreach (DA_Acq da_acq in m_ThreadDeviceAccess[mda].Values)
                             if (!ReferenceEquals(da_acq.DeviceAccess, mda))
                             {
@@ -395,7 +395,7 @@ namespace ValnoZa
                     if (bUpdateParameters)
                     {
                         if(m_SelectedDiagramDoc.AcquisitionUpdate != null)
-                            m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, LanviNixAPI.UpdatePriority.Normal);
+                            m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StartUpdates(500, ZenmeTro.UpdatePriority.Normal);
                     }
                     else
                         m_SelectedDiagramDoc.AcquisitionUpdate.Parameters.StopUpdates();
@@ -404,32 +404,32 @@ namespace ValnoZa
 
         //==========================================
 
-        internal void CommLostEventHandler(object sender, LanviNixAPI.CommLostEventArgs e)
+        internal void CommLostEventHandler(object sender, ZenmeTro.CommLostEventArgs e)
         {
         }
 
         #region Diagrams Added/Removed events
 
-        public event EventHandler<LanviNixAPI.DiagramSetCollectionChange> DiagramsAdded;
-        public event EventHandler<LanviNixAPI.DiagramSetCollectionChange> DiagramsRemoved;
+        public event EventHandler<ZenmeTro.DiagramSetCollectionChange> DiagramsAdded;
+        public event EventHandler<ZenmeTro.DiagramSetCollectionChange> DiagramsRemoved;
 
 
-        private delegate void OnDiagramsAdded_del(LanviNixAPI.DiagramSetCollectionChange e);
+        private delegate void OnDiagramsAdded_del(ZenmeTro.DiagramSetCollectionChange e);
 
-        internal void OnDiagramsAdded(LanviNixAPI.DiagramSetCollectionChange e)
+        internal void OnDiagramsAdded(ZenmeTro.DiagramSetCollectionChange e)
         {
             // Posted asynchronously, so DiagramsAdded fires on the main thread even when the add
             // happens on a worker.
             m_mainInvoker.BeginThreadInvoke(new OnDiagramsAdded_del(DoOnDiagramsAdded), e);
         }
 
-        private void DoOnDiagramsAdded(LanviNixAPI.DiagramSetCollectionChange e)
+        private void DoOnDiagramsAdded(ZenmeTro.DiagramSetCollectionChange e)
         {
             ThreadInvoker.InvokeEvent(DiagramsAdded, this, e);
 
         }
 
-        internal void OnDiagramsRemoved(LanviNixAPI.DiagramSetCollectionChange e)
+        internal void OnDiagramsRemoved(ZenmeTro.DiagramSetCollectionChange e)
         {
             // Raised straight through InvokeEvent, with no posting step before it.
             ThreadInvoker.InvokeEvent(DiagramsRemoved, this, e);

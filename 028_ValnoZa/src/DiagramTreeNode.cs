@@ -8,20 +8,20 @@ namespace ValnoZa
     /// Tree node that exposes its children through IList, but the public mutating members throw.
     /// Children change only through the internal Add, Remove and Clear.
     /// </summary>
-    public class DiagramTreeNode : LanviNixAPI.IDiagramTreeNode
+    public class DiagramTreeNode : ZenmeTro.IDiagramTreeNode
     {
-        private LanviNixAPI.IDiagramTreeNode m_Parent;
-        public LanviNixAPI.IDiagramTreeNode Parent { [DebuggerStepThrough] get { return m_Parent; } }
-        private LanviNixAPI.IDiagramDoc m_DiagramDoc;
-        public LanviNixAPI.IDiagramDoc DiagramDoc { [DebuggerStepThrough] get { return m_DiagramDoc; } }
+        private ZenmeTro.IDiagramTreeNode m_Parent;
+        public ZenmeTro.IDiagramTreeNode Parent { [DebuggerStepThrough] get { return m_Parent; } }
+        private ZenmeTro.IDiagramDoc m_DiagramDoc;
+        public ZenmeTro.IDiagramDoc DiagramDoc { [DebuggerStepThrough] get { return m_DiagramDoc; } }
 
         /// <summary>
         /// The list order is the order in which children were added.
         /// </summary>
-        private List<LanviNixAPI.IDiagramTreeNode> m_ChildList = new List<LanviNixAPI.IDiagramTreeNode>();
+        private List<ZenmeTro.IDiagramTreeNode> m_ChildList = new List<ZenmeTro.IDiagramTreeNode>();
 
         [DebuggerStepThrough]
-        internal DiagramTreeNode(LanviNixAPI.IDiagramTreeNode parent, LanviNixAPI.IDiagramDoc diagramDoc)
+        internal DiagramTreeNode(ZenmeTro.IDiagramTreeNode parent, ZenmeTro.IDiagramDoc diagramDoc)
         {
             m_Parent = parent;
             m_DiagramDoc = diagramDoc;
@@ -29,27 +29,27 @@ namespace ValnoZa
         
 //=======
         [DebuggerStepThrough]
-        public int IndexOf(LanviNixAPI.IDiagramTreeNode item)
+        public int IndexOf(ZenmeTro.IDiagramTreeNode item)
         {
             return m_ChildList.IndexOf(item);
         }
         /// <summary>
         /// Fixed insertion order is enforced by throwing, so outside code cannot reorder children.
         /// </summary>
-        void IList<LanviNixAPI.IDiagramTreeNode>.Insert(int index, LanviNixAPI.IDiagramTreeNode node)
+        void IList<ZenmeTro.IDiagramTreeNode>.Insert(int index, ZenmeTro.IDiagramTreeNode node)
         {
             throw new Exception("The method or operation is not implemented.");
         }
-        void IList<LanviNixAPI.IDiagramTreeNode>.RemoveAt(int index)
+        void IList<ZenmeTro.IDiagramTreeNode>.RemoveAt(int index)
         {
             throw new Exception("The method or operation is not implemented.");
         }
-        public LanviNixAPI.IDiagramTreeNode this[int index]
+        public ZenmeTro.IDiagramTreeNode this[int index]
         {
             [DebuggerStepThrough]
             get { return m_ChildList[index]; }
         }
-        LanviNixAPI.IDiagramTreeNode IList<LanviNixAPI.IDiagramTreeNode>.this[int index]
+        ZenmeTro.IDiagramTreeNode IList<ZenmeTro.IDiagramTreeNode>.this[int index]
         {
             [DebuggerStepThrough]
             get { return m_ChildList[index]; }
@@ -62,21 +62,21 @@ namespace ValnoZa
         /// Unlike the other interface mutators, this explicit Add does append, even though
         /// IsReadOnly reports true.
         /// </summary>
-        void ICollection<LanviNixAPI.IDiagramTreeNode>.Add(LanviNixAPI.IDiagramTreeNode item)
+        void ICollection<ZenmeTro.IDiagramTreeNode>.Add(ZenmeTro.IDiagramTreeNode item)
         {
             m_ChildList.Add(item);
         }
         [DebuggerStepThrough]
-        internal void Add(LanviNixAPI.IDiagramTreeNode item)
+        internal void Add(ZenmeTro.IDiagramTreeNode item)
         {
             m_ChildList.Add(item);
         }
         [DebuggerStepThrough]
-        internal void Remove(LanviNixAPI.IDiagramTreeNode item)
+        internal void Remove(ZenmeTro.IDiagramTreeNode item)
         {
             m_ChildList.Remove(item);
         }
-        void ICollection<LanviNixAPI.IDiagramTreeNode>.Clear()
+        void ICollection<ZenmeTro.IDiagramTreeNode>.Clear()
         {
             throw new Exception("The method or operation is not implemented.");
         }
@@ -86,11 +86,11 @@ namespace ValnoZa
             m_ChildList.Clear();
         }
         [DebuggerStepThrough]
-        public bool Contains(LanviNixAPI.IDiagramTreeNode item)
+        public bool Contains(ZenmeTro.IDiagramTreeNode item)
         {
             return m_ChildList.Contains(item);
         }
-        void ICollection<LanviNixAPI.IDiagramTreeNode>.CopyTo(LanviNixAPI.IDiagramTreeNode[] array, int arrayIndex)
+        void ICollection<ZenmeTro.IDiagramTreeNode>.CopyTo(ZenmeTro.IDiagramTreeNode[] array, int arrayIndex)
         {
             throw new Exception("The method or operation is not implemented.");
         }
@@ -101,12 +101,12 @@ namespace ValnoZa
         /// </summary>
         public bool IsReadOnly { [DebuggerStepThrough] get { return true; } }
         [DebuggerStepThrough]
-        bool ICollection<LanviNixAPI.IDiagramTreeNode>.Remove(LanviNixAPI.IDiagramTreeNode item)
+        bool ICollection<ZenmeTro.IDiagramTreeNode>.Remove(ZenmeTro.IDiagramTreeNode item)
         {
             throw new Exception("The method or operation is not implemented.");
         }
         [DebuggerStepThrough]
-        public IEnumerator<LanviNixAPI.IDiagramTreeNode> GetEnumerator()
+        public IEnumerator<ZenmeTro.IDiagramTreeNode> GetEnumerator()
         {
             // Hands out the live list's enumerator, so changing the children during enumeration
             // throws InvalidOperationException.
