@@ -9,7 +9,7 @@ namespace RADrvAPIDT
 {
     /// <summary>
     /// Setup over the host's schema instances, the per-port lookups, and the DeviceAccess members that
-    /// DeviceAccessDT.cs and DeviceAccessDT.2.cs leave to the base.
+    /// DeviceAccessDT.cs and DeviceAccessDT.PortsAndMessages.cs leave to the base.
     /// </summary>
     public partial class DeviceAccessDT
     {
