@@ -423,9 +423,9 @@ namespace RADrvAPIDE
                 }
                 // The read is used only as a communication check: if it fails, start is aborted.
                 // The values it reads are discarded.
-                int num4;
+                int nStatus;
                 int nRef;
-                if (this.DeviceAccessObj.GetLogicStatusAndFeedBack(out num4, out nRef) != 0)
+                if (this.DeviceAccessObj.GetLogicStatusAndFeedBack(out nStatus, out nRef) != 0)
                 {
                     this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, My.Resources.RADrvAPIDEResource.logicStatus_fdbk_read_error) });
                     return -1;
