@@ -288,8 +288,8 @@ namespace GalroLia
 
             Cursor.Current = Cursors.WaitCursor;
 
-            // 2 is the value of DialogResult.Cancel, so early failures report a cancelled dialog.
-            nWizardReturn = 2;
+            // Early failures report a cancelled dialog.
+            nWizardReturn = (Int32)DialogResult.Cancel;
 
             // 1 - Check the input parameters and verify the DeviceAccess object is still valid
 
