@@ -390,7 +390,7 @@ namespace GalroLia
 
                     // On this path nothing is launched, and 0 is returned with nWizardReturn still
                     // holding the dialog's OK.
-                    if ((ID == 1) && !selectedWizard.SupportedClientVersion)
+                    if ((ID == (int)eClientApp.DriveExplorer) && !selectedWizard.SupportedClientVersion)
                     {
                         Cursor.Current = Cursors.Default;
                         fmErrDlg = new SupportedClientVersionErrorDlg(

@@ -86,7 +86,7 @@ namespace GalroLia {
 
 				// The form sits on the host's HWND. A negative result (cancel or failure) gives -3
 				// and leaves the selection outputs as "".
-				if(0 > BrwsFrm.ListWizardsHWND(hwnd, 1, true, out nWizardReturn)) return -3;
+				if(0 > BrwsFrm.ListWizardsHWND(hwnd, (int)eClientApp.DriveExplorer, true, out nWizardReturn)) return -3;
                 // Assumes a successful ListWizardsHWND left SelectedWizard non-null; if it did
                 // not, the outer catch reports -4.
                 strSelectedAssembly = BrwsFrm.SelectedWizard.Assembly;

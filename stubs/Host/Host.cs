@@ -69,7 +69,7 @@ static class Host
 					BrowserForm browser = new BrowserForm(ref da);
 					browser.SetClientLevel((int)(ZenmeTro.ClientLevelFlags.SupportsLevel1 | ZenmeTro.ClientLevelFlags.SupportsLevel2));
 					browser.SetDeviceAsReadOnly(false);
-					r = args.Length > 3 ? browser.LaunchModalFormHWND(MainWindow, Path.Combine(dir, args[2]), args[3], out ret) : browser.ListWizardsHWND(MainWindow, 5, true, out ret);
+					r = args.Length > 3 ? browser.LaunchModalFormHWND(MainWindow, Path.Combine(dir, args[2]), args[3], out ret) : browser.ListWizardsHWND(MainWindow, (int)ZenmeTro.eClientApp.ConfigReductionWin32, true, out ret);
 					break;
 				}
 			case "wizard":
