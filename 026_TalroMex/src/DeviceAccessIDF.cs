@@ -577,7 +577,7 @@ namespace TalroMex
             // Reads the cached connection state without contacting the device, so it returns
             // quickly and always reports success.
             bDeviceIsOnline = m_BaseNode.Connection.IsOnline;
-            return 0;
+            return RADSDK_SUCCESS;
         }
 
         /// <summary>
