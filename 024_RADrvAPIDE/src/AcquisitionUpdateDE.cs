@@ -418,7 +418,7 @@ namespace RADrvAPIDE
                 // and truncated. For example, 2500 ms becomes 2.
                 if (this.DeviceAccessObj.SetControlState((int)(DriveControlTimeout / 1000)) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, My.Resources.RADrvAPIDEResource.control_write_error) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, My.Resources.RADrvAPIDEResource.control_write_error) });
                     return -1;
                 }
                 // The read is used only as a communication check: if it fails, start is aborted.
@@ -427,19 +427,19 @@ namespace RADrvAPIDE
                 int nRef;
                 if (this.DeviceAccessObj.GetLogicStatusAndFeedBack(out nStatus, out nRef) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, My.Resources.RADrvAPIDEResource.logicStatus_fdbk_read_error) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, My.Resources.RADrvAPIDEResource.logicStatus_fdbk_read_error) });
                     return -1;
                 }
                 // A zero command and reference are written first, so the drive takes control from
                 // a no-action state before the object's own command is sent.
                 if (this.DeviceAccessObj.SetLogicCommandAndReference(0, 0) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
                     return -1;
                 }
                 if (this.DeviceAccessObj.SetLogicCommandAndReference(control.LogicCommand, control.Reference) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
                     return -1;
                 }
                 // The command is re-sent at half the control timeout, so at least one resend lands
@@ -477,17 +477,17 @@ namespace RADrvAPIDE
                 // control.
                 if (this.DeviceAccessObj.SetLogicCommandAndReference(control.LogicCommand, control.Reference) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
                     return -1;
                 }
                 if (this.DeviceAccessObj.SetLogicCommandAndReference(0, 0) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
                     return -1;
                 }
                 if (this.DeviceAccessObj.SetControlState(0) != 0)
                 {
-                    this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
+                    this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, 0)) });
                     return -1;
                 }
                 // If any write above fails, the method returns before this point. The timer and
@@ -543,7 +543,7 @@ namespace RADrvAPIDE
             // sign bit set: convert the magnitude and negate it
             if ((i & unchecked((Int32)0x80000000)) == (unchecked((Int32)0x80000000)))
             {
-                i &= (int)0x7FFFFFFF;
+                i &= 0x7FFFFFFF;
                 Single temp = System.BitConverter.ToSingle(System.BitConverter.GetBytes(i), 0);
                 return (-1f * temp);
             }
@@ -609,7 +609,7 @@ namespace RADrvAPIDE
                                         // timer stops re-sending before the queued OnLostControl
                                         // runs.
                                         m_ControlTimersDoControl[nPortValue] = false;
-                                        this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
+                                        this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(nPortValue, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, nPortValue)) });
                                         return -1;
                             }
                     }
@@ -649,7 +649,7 @@ namespace RADrvAPIDE
                     {
                         m_ControlTimersDoControl[port] = false;
                         // fire lost control
-                        this.m_AsyncControl.BeginInvoke((Delegate)new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(port, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, port)) });
+                        this.m_AsyncControl.BeginInvoke(new DoOnLostControl_del(this.OnLostControl), new object[] { new LostControlEventArgs(port, string.Format(My.Resources.RADrvAPIDEResource.command_write_error, port)) });
                        
                     }
                 }
@@ -703,8 +703,8 @@ namespace RADrvAPIDE
                         //prepare to make async call
                         DoOnParamUpdate_del method = new DoOnParamUpdate_del(OnParametersUpdate);
                         object[] m_objArray = new object[1];
-                        m_objArray[0] = (object)new Parameters_ValIDEventArgs(vals);
-                        this.m_AsyncControl.BeginInvoke((Delegate)method, m_objArray);
+                        m_objArray[0] = new Parameters_ValIDEventArgs(vals);
+                        this.m_AsyncControl.BeginInvoke(method, m_objArray);
                     }
                 }
                 finally

@@ -729,7 +729,7 @@ namespace RADrvAPIDT
                     // This is the same call, with the same zero argument, that ReadDisabledText
                     // makes. The two methods therefore return identical text for the same
                     // parameter ID.
-                    int nReturnValue = objDeviceParameter.ConvertIndirectOrReferenceInternalToText(parameterID.Number, parameterID.Type, (int)0, out strParameterEngineerValue);
+                    int nReturnValue = objDeviceParameter.ConvertIndirectOrReferenceInternalToText(parameterID.Number, parameterID.Type, 0, out strParameterEngineerValue);
                     return nReturnValue;
                 }
                 catch (Exception e)
@@ -763,7 +763,7 @@ namespace RADrvAPIDT
             {
                 try
                 {
-                    int nReturnValue = objDeviceParameter.ConvertIndirectOrReferenceInternalToText(parameterID.Number, parameterID.Type, (int)0, out strParameterEngineerValue);
+                    int nReturnValue = objDeviceParameter.ConvertIndirectOrReferenceInternalToText(parameterID.Number, parameterID.Type, 0, out strParameterEngineerValue);
                     return nReturnValue;
                 }
                 catch (Exception e)

@@ -16,7 +16,7 @@ namespace TalroMex
         /// Generic "RADSDK_SUCCESS" value.  
         /// Convenient because much of the functions in this API just return an integer value.
         /// </summary>
-        public const int RADSDK_SUCCESS = (int)0;
+        public const int RADSDK_SUCCESS = 0;
 
         /// <summary>
         /// IDF network node.
