@@ -182,7 +182,7 @@ Partial Public Class PF525_SpeedControl_Page
         End If
     End Sub
 
-    Private Sub cmbSpeedReference_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSpeedReference.SelectedValueChanged, cmbSpeedReference2.SelectedValueChanged, cmbSpeedReference3.SelectedValueChanged
+    Private Sub cmbSpeedReference_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbSpeedReference.SelectedValueChanged, cmbSpeedReference2.SelectedValueChanged, cmbSpeedReference3.SelectedValueChanged
         Dim changedCombo As ParameterComboBox = CType(sender, ParameterComboBox)
         Call ModifyVisible(changedCombo)
         ' All three are checked, not only the changed one, because a change can create or remove a

@@ -246,10 +246,10 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
     End Sub
 
     ''' <summary>
-    ''' This handles LostFocus, not TextChanged. The encoder 2 maximum is worked out again only when
+    ''' The encoder 2 maximum is worked out again only when
     ''' the user leaves the encoder 1 resolution box.
     ''' </summary>
-    Private Sub FeedbackResolutionParameterTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackResolutionParameterTextBox.LostFocus
+    Private Sub FeedbackResolutionParameterTextBox_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackResolutionParameterTextBox.LostFocus
         SetFeedback2Resolution()
     End Sub
 

@@ -413,11 +413,11 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
     End Sub
 
     ''' <summary>
-    ''' This runs on Validated despite the name. The hysteresis line exists only in STATUS_ONLY, so
+    ''' The hysteresis line exists only in STATUS_ONLY, so
     ''' nothing is moved otherwise. Example: limit 100 and hysteresis 10 put the line at 100 * (1 -
     ''' 10 / 100) = 90.
     ''' </summary>
-    Private Sub SpeedHysteresisParameterTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedHysteresisParameterTextBox.Validated
+    Private Sub SpeedHysteresisParameterTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedHysteresisParameterTextBox.Validated
         If oStatusCatagory = StatusCatagory.STATUS_ONLY Then
             nSafeLimitedSpeedHysterisisValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SpeedHysteresisParameterTextBox.ParameterNumber).piEng.strEngValue)
 
@@ -426,7 +426,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         End If
     End Sub
 
-    Private Sub SafeSpeedLimitParameterTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SafeSpeedLimitParameterTextBox.Validated
+    Private Sub SafeSpeedLimitParameterTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles SafeSpeedLimitParameterTextBox.Validated
         Dim bRefresh As Boolean = False
 
         'Setup X and Y Axis range
@@ -500,7 +500,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
     ''' Only X positions move here. The Y values, including nRandomMonitoringLineStartY, are kept
     ''' from the last rebuild or limit edit.
     ''' </summary>
-    Private Sub LimitSpeedMonDelayParameterTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitSpeedMonDelayParameterTextBox.Validated
+    Private Sub LimitSpeedMonDelayParameterTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles LimitSpeedMonDelayParameterTextBox.Validated
         Dim bRefresh As Boolean = False
 
         'Setup values across page

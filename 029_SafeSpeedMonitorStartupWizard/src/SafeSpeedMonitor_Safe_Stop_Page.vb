@@ -589,11 +589,11 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     End Sub
 
     ''' <summary>
-    ''' Handles Validated, not TextChanged. It moves the existing named elements rather than
+    ''' It moves the existing named elements rather than
     ''' rebuilding. The monitoring delay and max stop time come from the fields, not from the cache.
     ''' The no-checking graph does not use the standstill speed, so it has no branch here.
     ''' </summary>
-    Private Sub StandstillSpeedParameterTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StandstillSpeedParameterTextBox.Validated
+    Private Sub StandstillSpeedParameterTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StandstillSpeedParameterTextBox.Validated
 
         Dim DoRefresh As Boolean = False
 
@@ -706,7 +706,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     ''' Handles Validated. For STO, the curve's end height and the standstill speed come from the
     ''' fields cached by the last full build.
     ''' </summary>
-    Private Sub MaxStopTimeParameterTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxStopTimeParameterTextBox.Validated
+    Private Sub MaxStopTimeParameterTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MaxStopTimeParameterTextBox.Validated
 
         Dim DoRefresh As Boolean = False
 
@@ -858,7 +858,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     ''' Handles Validated. Only SS1 and SS2 draw a monitoring delay. Both times are read again
     ''' because the delay shifts the max stop time line.
     ''' </summary>
-    Private Sub StopMonitoringDelayParameterTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopMonitoringDelayParameterTextBox.Validated
+    Private Sub StopMonitoringDelayParameterTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopMonitoringDelayParameterTextBox.Validated
 
         Dim DoRefresh As Boolean = False
 
@@ -925,7 +925,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     ''' <summary>
     ''' Handles Validated. The tolerance changes neither axis, so no Refresh is called here.
     ''' </summary>
-    Private Sub StopDecelToleranceParameterTextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopDecelToleranceParameterTextBox.Validated
+    Private Sub StopDecelToleranceParameterTextBox_Validated(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StopDecelToleranceParameterTextBox.Validated
         ' setup graph depending on the stop catagory
         If oStopCatagory = StopCatagory.SAFE_STOP_1 Or oStopCatagory = StopCatagory.SAFE_STOP_2 Then
 
