@@ -1796,12 +1796,12 @@ namespace SylaTec
         public void HScroll(float scroll)
         {
             float width = this.Width;
-            // Despite the name, this is pixels per scale unit. A width of 200 over a range of 100
+            // This is pixels per scale unit. A width of 200 over a range of 100
             // gives 2, so scrolling 10 pixels shifts the range by 5 units.
-            double rangeperpixel = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
+            double pixelsperunit = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
 
-            Graph_Scale.X_Min += (scroll / rangeperpixel);
-            Graph_Scale.X_Max += (scroll / rangeperpixel);
+            Graph_Scale.X_Min += (scroll / pixelsperunit);
+            Graph_Scale.X_Max += (scroll / pixelsperunit);
 
             //Raise our scale changed event
             RaiseGraphScaleChangeEvent();
@@ -1815,10 +1815,10 @@ namespace SylaTec
         public void VScroll(float scroll)
         {
             float height = this.Height;
-            double rangeperpixel = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
+            double pixelsperunit = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
 
-            Graph_Scale.Y_Max += (scroll / rangeperpixel);
-            Graph_Scale.Y_Min += (scroll / rangeperpixel);
+            Graph_Scale.Y_Max += (scroll / pixelsperunit);
+            Graph_Scale.Y_Min += (scroll / pixelsperunit);
 
             //also updating the scale in our internal objects is necessary so that we don't
             //need to update the objects visual values that they need for their particular
@@ -1869,15 +1869,15 @@ namespace SylaTec
         {
             float height = this.Height;
             float width = this.Width;
-            double yrangeperpixel = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
-            double xrangeperpixel = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
+            double ypixelsperunit = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
+            double xpixelsperunit = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
 
             // Each zoom unit widens every side by 5 pixels' worth of range. With 2 pixels per
             // unit, zoom = 1 adds 2.5 units per side.
-            double xmin = Graph_Scale.X_Min - ((zoom * 5)/xrangeperpixel);
-            double xmax = Graph_Scale.X_Max + ((zoom * 5)/xrangeperpixel);
-            double ymin = Graph_Scale.Y_Min - ((zoom * 5)/yrangeperpixel);
-            double ymax = Graph_Scale.Y_Max + ((zoom * 5)/yrangeperpixel);
+            double xmin = Graph_Scale.X_Min - ((zoom * 5)/xpixelsperunit);
+            double xmax = Graph_Scale.X_Max + ((zoom * 5)/xpixelsperunit);
+            double ymin = Graph_Scale.Y_Min - ((zoom * 5)/ypixelsperunit);
+            double ymax = Graph_Scale.Y_Max + ((zoom * 5)/ypixelsperunit);
 
             // The range is clamped to the overall limits, so repeated zooming out stops at
             // X_Overall and Y_Overall.
@@ -1896,15 +1896,15 @@ namespace SylaTec
         {
             float height = this.Height;
             float width = this.Width;
-            double yrangeperpixel = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
-            double xrangeperpixel = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
+            double ypixelsperunit = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
+            double xpixelsperunit = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
 
             // Each zoom unit narrows every side by 1 pixel's worth of range. There is no lower
             // limit. If zoom exceeds half the width or height in pixels, min passes max.
-            double xmin = Graph_Scale.X_Min + (zoom / xrangeperpixel);
-            double xmax = Graph_Scale.X_Max - (zoom / xrangeperpixel);
-            double ymin = Graph_Scale.Y_Min + (zoom / yrangeperpixel);
-            double ymax = Graph_Scale.Y_Max - (zoom / yrangeperpixel);
+            double xmin = Graph_Scale.X_Min + (zoom / xpixelsperunit);
+            double xmax = Graph_Scale.X_Max - (zoom / xpixelsperunit);
+            double ymin = Graph_Scale.Y_Min + (zoom / ypixelsperunit);
+            double ymax = Graph_Scale.Y_Max - (zoom / ypixelsperunit);
 
 
             Graph_Scale.X_Min = xmin;
@@ -2046,7 +2046,7 @@ namespace SylaTec
 
             float width = this.Width;
             float height = this.Height;
-            double rangeperpixel = height / (scale.Y_Max - scale.Y_Min);
+            double pixelsperunit = height / (scale.Y_Max - scale.Y_Min);
 
             float yIncrements = height / (float)5;
             float y = 0;
@@ -2062,7 +2062,7 @@ namespace SylaTec
             if (movement == scalerange)
                 movement = 0; //cuz then it would be outside our window frame
 
-            double offset = movement * rangeperpixel; //offset from bottom in pixels to start
+            double offset = movement * pixelsperunit; //offset from bottom in pixels to start
 
             // Labels step by (range + 1) / 5 in integer division. A range of 100 gives 101 / 5 =
             // 20.
@@ -2101,7 +2101,7 @@ namespace SylaTec
 
             float width = this.Width;
             float height = this.Height;
-            double rangeperpixel = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
+            double pixelsperunit = height / (Graph_Scale.Y_Max - Graph_Scale.Y_Min);
 
             float yIncrements = height / (float)5;
             float y = 0;
@@ -2114,7 +2114,7 @@ namespace SylaTec
             if (movement == scalerange)
                 movement = 0; //cuz then it would be outside our window frame
 
-            double offset = movement * rangeperpixel; //offset from bottom in pixels to start
+            double offset = movement * pixelsperunit; //offset from bottom in pixels to start
 
             m_YAxisScaleTicks.Clear();
             m_YAxisScaleValues.Clear();
@@ -2156,7 +2156,7 @@ namespace SylaTec
 
             float width = this.Width;
             float height = this.Height;
-            double rangeperpixel = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
+            double pixelsperunit = width / (Graph_Scale.X_Max - Graph_Scale.X_Min);
 
             float xIncrements = width / (float)10;
             float x = 0;
@@ -2170,7 +2170,7 @@ namespace SylaTec
             if (movement == scalerange)
                 movement = 0; //cuz then it would be outside our window frame
 
-            double offset = movement * rangeperpixel; //offset from bottom in pixels to start
+            double offset = movement * pixelsperunit; //offset from bottom in pixels to start
 
             m_XAxisScaleTicks.Clear();
             m_XAxisScaleValues.Clear();
