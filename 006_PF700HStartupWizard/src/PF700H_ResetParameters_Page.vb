@@ -153,12 +153,12 @@ Public Class PF700H_ResetParameters_Page
                 Dim data As Integer
                 ' The loop reads 209 at most 10 times and pauses 1000 ms only after a failed read,
                 ' so the UI thread can block for about 10 s.
-                Dim flag2 As Integer = 128
+                Dim resetConfirmBit As Integer = 128
                 loops = 0
                 ' Starting at -1 makes the loop read 209 at least once.
                 result2 = -1
                 'Looking for the reset confirm flag (128).
-                While (((result2 <> 0) And ((data And flag2) <> flag2)) And (loops < 10))
+                While (((result2 <> 0) And ((data And resetConfirmBit) <> resetConfirmBit)) And (loops < 10))
                     'Get the status control bit
                     result2 = DeviceAccessObj.GetParameterValue(Me.portNumber, 209, data)
                     'Increment loop count

@@ -136,9 +136,9 @@ namespace Kinetix3_Configuration_Wizard
         [SecurityPermission(SecurityAction.LinkDemand, Flags = SecurityPermissionFlag.UnmanagedCode)]
         protected override void WndProc(ref Message message)
         {
-            bool flag;
+            bool callBase;
 
-            flag = true;
+            callBase = true;
             switch (message.Msg)
             {
                 // WM_NOTIFY from the header. The lParam points to an NMHDR, and its code tells
@@ -190,9 +190,9 @@ namespace Kinetix3_Configuration_Wizard
                     this.Refresh();
                     break;
             }
-            // flag never changes in this method, so base.WndProc always runs after the custom
+            // callBase never changes in this method, so base.WndProc always runs after the custom
             // handling above.
-            if (flag)
+            if (callBase)
             {
                 base.WndProc(ref message);
             }
@@ -682,9 +682,9 @@ namespace Kinetix3_Configuration_Wizard
 
             protected override void WndProc(ref Message message)
             {
-                bool flag;
+                bool callBase;
 
-                flag = true;
+                callBase = true;
                 switch (message.Msg)
                 {
                     // 32 is WM_SETCURSOR and 515 is WM_LBUTTONDBLCLK. Marking them handled with a
@@ -693,10 +693,10 @@ namespace Kinetix3_Configuration_Wizard
                     case (int)32:
                     case (int)515:
                         message.Result = (IntPtr)1;
-                        flag = false;
+                        callBase = false;
                         break;
                 }
-                if (flag)
+                if (callBase)
                 {
                     base.WndProc(ref message);
                 }

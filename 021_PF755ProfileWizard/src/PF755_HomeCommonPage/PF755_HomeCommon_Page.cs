@@ -395,7 +395,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     return;
                 }
 
-                string text2 = "";
+                string modeExtraText = "";
                 string modeSpecificText;
                 
                 bool holdAtHome = false;
@@ -420,7 +420,7 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     {
                         modeSpecificText = My.Resources.PF755_HomeCommon_Page2.NotHoldAtHome_wFdbk;
                     }
-                    text2 = My.Resources.PF755_HomeCommon_Page2.InductionFV_ExtraText
+                    modeExtraText = My.Resources.PF755_HomeCommon_Page2.InductionFV_ExtraText
                         + System.Environment.NewLine + System.Environment.NewLine + modeSpecificText;
                 }
                 else if (MotorControl == MotorControlTypes.InductionV_per_Hz || MotorControl == MotorControlTypes.Induction_SV)
@@ -433,13 +433,13 @@ namespace PF755ProfileWizard.PF755_HomeCommonPage
                     {
                         modeSpecificText = My.Resources.PF755_HomeCommon_Page2.InductionVHz_or_SV_NotHoldAtHome;
                     }
-                    text2 = My.Resources.PF755_HomeCommon_Page2.InductionVHz_or_SV_ExtraText
+                    modeExtraText = My.Resources.PF755_HomeCommon_Page2.InductionVHz_or_SV_ExtraText
                         + System.Environment.NewLine + System.Environment.NewLine + modeSpecificText;
                 }
                 
                 HomingTitleLabel.Text = My.Resources.PF755_HomeCommon_Page2.Homing_woEnc_Title;
                 m_HomingDetails.Text = My.Resources.PF755_HomeCommon_Page2.Homing_toSwitch_woFdbk
-                    + Environment.NewLine + Environment.NewLine + text2;
+                    + Environment.NewLine + Environment.NewLine + modeExtraText;
             }
             else if (IsEncoder)
             {
