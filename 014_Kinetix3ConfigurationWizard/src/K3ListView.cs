@@ -143,7 +143,7 @@ namespace Kinetix3_Configuration_Wizard
             {
                 // WM_NOTIFY from the header. The lParam points to an NMHDR, and its code tells
                 // which header event was sent.
-                case (int)0x4e:	// Notify
+                case 0x4e:	// Notify
                     NMHDR nmHdr;
 
                     // GetLParam marshals the native header by field order, so the NMHDR struct
@@ -154,8 +154,8 @@ namespace Kinetix3_Configuration_Wizard
                         // A column drag is starting. The text box and combo box are placed by
                         // pixel position, so they are hidden rather than left over the wrong cell.
                         // A status list is refreshed through its page instead.
-                        case (int)-326:		// HDN_BEGINTRACKW
-						case (int)-306:     // HDN_BEGINTRACKA
+                        case -326:		// HDN_BEGINTRACKW
+						case -306:     // HDN_BEGINTRACKA
                             if (m_isStatusList)
                             {
                                 // ParentPage must be set whenever IsStatusList is true, because it
@@ -173,12 +173,12 @@ namespace Kinetix3_Configuration_Wizard
                     break;
 
                 // WM_VSCROLL
-                case (int)0x115:	
+                case 0x115:	
                 // WM_HSCROLL
-		        case (int)0x114:	
+		        case 0x114:	
                 // Scrolling by bar or wheel moves the rows but not the child editors, so any open
                 // editor is hidden before the list scrolls.
-                case (int)0x020A:   // WM_MOUSEWHEEL
+                case 0x020A:   // WM_MOUSEWHEEL
                     if (m_isStatusList)
                     {
                         ParentPage.ProcessParamListView(null, null);
@@ -690,8 +690,8 @@ namespace Kinetix3_Configuration_Wizard
                     // 32 is WM_SETCURSOR and 515 is WM_LBUTTONDBLCLK. Marking them handled with a
                     // result of 1, without calling base, keeps the header from showing the resize
                     // cursor and from auto-sizing a column when a divider is double-clicked.
-                    case (int)32:
-                    case (int)515:
+                    case 32:
+                    case 515:
                         message.Result = (IntPtr)1;
                         callBase = false;
                         break;

@@ -1368,32 +1368,32 @@ namespace PF755_StartupWizard
                 // clamp.
                 if (pStringn[startIndex] == 1)
                 {
-                    stringLength = (int)pStringn[(int)2+startIndex];
-                    newString = new string(pss, (int)4+startIndex, stringLength, System.Text.Encoding.UTF8);
+                    stringLength = (int)pStringn[2+startIndex];
+                    newString = new string(pss, 4+startIndex, stringLength, System.Text.Encoding.UTF8);
                 }
                 else if (pStringn[startIndex] == 2)
                 {
                     // Width 2 is UTF-16, so the byte length is count × 2. For example, 12
                     // characters is 24 bytes. It is clamped to the buffer length minus the 4-byte
                     // header.
-                    stringLength = (int)(pStringn[(int)2 + startIndex] * 2);
+                    stringLength = (int)(pStringn[2 + startIndex] * 2);
                     if (stringLength > (pStringn.Length - 4))
                     {
                         stringLength = (pStringn.Length - 4);
                     }
                     
-                    newString = new string(pss, (int)4 + startIndex, stringLength, System.Text.Encoding.Unicode);
+                    newString = new string(pss, 4 + startIndex, stringLength, System.Text.Encoding.Unicode);
                 }
                 else if (pStringn[startIndex] == 4)
                 {
                     // Width 4 is UTF-32, so the byte length is count × 4, clamped the same way.
-                    stringLength = (int)(pStringn[(int)2 + startIndex] * 4);
+                    stringLength = (int)(pStringn[2 + startIndex] * 4);
                     if (stringLength > (pStringn.Length - 4))
                     {
                         stringLength = (pStringn.Length - 4);
                     }
                     
-                    newString = new string(pss, (int)4 + startIndex, stringLength, System.Text.Encoding.UTF32);
+                    newString = new string(pss, 4 + startIndex, stringLength, System.Text.Encoding.UTF32);
                 }
                 else
                 {
