@@ -131,6 +131,7 @@ namespace SylaTec
                         }
                     }
 
+                    initData.Parent.AddToExpectedChildren(diagTreeNode.Count);
                     int i = 0;
                     foreach (RADrvAPI_DA.IDiagramTreeNode subDiagramNode in diagTreeNode)
                     {
@@ -138,7 +139,6 @@ namespace SylaTec
                             diagSet, i, diagTreeNode.Count == 1, initData.Parent));
                         i++;
                     }
-                    initData.Parent.AddToExpectedChildren(i);
                     return;
                 }
                 else if (!diagSet.DiagramExists(initData.ParentDiagramID.DeviceAccess, initData.ParentDiagramID.Port))
@@ -152,6 +152,7 @@ namespace SylaTec
             {
                 RADrvAPI_DA.IDiagramTreeNode diagTreeNode =
                     diagSet.DiagramRoots[initData.ParentDiagramID];
+                initData.Parent.AddToExpectedChildren(diagTreeNode.Count);
                 int i = 0;
                 foreach (RADrvAPI_DA.IDiagramTreeNode subNode in diagTreeNode)
                 {
@@ -159,7 +160,6 @@ namespace SylaTec
                         GetToAdd(initData.Parent.MainID, initData.Port, subNode.DiagramDoc, diagSet, i, false, initData.Parent));
                     i++;
                 }
-                initData.Parent.AddToExpectedChildren(i);
             }
         }
     
