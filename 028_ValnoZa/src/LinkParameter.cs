@@ -152,7 +152,7 @@ namespace ValnoZa
                 {
                     // Waits up to three minutes for the diagram's thread invoker to apply the size
                     // on its thread.
-                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetSize_del(delegate(Control c, Size s) { c.Size = s; }), this, new Size((int)Math.Round((double)(m_UnscaledCurrentSize.Width * m_OldScale.Width)), (int)Math.Round((double)(m_UnscaledCurrentSize.Height * m_OldScale.Height))));
+                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetSize_del(delegate(Control c, Size s) { c.Size = s; }), this, ScaledSize);
                 }
                 finally
                 {
@@ -176,7 +176,7 @@ namespace ValnoZa
                 m_bSelfSizing = true;
                 try
                 {
-                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetLocation_del(delegate(Control c, Point p) { c.Location = p; }), new object[] { this, new Point((int)Math.Round((double)(m_Document.UnscaledLocation.X * m_OldScale.Width)), (int)Math.Round((double)(m_Document.UnscaledLocation.Y * m_OldScale.Height)))});
+                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), new SetLocation_del(delegate(Control c, Point p) { c.Location = p; }), new object[] { this, ScaledLocation});
                 }
                 finally
                 {
@@ -221,6 +221,19 @@ namespace ValnoZa
             m_UnscaledCurrentSize = m_Document.LinkParam_ShowLinkData ? m_UnscaledWithLinkSize : m_UnscaledWithOutLinkSize;
         }
 
+        /// <summary>
+        /// The unscaled size and the document's unscaled location at the current zoom, rounded.
+        /// </summary>
+        private Size ScaledSize
+        {
+            get { return new Size((int)Math.Round((double)(m_UnscaledCurrentSize.Width * m_OldScale.Width)), (int)Math.Round((double)(m_UnscaledCurrentSize.Height * m_OldScale.Height))); }
+        }
+
+        private Point ScaledLocation
+        {
+            get { return new Point((int)Math.Round((double)(m_Document.UnscaledLocation.X * m_OldScale.Width)), (int)Math.Round((double)(m_Document.UnscaledLocation.Y * m_OldScale.Height))); }
+        }
+
         private void UpdateSize_Pos()
         {
             // Set for the whole update so the Size and Location assignments below are passed to
@@ -239,12 +252,11 @@ namespace ValnoZa
                     // Scaled size is the unscaled size times the zoom, rounded. For example, 133 x
                     // 36 at a scale of 1.5 gives 200 x 54. Math.Round rounds halves to even, so
                     // 199.5 becomes 200.
-                    TargetScaledSize = new Size((int)Math.Round((double)(m_UnscaledCurrentSize.Width * m_OldScale.Width)), (int)Math.Round((double)(m_UnscaledCurrentSize.Height * m_OldScale.Height)));
+                    TargetScaledSize = ScaledSize;
                     if (!TargetScaledSize.Equals(base.Size))
                         bResizeRequired = true;
 
-                    var TargetUnscaledLocation = m_Document.UnscaledLocation;
-                    TargetScaledLoaction = new Point((int)Math.Round((double)(TargetUnscaledLocation.X * m_OldScale.Width)), (int)Math.Round((double)(m_Document.UnscaledLocation.Y * m_OldScale.Height)));
+                    TargetScaledLoaction = ScaledLocation;
                     if (!base.Location.Equals(TargetScaledLoaction))
                         bRelocationRequired = true;
                 }
