@@ -274,6 +274,7 @@ namespace DataLoggingWizard
 					{
 						// If the file cannot be opened, the wizard goes back to page 1 and nothing
 						// has been started.
+						m_Wizard.EndLogging();
 						m_Wizard.SetCurrentPage(1);
 						string status = My.Resources.ProgressPage2.UnableToSave;
 						status += ex.Message;
@@ -363,6 +364,7 @@ namespace DataLoggingWizard
 			{
 				// Go back reset wizard, 'cause we didn't actually start acquiring
 				m_EnteredPage = false;
+				m_Wizard.EndLogging();
 				m_Wizard.SetCurrentPage(1);
 			}
 		}

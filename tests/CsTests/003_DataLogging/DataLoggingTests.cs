@@ -110,6 +110,21 @@ public class DataLoggingTests : IDisposable
     }
 
     [Fact]
+    public void CancellingTheFileDialogLeavesTheParametersPageFreeToGoOn()
+    {
+        Choose(3);
+        SetTimes("0000001", "0000003");
+        using (new ModalCloser("Cancel"))
+        {
+            Field<Button>(m_wizard, "nextButton").PerformClick();
+            Pump(10);
+        }
+        Assert.Same(Choice(m_wizard), m_wizard.CurrentPage);
+        Assert.True(Field<Button>(m_wizard, "backButton").Enabled);
+        Assert.True(Field<Button>(m_wizard, "nextButton").Enabled);
+    }
+
+    [Fact]
     public void TheDriveListNamesTheDriveParametersAndNoOthers()
     {
         ListView list = Field<ListView>(Field<ParameterSelector>(Choice(m_wizard), "parameterSelector1"), "ParameterList");
