@@ -10,7 +10,7 @@ namespace PF700S_StartupWizard
 {
 	/// <summary>
 	/// Wizard page for the absolute encoder. The sample filter combo is packed into bits 10-12 of
-	/// cached parameter 263; the text boxes and radio buttons bind to parameters 265, 266 and 267.
+	/// parameter 263; the text boxes and radio buttons bind to parameters 265, 266 and 267.
 	/// </summary>
 	public class PF700S2_HeidenhainConfigPage : WizardPage
 	{
@@ -252,7 +252,8 @@ namespace PF700S_StartupWizard
 
 				internalParameter.SetInternalValue(parameterValue);
 
-				return base.ApplyChanges();
+				// No control on this page is bound to 263, so its value is written here.
+				return base.ApplyChanges() + ((SylaTec.RADrvAPIForm)Wizard).WriteInternalValueToParameter(parameterValue, 263, 0, false);
 			} else {
 				// A page never shown has controls that were never loaded, so nothing is written.
 				return new WriteResult();

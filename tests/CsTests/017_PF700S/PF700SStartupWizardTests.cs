@@ -61,4 +61,18 @@ public class PF700SStartupWizardTests : DriveTest
         }
         Assert.Equal(0x80 | 3 << 10 | 2 << 4, Read(233));
     }
+
+    [Fact]
+    public void TheHeidenhainFilterSampleSizeChosenIsPackedIntoP263OnFinish()
+    {
+        m_drive.Write(147, 1 << 11);
+        m_drive.Write(222, 5);
+        using (Wizard w = Shown(new Wizard(Access())))
+        {
+            Click(w, "nextButton");
+            Find<ComboBox>(w, "heidenhainFilterSampleSizeComboBox").SelectedIndex = 3;
+            Click(w, "finishButton");
+        }
+        Assert.Equal(3 << 10, Read(263));
+    }
 }
