@@ -149,8 +149,8 @@ protected override void Dispose(bool disposing)
                 return;
 
             // A Stegmann primary page may have come with a linear page on port 1, so that page is
-            // removed with it; the type check keeps a linear page owned by the secondary side.
-            if ((primaryFeedbackDeviceConfigPage != null) && (((object)primaryFeedbackDeviceConfigPage).GetType() == typeof(PF700S2_StegmannConfigPage)) && (((object)port1FeedbackDeviceConfigPage) != null))
+            // removed with it, unless the secondary side (a Stegmann page too) still uses it.
+            if ((primaryFeedbackDeviceConfigPage != null) && (((object)primaryFeedbackDeviceConfigPage).GetType() == typeof(PF700S2_StegmannConfigPage)) && (((object)port1FeedbackDeviceConfigPage) != null) && !(secondaryFeedbackDeviceConfigPage is PF700S2_StegmannConfigPage))
             {
                 Wizard.RemovePage(port1FeedbackDeviceConfigPage);
                 port1FeedbackDeviceConfigPage = null;
@@ -234,11 +234,15 @@ protected override void Dispose(bool disposing)
                                         break;
                                     }
                                 // Inserted after this page in order, so the Stegmann page inserted
-                                // next comes before the linear page.
+                                // next comes before the linear page; a linear page the secondary
+                                // side added is kept instead.
                                 case (int)Defines.ENCODER_TYPE.eStegmanHiperfaceLinear:
                                     {
-                                        port1FeedbackDeviceConfigPage = new PF700S2_LinearConfigPage();
-                                        Wizard.InsertPage(port1FeedbackDeviceConfigPage, this, false);
+                                        if (port1FeedbackDeviceConfigPage == null)
+                                        {
+                                            port1FeedbackDeviceConfigPage = new PF700S2_LinearConfigPage();
+                                            Wizard.InsertPage(port1FeedbackDeviceConfigPage, this, false);
+                                        }
                                         primaryFeedbackDeviceConfigPage = new PF700S2_StegmannConfigPage();
                                         Wizard.InsertPage(primaryFeedbackDeviceConfigPage, this, false);
                                         break;
@@ -272,8 +276,8 @@ protected override void Dispose(bool disposing)
                 return;
 
             // The port 1 linear page is shared with the primary side, so it is removed here only
-            // when the secondary page is a Stegmann page.
-            if ((secondaryFeedbackDeviceConfigPage != null) && (((object)secondaryFeedbackDeviceConfigPage).GetType() == typeof(PF700S2_StegmannConfigPage)) && (((object)port1FeedbackDeviceConfigPage) != null))
+            // when the secondary page is a Stegmann page and the primary page is not.
+            if ((secondaryFeedbackDeviceConfigPage != null) && (((object)secondaryFeedbackDeviceConfigPage).GetType() == typeof(PF700S2_StegmannConfigPage)) && (((object)port1FeedbackDeviceConfigPage) != null) && !(primaryFeedbackDeviceConfigPage is PF700S2_StegmannConfigPage))
             {
                 Wizard.RemovePage(port1FeedbackDeviceConfigPage);
                 port1FeedbackDeviceConfigPage = null;
@@ -407,22 +411,21 @@ protected override void Dispose(bool disposing)
                                     }
                                 // The linear page is inserted first and the Stegmann page is then
                                 // inserted at the same anchor, so the Stegmann page comes before
-                                // it.
+                                // it; a linear page the primary side added is kept instead.
                                 case (int)Defines.ENCODER_TYPE.eStegmanHiperfaceLinear:
                                     {
-                                        if (port1FeedbackDeviceConfigPage != null)
+                                        if (port1FeedbackDeviceConfigPage == null)
                                         {
-                                            Wizard.RemovePage(port1FeedbackDeviceConfigPage);
-                                        }
-                                        port1FeedbackDeviceConfigPage = new PF700S2_LinearConfigPage();
+                                            port1FeedbackDeviceConfigPage = new PF700S2_LinearConfigPage();
 
-                                        if (primaryFeedbackDeviceConfigPage == null)
-                                        {
-                                            Wizard.InsertPage(port1FeedbackDeviceConfigPage, this, false);
-                                        }
-                                        else
-                                        {
-                                            Wizard.InsertPage(port1FeedbackDeviceConfigPage, primaryFeedbackDeviceConfigPage, false);
+                                            if (primaryFeedbackDeviceConfigPage == null)
+                                            {
+                                                Wizard.InsertPage(port1FeedbackDeviceConfigPage, this, false);
+                                            }
+                                            else
+                                            {
+                                                Wizard.InsertPage(port1FeedbackDeviceConfigPage, primaryFeedbackDeviceConfigPage, false);
+                                            }
                                         }
 
                                         secondaryFeedbackDeviceConfigPage = new PF700S2_StegmannConfigPage();
