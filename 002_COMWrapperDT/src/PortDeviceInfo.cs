@@ -33,8 +33,9 @@ namespace COMWrapperDT
         public int SchemaInstanceNumber { get { return m_nSchemaInstanceNumber; } }
         public bool HasReal { get; private set; }
         public bool HasVirtual { get; private set; }
-        /// <summary>A port without virtual parameters gets no virtual parameter object.</summary>
-        public bool SkipVirtual { get { return !HasVirtual; } }
+        /// <summary>A port whose host database lacks the virtual collection and the later attribute sets (floating point
+        /// decimals, extended flags, selector lists). The host stand-in's database serves them on every port.</summary>
+        public bool SkipVirtual { get { return false; } }
         public bool IsPeripheral { get { return m_nPortNumber != 0; } }
         /// <summary>Diagnostic items of a port without a real device belong to its virtual side.</summary>
         public bool UseVirtualDiagnostic { get { return !HasReal; } }

@@ -212,6 +212,45 @@ namespace Interop.RADrvDBMgr
             nOther = i >= 0 && i < all.Length ? all[i].Number : 0;
         }
 
+        /// <summary>The extended attribute flags that the description's ext= column names, by bit: 0-15 the indirect lists, 20-29 the others.</summary>
+        static readonly string[] s_extendedFlags = { "IsDigitalIndirectSelector", "IncludeAnalogInputList", "IncludeDigitalInputList",
+            "IncludeFeedbackList", "IncludeAnalogOutputList", "IncludeDigitalOutputList", "IncludeType05List", "IncludeType06List",
+            "IncludeType07List", "IncludeType08List", "IncludeType09List", "IncludeType10List", "IncludeType11List", "IncludeType12List",
+            "IncludeType13List", "IncludeType14List", "IsExtendedParameterReference", "UseRatingTable", "IsWritableReferencedParameter",
+            "HideDisableSelection", "DatalinkOut", "DatalinkIn", "NotWritableWhileIOActive", "CommandParameter", "CurrentValueIsDefault",
+            "UseZeroText" };
+
+        protected void ExtendedFlags(int nSchema, int nNumber, out uint uFlags)
+        {
+            string s;
+            uFlags = 0;
+            if (Item(nSchema, nNumber).Extras.TryGetValue("ext", out s))
+                foreach (string f in s.Split(','))
+                {
+                    int i = Array.IndexOf(s_extendedFlags, f.Trim());
+                    if (i >= 0) uFlags |= 1u << (i < 16 ? i : i + 4);
+                }
+        }
+
+        /// <summary>The parameters an indirect selector may name: the drive's parameters marked indirect=.</summary>
+        static DriveParameter[] Indirects(Drive d) { return d.Parameters().Where(p => p.Extras.ContainsKey("indirect")).ToArray(); }
+
+        /// <summary>The node's ports that hold parameters a selector may name, as "first-last" ranges.</summary>
+        protected void SelectorPorts(int nSchema, int nNumber, out string strPorts)
+        {
+            Drive d = DriveOf(nSchema);
+            Item(nSchema, nNumber);
+            strPorts = Indirects(d).Length > 0 ? d.Ports[0] + "-" + d.Ports[0] : "";
+        }
+
+        /// <summary>The parameters at the port that a selector may name, as "number-name,type," records (type the SDK data type).</summary>
+        protected void SelectorParameters(int nSchema, int nNumber, int nPort, out string strParameters)
+        {
+            Drive d = DriveOf(nSchema);
+            Item(nSchema, nNumber);
+            strParameters = nPort != d.Ports[0] ? "" : string.Concat(Indirects(d).Select(p => p.Number + "-" + p.Name + "," + SdkType(p) + ","));
+        }
+
         protected void Extras(int nSchema, int nNumber, string key, out string strValue)
         {
             Item(nSchema, nNumber).Extras.TryGetValue(key, out strValue);
@@ -241,14 +280,15 @@ namespace Interop.RADrvDBMgr
         {
             DriveParameter p = Item(nSchema, nNumber);
             string strZero;
-            strText = p.EnumText((int)uValue) ?? (uValue == 0 && p.Extras.TryGetValue("zerotext", out strZero) ? strZero : uValue.ToString(CultureInfo.InvariantCulture));
+            strText = p.EnumText((int)uValue) ?? (uValue == 0 && (p.Extras.TryGetValue("zerotext", out strZero) || p.Extras.TryGetValue("disabledtext", out strZero)) ? strZero : uValue.ToString(CultureInfo.InvariantCulture));
         }
 
         /// <summary>The host's SDK data types: 4 bit enum, 12 enumerated, 16 real, 10/13 signed and 11/14 unsigned 16/32-bit.</summary>
-        public void GetSDKDataType(int nSchema, int nNumber, out int nType)
+        public void GetSDKDataType(int nSchema, int nNumber, out int nType) { nType = SdkType(Item(nSchema, nNumber)); }
+
+        static int SdkType(DriveParameter p)
         {
-            DriveParameter p = Item(nSchema, nNumber);
-            nType = p.Float ? 16 : p.BitEnum ? 4 : p.EnumTexts.Length > 0 ? 12 : p.Unsigned ? (Is16Bit(p) ? 11 : 14) : (Is16Bit(p) ? 10 : 13);
+            return p.Float ? 16 : p.BitEnum ? 4 : p.EnumTexts.Length > 0 ? 12 : p.Unsigned ? (Is16Bit(p) ? 11 : 14) : (Is16Bit(p) ? 10 : 13);
         }
 
         public void GetFileGroup(int nSchema, int nNumber, out string strFile, out string strGroup)
@@ -293,7 +333,7 @@ namespace Interop.RADrvDBMgr
             Data(nSchema, nNumber, out uValue, out strDefaultText, out strValueText, out strMinText, out strMaxText);
             nLinkSource = Item(nSchema, nNumber).Link;
         }
-        public void GetParameterExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { Item(nSchema, nNumber); uFlags = 0; }
+        public void GetParameterExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { ExtendedFlags(nSchema, nNumber, out uFlags); }
         public void GetPreviousParameterNumber(int nSchema, int nNumber, out int nPrevious) { Neighbour(nSchema, nNumber, -1, out nPrevious); }
         public void GetNextParameterNumber(int nSchema, int nNumber, out int nNext) { Neighbour(nSchema, nNumber, 1, out nNext); }
         public void GetLinkSource(int nSchema, int nSink, out int nSource) { DriveOf(nSchema).ReadLink(nSink, out nSource); }
@@ -302,8 +342,8 @@ namespace Interop.RADrvDBMgr
             int code = DriveOf(nSchema).WriteLink(nSink, nSource);
             if (code != Drive.Ok) throw Error("Link of " + nSink + " to " + nSource + " refused (" + code + ").");
         }
-        public void GetSelectorPortList(int nSchema, int nNumber, out string strPorts) { Extras(nSchema, nNumber, "ports", out strPorts); }
-        public void GetSelectorParameterList(int nSchema, int nNumber, int nPort, out string strParameters) { Extras(nSchema, nNumber, "params", out strParameters); }
+        public void GetSelectorPortList(int nSchema, int nNumber, out string strPorts) { SelectorPorts(nSchema, nNumber, out strPorts); }
+        public void GetSelectorParameterList(int nSchema, int nNumber, int nPort, out string strParameters) { SelectorParameters(nSchema, nNumber, nPort, out strParameters); }
     }
 
     public class RADriveVirtualParameterClass : RADriveItems, RADriveVirtualParameter
@@ -322,11 +362,11 @@ namespace Interop.RADrvDBMgr
         public void GetVirtualParameterDataFull_1(int nSchema, int nNumber, int nCount, out uint uValue, out string strDefaultText, out string strValueText,
             out string strMinText, out string strMaxText)
         { Data(nSchema, nNumber, out uValue, out strDefaultText, out strValueText, out strMinText, out strMaxText); }
-        public void GetVirtualParameterExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { Item(nSchema, nNumber); uFlags = 0; }
+        public void GetVirtualParameterExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { ExtendedFlags(nSchema, nNumber, out uFlags); }
         public void GetPreviousVirtualParameterNumber(int nSchema, int nNumber, out int nPrevious) { Neighbour(nSchema, nNumber, -1, out nPrevious); }
         public void GetNextVirtualParameterNumber(int nSchema, int nNumber, out int nNext) { Neighbour(nSchema, nNumber, 1, out nNext); }
-        public void VirtualGetSelectorPortList(int nSchema, int nNumber, out string strPorts) { Extras(nSchema, nNumber, "ports", out strPorts); }
-        public void VirtualGetSelectorParameterList(int nSchema, int nNumber, int nPort, out string strParameters) { Extras(nSchema, nNumber, "params", out strParameters); }
+        public void VirtualGetSelectorPortList(int nSchema, int nNumber, out string strPorts) { SelectorPorts(nSchema, nNumber, out strPorts); }
+        public void VirtualGetSelectorParameterList(int nSchema, int nNumber, int nPort, out string strParameters) { SelectorParameters(nSchema, nNumber, nPort, out strParameters); }
     }
 
     public class RADriveDiagnosticItemClass : RADriveItems, RADriveDiagnosticItem
@@ -347,7 +387,7 @@ namespace Interop.RADrvDBMgr
             string strMin, strMax;
             Data(nSchema, nNumber, out uValue, out strDefaultText, out strValueText, out strMin, out strMax);
         }
-        public void GetItemExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { Item(nSchema, nNumber); uFlags = 0; }
+        public void GetItemExtendedAttributeFlags(int nSchema, int nNumber, out uint uFlags) { ExtendedFlags(nSchema, nNumber, out uFlags); }
         public void GetPreviousItemNumber(int nSchema, int nNumber, out int nPrevious) { Neighbour(nSchema, nNumber, -1, out nPrevious); }
         public void GetNextItemNumber(int nSchema, int nNumber, out int nNext) { Neighbour(nSchema, nNumber, 1, out nNext); }
     }

@@ -1,6 +1,7 @@
 using System.Linq;
 using System.Windows.Forms;
 using CsTests;
+using GalroLia;
 using SylaTec;
 using Xunit;
 using Wizard = PF753_StartupWizard.PF753_StartupWizard;
@@ -25,6 +26,29 @@ public class PF753StartupWizardTests : DriveTest
             shown = holder.CollapsibleControl.DisplayString;
             Click(w, "finishButton");
         });
+        Assert.Equal("Port 0: Digital In Sts, bit 2 - Digital In 2", shown);
+        Assert.Equal((int)DialogResult.OK, ret);
+        Assert.Equal(22002, Read(161));
+    }
+
+    [Fact]
+    public void OverDTTheStartPopUpOffersThePortInputAndBitsAndFinishWritesTheChoice()
+    {
+        string shown = null;
+        int ret;
+        using (new WhenShown<Wizard>(w =>
+        {
+            PopupParameterHolder holder = Find<PopupParameterHolder>(w, "StartParamHolder");
+            Control selector = (Control)holder.CollapsibleControl;
+            Find<ComboBox>(selector, "SlotComboBox").SelectedIndex = 1;
+            Find<ComboBox>(selector, "ParameterComboBox").SelectedIndex = 0;
+            Find<ComboBox>(selector, "BitComboBox").SelectedIndex = 2;
+            holder.CollapsibleControl.ApplyChanges();
+            shown = holder.CollapsibleControl.DisplayString;
+            Click(w, "finishButton");
+        }))
+        using (new ModalCloser("Run", typeof(RADrvWizardConfirm)))
+            Assert.Equal(0, new CoWizardBrowseDriveTools().LaunchWizard(m_drive.Instance, typeof(Wizard).Assembly.Location, typeof(Wizard).FullName, false, out ret));
         Assert.Equal("Port 0: Digital In Sts, bit 2 - Digital In 2", shown);
         Assert.Equal((int)DialogResult.OK, ret);
         Assert.Equal(22002, Read(161));
