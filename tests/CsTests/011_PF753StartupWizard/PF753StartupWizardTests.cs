@@ -15,17 +15,7 @@ public class PF753StartupWizardTests : DriveTest
     public void TheBrowserListsAndLaunchesItAndAChosenStartSourceReachesTheDriveOnFinish()
     {
         string shown = null;
-        int ret = Launch<Wizard>(w =>
-        {
-            PopupParameterHolder holder = Find<PopupParameterHolder>(w, "StartParamHolder");
-            Control selector = (Control)holder.CollapsibleControl;
-            Find<ComboBox>(selector, "SlotComboBox").SelectedIndex = 1;
-            Find<ComboBox>(selector, "ParameterComboBox").SelectedIndex = 0;
-            Find<ComboBox>(selector, "BitComboBox").SelectedIndex = 2;
-            holder.CollapsibleControl.ApplyChanges();
-            shown = holder.CollapsibleControl.DisplayString;
-            Click(w, "finishButton");
-        });
+        int ret = Launch<Wizard>(w => shown = ChooseDigitalInput2AsStartAndFinish(w));
         Assert.Equal("Port 0: Digital In Sts, bit 2 - Digital In 2", shown);
         Assert.Equal((int)DialogResult.OK, ret);
         Assert.Equal(22002, Read(161));
@@ -36,22 +26,26 @@ public class PF753StartupWizardTests : DriveTest
     {
         string shown = null;
         int ret;
-        using (new WhenShown<Wizard>(w =>
-        {
-            PopupParameterHolder holder = Find<PopupParameterHolder>(w, "StartParamHolder");
-            Control selector = (Control)holder.CollapsibleControl;
-            Find<ComboBox>(selector, "SlotComboBox").SelectedIndex = 1;
-            Find<ComboBox>(selector, "ParameterComboBox").SelectedIndex = 0;
-            Find<ComboBox>(selector, "BitComboBox").SelectedIndex = 2;
-            holder.CollapsibleControl.ApplyChanges();
-            shown = holder.CollapsibleControl.DisplayString;
-            Click(w, "finishButton");
-        }))
+        using (new WhenShown<Wizard>(w => shown = ChooseDigitalInput2AsStartAndFinish(w)))
         using (new ModalCloser("Run", typeof(RADrvWizardConfirm)))
             Assert.Equal(0, new CoWizardBrowseDriveTools().LaunchWizard(m_drive.Instance, typeof(Wizard).Assembly.Location, typeof(Wizard).FullName, false, out ret));
         Assert.Equal("Port 0: Digital In Sts, bit 2 - Digital In 2", shown);
         Assert.Equal((int)DialogResult.OK, ret);
         Assert.Equal(22002, Read(161));
+    }
+
+    /// <summary>Picks port 0, P220, bit 2 in the DI Start pop-up, applies it and clicks Finish; returns the row's text.</summary>
+    static string ChooseDigitalInput2AsStartAndFinish(Wizard w)
+    {
+        PopupParameterHolder holder = Find<PopupParameterHolder>(w, "StartParamHolder");
+        Control selector = (Control)holder.CollapsibleControl;
+        Find<ComboBox>(selector, "SlotComboBox").SelectedIndex = 1;
+        Find<ComboBox>(selector, "ParameterComboBox").SelectedIndex = 0;
+        Find<ComboBox>(selector, "BitComboBox").SelectedIndex = 2;
+        holder.CollapsibleControl.ApplyChanges();
+        string shown = holder.CollapsibleControl.DisplayString;
+        Click(w, "finishButton");
+        return shown;
     }
 
     [Theory]
