@@ -140,10 +140,10 @@ Public Class PF700H_DigitalIn_Page
         SetMinMax(preset6TextBox, Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue)
         SetMinMax(preset7TextBox, Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 82).piEng.strEngValue)
 
-        ' MyBase.IsPageLegal still runs here for its own checks, but the value returned comes from
-        ' SetType2Error.
+        ' MyBase.IsPageLegal runs here for its own checks, and the value returned combines its
+        ' result with SetType2Error.
         success = MyBase.IsPageLegal
-        success = SetType2Error()
+        success = SetType2Error() AndAlso success
         Return success
     End Function
 
