@@ -341,6 +341,7 @@ Public Class PF700H_DirectionTest_Page
 
     Protected Sub jogBtn_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles jogBtn.MouseDown
         ' The reference source cannot be changed while jogging.
+        currentlyStopping = False
         If speedReferenceComboBox.Visible Then speedReferenceComboBox.Enabled = False
 
         If needToWriteParameters = True Then
@@ -405,6 +406,7 @@ Public Class PF700H_DirectionTest_Page
         If Not Me.Visible Then
             needToWriteParameters = True
         End If
+        MyBase.OnVisibleChanged(e)
     End Sub
 
     Protected Sub CreatePendingChanges(ByVal first As Boolean)
