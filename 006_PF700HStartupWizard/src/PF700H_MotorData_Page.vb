@@ -78,12 +78,12 @@ Public Class PF700H_MotorData_Page
         If myTextBox.ParameterNumber > 0 Then
             ' A non-numeric cached value or bound throws a FormatException here.
             If (Convert.ToDouble(Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax)) Then
-                Me.Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorData_Page2.NewMaxChange, Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
+                Me.Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorData_Page2.NewMaxChange, Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 Me.Wizard.SetCachedParameter(Me.portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf ((Convert.ToDouble(Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin))) Then
-                Me.Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorData_Page2.NewMinChange, Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
+                Me.Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorData_Page2.NewMinChange, Me.Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 Me.Wizard.SetCachedParameter(Me.portNumber, myTextBox.ParameterNumber, newMin)
             End If
             myTextBox.UserEngMaxValue = newMax
