@@ -342,9 +342,9 @@ Public Class PF700H_RampRates_Page
                 Dim decimalPosition As Double
 
 
-                ' The actual time is refreshed only while its box already parses as a number; an
-                ' empty or non-numeric box is left as it is.
-                If Double.TryParse(ActualAcceleration, TestActualAccelerationInt) Then
+                ' The actual time is refreshed from the set time whenever the set time holds text,
+                ' whatever the actual box currently shows.
+                If acceltime1TextBox.Text <> String.Empty Then
 
                     Dim i As Integer
                     decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(portnumber, 146).piEng.strEngValue)
@@ -385,7 +385,7 @@ Public Class PF700H_RampRates_Page
                 Dim decimalPosition As Double
 
 
-                If Double.TryParse(ActualAcceleration, TestActualAccelerationInt) Then
+                If deceltime1TextBox.Text <> String.Empty Then
 
                     Dim i As Integer
                     decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
