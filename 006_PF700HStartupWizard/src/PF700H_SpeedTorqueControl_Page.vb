@@ -196,13 +196,13 @@ Public Class PF700H_SpeedTorqueControl_Page
         ' the bit. The signal types below use the opposite sense, matching ReturnParam320. Each
         ' assignment fires its change handler, which writes the packed value back to the cache
         ' once the page is loaded.
-        If adder.Substring(14, 1) = "1" Then
+        If adder.Substring(Bits - 2, 1) = "1" Then
             savestopComboBox.SelectedIndex = 0
         Else
             savestopComboBox.SelectedIndex = 1
         End If
 
-        If adder.Substring(15, 1) = "1" Then
+        If adder.Substring(Bits - 1, 1) = "1" Then
             savepowerdownComboBox.SelectedIndex = 0
         Else
             savepowerdownComboBox.SelectedIndex = 1
@@ -210,12 +210,12 @@ Public Class PF700H_SpeedTorqueControl_Page
 
         basevalue = Wizard.GetCachedParameter(portNumber, 320).InternalValue
         adder = IntToBinaryString(basevalue)
-        If adder.Substring(15, 1) = "0" Then
+        If adder.Substring(Bits - 1, 1) = "0" Then
             signaltype1ComboBox.SelectedIndex = 0
         Else
             signaltype1ComboBox.SelectedIndex = 1
         End If
-        If adder.Substring(14, 1) = "0" Then
+        If adder.Substring(Bits - 2, 1) = "0" Then
             signaltype2ComboBox.SelectedIndex = 0
         Else
             signaltype2ComboBox.SelectedIndex = 1
