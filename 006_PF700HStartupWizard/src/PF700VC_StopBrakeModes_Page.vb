@@ -56,12 +56,12 @@ Public Class PF700VC_StopBrakeModes_Page
             ' the cache and flagged through the info provider. The flag is cleared on the next
             ' text change.
             If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
 
