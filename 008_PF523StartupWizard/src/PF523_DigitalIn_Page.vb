@@ -97,6 +97,7 @@ Public Class PF523_DigitalIn_Page
             ' Or, not OrElse, so both reads always run. The loop goes on if either succeeds and
             ' stops only when both fail.
             If DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 13, isIn2Active) = DpiErrors.Okay Or DeviceAccessObj.GetParameterEngineerValueString(Me.PortNumber, 14, isIn3Active) = DpiErrors.Okay Then
+                If isIn2Active.Length >= 3 Then
                 ' digital in 2
                 If isIn2Active(isIn2Active.Length - 2) = "0" Then 'PA12 index 13
                     SetBackColorPicBox(Me.DigIn2Indicator, Color.Silver)
@@ -109,7 +110,9 @@ Public Class PF523_DigitalIn_Page
                 Else
                     SetBackColorPicBox(Me.DigIn3Indicator, Color.LimeGreen)
                 End If
+                End If
 
+                If isIn3Active.Length >= 2 Then
                 ' digital in 5
                 If isIn3Active(isIn3Active.Length - 1) = "0" Then 'PA13 index 32
                     SetBackColorPicBox(Me.DigIn5Indicator, Color.Silver)
@@ -121,6 +124,7 @@ Public Class PF523_DigitalIn_Page
                     SetBackColorPicBox(Me.DigIn6Indicator, Color.Silver)
                 Else
                     SetBackColorPicBox(Me.DigIn6Indicator, Color.LimeGreen)
+                End If
                 End If
 
 
