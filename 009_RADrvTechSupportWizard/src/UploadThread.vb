@@ -44,7 +44,7 @@ Public Class UploadThread
         myMainForm.ThreadSafeAppendText(My.Resources.UploadThread.NETVersion & Environment.Version.ToString & Environment.NewLine)
         myMainForm.ThreadSafeAppendText(System.Environment.NewLine & "=======================================" & System.Environment.NewLine & "TechWizardInformation" & System.Environment.NewLine & "=======================================" & System.Environment.NewLine)
 
-        myMainForm.ThreadSafeAppendText(Assembly.GetCallingAssembly().FullName & Environment.NewLine)
+        myMainForm.ThreadSafeAppendText(Assembly.GetExecutingAssembly().FullName & Environment.NewLine)
 
         Dim currentTimeZone As String
         ' The zone name follows whether daylight saving applies on today's date, so the report
@@ -89,6 +89,7 @@ Public Class UploadThread
 
                 myMainForm.ThreadSafeAppendText(System.Environment.NewLine & "=======================================" & System.Environment.NewLine & My.Resources.UploadThread.ExplorerComponentInformation & System.Environment.NewLine & "=======================================" & System.Environment.NewLine)
                 ' await Drive Explorer 2.02 and addresss the situation where there are two installations of DriveExplorer 1.07 on one machine 
+                regKey.Close()
                 regKey = Registry.ClassesRoot.OpenSubKey("dxpfile\\Shell\\Open\\Command")
                 If (Not regKey Is Nothing) Then
                     executiveDir = CType(regKey.GetValue(""), String)
@@ -97,7 +98,7 @@ Public Class UploadThread
                         ' of FixRegistry, which may check Program Files or ask the user.
                         If (executiveDir.StartsWith("<TARGETDIR>")) Then
 
-                            executiveDir = FixRegistry()
+                            executiveDir = FixRegistry() & " %1"
                         End If
 
                         ' This strips the executable name and its argument to leave the folder,
@@ -122,6 +123,7 @@ Public Class UploadThread
 
 
         ' Find and report the versionns of all of the Drive Explorer Lite components.
+        If Not regKey Is Nothing Then regKey.Close()
         regKey = Registry.LocalMachine.OpenSubKey("Software\\Fenlevio Automation\\DriveExplorer Lite")
         If Not regKey Is Nothing Then
             'Get the installation path from the registry. 
@@ -142,6 +144,7 @@ Public Class UploadThread
 
 
         ' Find and report the versions of all of the Drive Tools components.
+        If Not regKey Is Nothing Then regKey.Close()
         regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Fenlevio Automation\DriveTools")
         If Not regKey Is Nothing Then
 
@@ -163,6 +166,7 @@ Public Class UploadThread
         myMainForm.ThreadSafeAppendText(System.Environment.NewLine & "=======================================" & System.Environment.NewLine & My.Resources.UploadThread.WizardsComponentInformation & System.Environment.NewLine & "=======================================" & System.Environment.NewLine)
 
         ' The wizard and common headers are written even when this key is missing.
+        If Not regKey Is Nothing Then regKey.Close()
         regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Fenlevio Automation\Common")
         If Not regKey Is Nothing Then
             commonWizardsDir = CType(regKey.GetValue("Wizards Path"), String)
@@ -186,6 +190,7 @@ Public Class UploadThread
         End If
 
         myMainForm.ThreadSafeAppendText(System.Environment.NewLine & "=======================================" & System.Environment.NewLine & My.Resources.UploadThread.RSLinxComponentInformation & System.Environment.NewLine & "=======================================" & System.Environment.NewLine)
+        If Not regKey Is Nothing Then regKey.Close()
         regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\RSLinx.exe")
         If Not regKey Is Nothing Then
             rsLinxDir = CType(regKey.GetValue("Path"), String)
@@ -196,6 +201,7 @@ Public Class UploadThread
             Exit Sub
         End If
         myMainForm.ThreadSafeAppendText(System.Environment.NewLine & "=======================================" & System.Environment.NewLine & My.Resources.UploadThread.RSNetWorxComponentInformation & System.Environment.NewLine & "=======================================" & System.Environment.NewLine)
+        If Not regKey Is Nothing Then regKey.Close()
         regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\RSNetWrx.exe")
         If Not regKey Is Nothing Then
             ' The default value of an App Paths key is the full executable path, so the file name
@@ -204,6 +210,7 @@ Public Class UploadThread
             rsNetWorxDir = rsNetWorxDir.Replace("RSNetWrx.exe", "")
             GetFolderContentsVersionInfo(rsNetWorxDir)
         End If
+        If Not regKey Is Nothing Then regKey.Close()
 
         myMainForm.ThreadSafeAppendText(System.Environment.NewLine)
     End Sub
@@ -270,9 +277,11 @@ Public Class UploadThread
             regKey = Registry.ClassesRoot.OpenSubKey("dxpfile\defaulticon", True)
             If Not (regKey Is Nothing) Then
                 regKey.SetValue("", exePath & ",0")
+                regKey.Close()
                 regKey = Registry.ClassesRoot.OpenSubKey("dxpfile\Shell\Open\Command", True)
                 If (Not regKey Is Nothing) Then
                     regKey.SetValue("", exePath & " %1")
+                    regKey.Close()
                 End If
             End If
             ' The path is returned whether or not the registry keys existed and were updated.
@@ -297,9 +306,11 @@ Public Class UploadThread
                     regKey = Registry.ClassesRoot.OpenSubKey("dxpfile\defaulticon", True)
                     If Not (regKey Is Nothing) Then
                         regKey.SetValue("", exePath & ",0")
+                        regKey.Close()
                         regKey = Registry.ClassesRoot.OpenSubKey("dxpfile\Shell\Open\Command", True)
                         If (Not regKey Is Nothing) Then
                             regKey.SetValue("", exePath & " %1")
+                            regKey.Close()
                         End If
                     End If
                 End If
@@ -1814,7 +1825,7 @@ Public Class UploadThread
         Dim numInstances As Integer
 
 
-        myMainForm.ThreadSafeAppendText("==================================================" & System.Environment.NewLine & String.Format(My.Resources.UploadThread.QueueEntry, queueName, port.ToString()) & System.Environment.NewLine)
+        myMainForm.ThreadSafeAppendText("==================================================" & System.Environment.NewLine & String.Format(My.Resources.UploadThread.QueueData, queueName, port.ToString()) & System.Environment.NewLine)
 
 
         myMainForm.ThreadSafeAppendText(String.Format(My.Resources.UploadThread.QueueEntriesExplanationText, queueName) & System.Environment.NewLine & System.Environment.NewLine)
