@@ -32,6 +32,8 @@ Public Class PF525_MotorControl_Page
         breakfrequencyTextBox.PortNumber = portNumber
         maxvoltageTextBox.PortNumber = portNumber
         boostselectComboBox.PortNumber = portNumber
+        motorFeedbackComboBox.PortNumber = portNumber
+        encoderPulseBox.PortNumber = portNumber
     End Sub
 
 #End Region
