@@ -253,9 +253,9 @@ Partial Public Class PF525_SpeedControl_Page
                             ' The product comes from the label texts, not the raw reads. For
                             ' example, "5" and "2" give "10". Text that does not parse, such as an
                             ' empty label, shows "Error".
-                            speedcommandLabel.Text = Convert.ToString(Convert.ToDouble(VoltsMultLabel.Text) * Convert.ToDouble(AmpsMultLabel.Text))
+                            SetLabelText(speedcommandLabel, Convert.ToString(Convert.ToDouble(GetLabelText(VoltsMultLabel)) * Convert.ToDouble(GetLabelText(AmpsMultLabel))))
                         Catch ex As Exception
-                            speedcommandLabel.Text = "Error"
+                            SetLabelText(speedcommandLabel, "Error")
                         End Try
                         Thread.Sleep(500)
                     Else
@@ -334,6 +334,18 @@ Partial Public Class PF525_SpeedControl_Page
             label.Text = Text
         End If
     End Sub
+
+    Private Delegate Function GetLabelText_Del(ByVal label As Label) As String
+
+    Private Function GetLabelText(ByVal label As Label) As String
+        If label.InvokeRequired Then
+            If Me.IsHandleCreated Then
+                Return CStr(Me.Invoke(New GetLabelText_Del(AddressOf GetLabelText), New Object() {label}))
+            End If
+            Return ""
+        End If
+        Return label.Text
+    End Function
 
     ''' <summary>
     ''' Starts the poller. The flag is set before the check so that a thread that is still running
