@@ -63,7 +63,6 @@ Partial Public Class PF525_SpeedControl_Page
         pnlAnalogVContainer.Visible = False
         pnlAnalogAContainer.Visible = False
         pnlPresetFreqs.Visible = False
-        pnlPresetFreqs.Enabled = False
         pnlExternalFreq.Visible = False
         pnlAnalogMult.Visible = False
         pnlPID1.Visible = False
