@@ -50,9 +50,9 @@ Public Class PF70_PF70EC_MotorControl_Page
             Wizard.WizardToolTip.SetToolTip(regulationLabel, "[P88 - " & Wizard.GetCachedParameter(portNumber, 88).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(motorfeedbackLabel, "[P412 - " & Wizard.GetCachedParameter(portNumber, 412).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(encoderPPRLabel, "[P413 - " & Wizard.GetCachedParameter(portNumber, 413).pi.strName & "]")
-            ' The starting encoder choice comes from P412: a value of 3 selects index 0, anything
+            ' The starting encoder choice comes from P80: a value of 3 selects index 0, anything
             ' else selects index 1.
-            If Wizard.GetCachedParameter(portNumber, 412).pi.nValue = 3 Then
+            If Wizard.GetCachedParameter(portNumber, 80).pi.nValue = 3 Then
                 encoderComboBox.SelectedIndex = 0
             Else
                 encoderComboBox.SelectedIndex = 1
@@ -244,7 +244,7 @@ Public Class PF70_PF70EC_MotorControl_Page
         ' Only modes 0 through 4 change which fields are enabled. Any other value leaves them as
         ' they were, but the limits are still refreshed below.
         If motorcontrolComboBox.SelectedIndex >= 0 AndAlso _
-            motorcontrolComboBox.SelectedItem.EnumValue >= 0 And _
+            motorcontrolComboBox.SelectedItem.EnumValue >= 0 AndAlso _
             motorcontrolComboBox.SelectedItem.EnumValue <= 4 Then
 
             ' Modes 0, 1 and 3 turn off start boost, the break point, maximum voltage and the
