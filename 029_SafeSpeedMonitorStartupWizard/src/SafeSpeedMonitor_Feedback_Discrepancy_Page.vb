@@ -78,7 +78,10 @@ Public Class SafeSpeedMonitor_Feedback_Discrepancy_Page
 
         Dim result As SylaTec.WriteResult = MyBase.ApplyChanges
 
-        If result.HasMajorErrors Then Return result
+        If result.HasMajorErrors Then
+            SetupPage(Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue, Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue)
+            Return result
+        End If
         ' Minor errors keep the page dirty; Dirty is cleared only when there are no errors at all.
         If Not result.HasAnyErrors Then Dirty = False
 
