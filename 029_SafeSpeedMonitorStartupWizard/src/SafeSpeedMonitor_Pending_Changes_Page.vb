@@ -88,9 +88,9 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
         For Each ParameterInfo As ParameterValue_ID In e.ParameterInfo
             If ParameterInfo.ParameterID.Number = Param_LockState Then
                 Dim LockState As Integer = 0
-                DeviceAccessObj.GetParameterValue(portNumber, Param_LockState, LockState)
+                Dim iReadError As Integer = DeviceAccessObj.GetParameterValue(portNumber, Param_LockState, LockState)
                 ' Any nonzero value counts as locked. Only 0 unlocks.
-                If (LockState = 0) Then
+                If (iReadError = 0 AndAlso LockState = 0) Then
                     Me.m_bLocked = False
                 Else
                     Me.m_bLocked = True
@@ -239,6 +239,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
 
         Dim forgotPasswordDialog As SafeSpeedMonitor_Forgot_Password = New SafeSpeedMonitor_Forgot_Password(parentSerial, SerialNumber, Me)
         forgotPasswordDialog.ShowDialog()
+        forgotPasswordDialog.Dispose()
 
     End Sub
 
@@ -312,7 +313,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
                 If resultMessageBox = Windows.Forms.DialogResult.No Then
                     Return
                 Else
-                    ' Apply goes on below even if this switch to program mode fails.
+                    ' Apply does not go on below if this switch to program mode fails.
                     Dim iError As Integer = DeviceAccessObj.SetParameterValue(portNumber, Param_OperatingMode, 0)
                     If (iError <> 0) Then
                         Dim message1 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
@@ -320,6 +321,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
                         Dim resultMessageBox2 As DialogResult
 
                         resultMessageBox2 = MessageBox.Show(message1, caption2)
+                        Return
                     End If
                 End If
             End If
