@@ -55,8 +55,11 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
         Dim DirectionMonitoringValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue
 
         ' SetupSafeDirectionMonitoring runs last so the controls end up matching the direction
-        ' value read above, and the final write reflects that value.
+        ' value read above, after the same safety mode coercion, and the final write reflects that value.
         SetupDuringRadioButton(SafetyModeValue)
+        If (SafetyModeValue = 1 Or SafetyModeValue = 2 Or SafetyModeValue = 8) And Not (DirectionMonitoringValue = 0 Or DirectionMonitoringValue = 1 Or DirectionMonitoringValue = 2) Then
+            DirectionMonitoringValue = 0
+        End If
         SetupFeedbackUnits(FeedbackUnitsValue)
         SetupSafeDirectionMonitoring(DirectionMonitoringValue)
 
