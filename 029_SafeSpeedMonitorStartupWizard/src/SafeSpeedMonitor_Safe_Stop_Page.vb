@@ -230,6 +230,8 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             ' SetupStopMonitoringDelay at the end disables this box again when the safety mode is
             ' 0 or 3.
             StopMonitoringDelayParameterTextBox.Enabled = True
+            StopMonitoringDelayParameterDescUnits.Enabled = True
+            disableMonitoring = True
         End If
 
         ' apply the standard pending changes of the page first
@@ -237,7 +239,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         Dim writeResult As SylaTec.WriteResult = MyBase.ApplyChanges()
 
         ' A major error from the base write stops the method before the pulse test is written.
-        If writeResult.HasMajorErrors Then Return writeResult
+        If writeResult.HasMajorErrors Then
+            If disableMonitoring Then StopMonitoringDelayParameterTextBox.Enabled = False
+            Return writeResult
+        End If
 
 
         ' write the pulse test parameter
@@ -248,7 +253,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         writeResult += DirectCast(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(stoType), Param_PulseSS)
 
         ' Check for major errors and return if there are any.
-        If writeResult.HasMajorErrors Then Return writeResult
+        If writeResult.HasMajorErrors Then
+            If disableMonitoring Then StopMonitoringDelayParameterTextBox.Enabled = False
+            Return writeResult
+        End If
 
         ' clear the dirty flag if there are no errors
         If Not writeResult.HasAnyErrors Then
