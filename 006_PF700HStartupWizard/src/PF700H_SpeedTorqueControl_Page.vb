@@ -385,12 +385,12 @@ Public Class PF700H_SpeedTorqueControl_Page
             Exit Sub
         End If
         If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-            Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_SpeedTorqueControl_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
             myTextBox.Text = newMax
+            Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_SpeedTorqueControl_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
             Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
         ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-            Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_SpeedTorqueControl_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
             myTextBox.Text = newMin
+            Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_SpeedTorqueControl_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
             Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
         End If
         myTextBox.UserEngMaxValue = newMax
@@ -706,8 +706,7 @@ Public Class PF700H_SpeedTorqueControl_Page
             loss1ComboBox.Enabled = True
             loss1ComboBox.Visible = True
             lossLabel.Visible = True
-            ' Find  Bit 15
-            squarerootComboBox.SelectedIndex = adder.Substring(15, 1)
+            squarerootComboBox.SelectedIndex = adder.Substring(Bits - 1, 1)
 
             ' lossLabel, lnhiLabel and lnloLabel are shared by both inputs, so their tooltips are
             ' re-pointed here: P322 to P324 for input 1, and P325 to P327 for input 2 below.
@@ -747,7 +746,7 @@ Public Class PF700H_SpeedTorqueControl_Page
             ' matching ReturnParam321. The assignment raises
             ' squarerootComboBox_SelectedIndexChanged, which writes P321 back to the cache once
             ' the page is loaded.
-            squarerootComboBox.SelectedIndex = adder.Substring(14, 1)
+            squarerootComboBox.SelectedIndex = adder.Substring(Bits - 2, 1)
             Wizard.WizardToolTip.SetToolTip(Me.lossLabel, "[P327 - " & Wizard.GetCachedParameter(portNumber, 327).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(Me.lnhiLabel, "[P325 - " & Wizard.GetCachedParameter(portNumber, 325).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(Me.lnloLabel, "[P326 - " & Wizard.GetCachedParameter(portNumber, 326).pi.strName & "]")
