@@ -104,12 +104,12 @@ Public Class PF700H_AutoTune_Page
     Protected Sub SetMinMax(ByRef myTextBox As SylaTec.ParameterTextBox, ByVal newMax As String, ByVal newMin As String)
         If myTextBox.ParameterNumber > 0 Then
             If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AutoTune_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AutoTune_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AutoTune_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AutoTune_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
             myTextBox.UserEngMaxValue = newMax
