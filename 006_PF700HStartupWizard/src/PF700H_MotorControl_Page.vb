@@ -124,12 +124,12 @@ Partial Public Class PF700H_MotorControl_Page
 		' The max test comes first, so if newMin is above newMax, a value above newMax ends up at
 		' newMax even though that is below newMin.
 		If Convert.ToDouble(Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-			Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorControl_Page2.NewMaxChange, Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
 			myTextBox.Text = newMax
+			Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorControl_Page2.NewMaxChange, Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
 			Wizard.SetCachedParameter(Me.portNumber, myTextBox.ParameterNumber, newMax)
 		ElseIf Convert.ToDouble(Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-			Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorControl_Page2.NewMinChange, Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
 			myTextBox.Text = newMin
+			Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_MotorControl_Page2.NewMinChange, Wizard.GetCachedParameter(Me.portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
 			Wizard.SetCachedParameter(Me.portNumber, myTextBox.ParameterNumber, newMin)
 		End If
 
