@@ -62,4 +62,44 @@ Public Class PF700HWizardTests
             Assert.Equal(128, Value(209) And 128)
         End Using
     End Sub
+    <Fact>
+    Public Sub PackedSignalTypeAndSquareRootBitsSurviveFinish()
+        m_Drive.Write(320, 1)
+        m_Drive.Write(321, 1)
+        Using w = Open()
+            Assert.Equal(1, WizardUi.Show(Of PF700H_SpeedTorqueControl_Page)(w, "signaltype1ComboBox").SelectedIndex)
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(1, Value(320))
+            Assert.Equal(1, Value(321))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClampedMotorVoltsAndBrakeLevelAreReported()
+        m_Drive.Write(41, 6900)
+        m_Drive.Write(158, 300)
+        Using w = Open()
+            Assert.Contains("480.0", w.WizardInfoProvider.GetError(WizardUi.Show(Of PF700H_MotorData_Page)(w, "motornpvoltsTextBox")))
+            Assert.Contains("22.0", w.WizardInfoProvider.GetError(WizardUi.Show(Of PF700VC_StopBrakeModes_Page)(w, "dcbrakelevelTextBox")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ActualAccelTimeFollowsACorrectedEntry()
+        Using w = Open()
+            Dim accel As Control = WizardUi.Show(Of PF700H_RampRates_Page)(w, "acceltime1TextBox")
+            WizardUi.Enter(accel, 0.0.ToString("F1"))
+            WizardUi.Enter(accel, 20.0.ToString("F1"))
+            Assert.Equal(20.0.ToString("F1"), WizardUi.Show(Of PF700H_RampRates_Page)(w, "acceltime2TextBox").Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DigitalInputsWithAPresetOutOfRangeAreNotLeft()
+        Using w = Open(), closer As New ModalCloser()
+            WizardUi.Enter(WizardUi.Show(Of PF700H_DigitalIn_Page)(w, "preset1TextBox"), 70.0.ToString("F1"))
+            WizardUi.Press(w, "Next >")
+            Assert.Equal(1, closer.Texts.Count)
+        End Using
+    End Sub
 End Class
