@@ -1,4 +1,5 @@
 Imports System.Reflection
+Imports DriveStub
 Imports ZenmeTro
 Imports PF523StartupWizard
 Imports PF525StartupWizard
@@ -40,6 +41,21 @@ Public Class PF523WizardTests
             GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(input2, {EventArgs.Empty})
             Dim terminal2 As Control = w.Pages.OfType(Of PF523_DigitalIn_Page)().First().Controls.Find("diginnum2", True)(0)
             Assert.NotEqual("", w.WizardErrorProvider.GetError(terminal2))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AnInputLampFollowsItsStatusWhileTheOtherStatusCannotBeRead()
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(path, IO.File.ReadAllLines(IO.Path.Combine(Drive.Folder, "pf525.txt")).Where(Function(l) Not l.StartsWith("13 |")))
+        Drive.Clear()
+        Dim d As Drive = Drive.Load(path)
+        IO.File.Delete(path)
+        d.Set(d.Find(14), 1)
+        Using w = Open()
+            Dim input5 As PictureBox = WizardUi.Show(Of PF523_DigitalIn_Page)(w, "DigIn5Indicator")
+            WaitFor(Function() input5.BackColor = Drawing.Color.LimeGreen)
+            Assert.Equal(Drawing.Color.LimeGreen, input5.BackColor)
         End Using
     End Sub
 End Class
