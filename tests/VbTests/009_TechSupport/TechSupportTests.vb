@@ -30,6 +30,7 @@ Public Class TechSupportTests
             Assert.Contains("Fault Queue time: " & New Date(2024, 3, 21, 15, 5, 30).ToString(), report)
             Assert.Contains("Alarm Queue text: Heatsink Hot", report)
             Assert.Contains("Upload complete", report)
+            Assert.Contains(GetType(RADrvTechSupportWizard.MainForm).Assembly.FullName, report)
         End Using
     End Sub
 End Class
