@@ -39,6 +39,18 @@ Public Class PF525WizardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PresetFrequencyOfAReferenceIsWrittenFromAnotherTab()
+        Using w = Open()
+            Dim ref1 As SylaTec.ParameterComboBox = WizardUi.Show(Of PF525_SpeedControl_Page)(w, "cmbSpeedReference")
+            ref1.SelectedEnum = 7
+            WizardUi.Enter(w.CurrentPage.Controls.Find("preset0TextBox", True)(0), "12.00")
+            CType(w.CurrentPage.Controls.Find("TabControl1", True)(0), TabControl).SelectedIndex = 1
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(1200, Value(410))
+        End Using
+    End Sub
+
     ''' <summary>Presses and releases the page's button (the page acts on MouseDown and MouseUp).</summary>
     Private Shared Sub Push(ByVal w As SylaTec.TreeWizardForm, ByVal button As String)
         Dim b As Control = w.CurrentPage.Controls.Find(button, True)(0)
