@@ -21,6 +21,17 @@ Public Class PF70ECWizardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub EncoderChoiceShowsP80AndAnEmptyModeIsTaken()
+        m_Drive.Write(80, 3)
+        Using w = Open()
+            Dim mode As ParameterComboBox = WizardUi.Show(Of PF70_PF70EC_MotorControl_Page)(w, "motorcontrolComboBox")
+            Assert.Equal(0, CType(mode.Parent.Controls.Find("encoderComboBox", True)(0), ComboBox).SelectedIndex)
+            mode.SelectedEnum = 4
+            mode.SelectedIndex = -1
+        End Using
+    End Sub
+
     <Theory>
     <InlineData(2, True)>
     <InlineData(1, False)>
