@@ -157,12 +157,12 @@ Public Class PF70_PF70EC_MotorControl_Page
             ' the cache, and the user is told. The bounds are stored even when the value is
             ' already in range.
             If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF70_PF70EC_MotorControl_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF70_PF70EC_MotorControl_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF70_PF70EC_MotorControl_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF70_PF70EC_MotorControl_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
             myTextBox.UserEngMaxValue = newMax
