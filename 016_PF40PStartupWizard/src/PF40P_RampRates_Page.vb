@@ -46,12 +46,12 @@ Public Class PF40P_RampRates_Page
         If myTextBox.ParameterNumber > 0 Then
             Dim value As String = Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue
             If Convert.ToDouble(value) > Convert.ToDouble(newMax) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMaxChange, value, newMax))
                 myTextBox.Text = newMax
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMaxChange, value, newMax))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
             ElseIf Convert.ToDouble(value) < Convert.ToDouble(newMin) Then
-                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMinChange, value, newMin))
                 myTextBox.Text = newMin
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(NewMinChange, value, newMin))
                 Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
             myTextBox.UserEngMaxValue = newMax
