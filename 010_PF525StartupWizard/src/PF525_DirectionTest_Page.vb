@@ -465,6 +465,7 @@ Public Class PF525_DirectionTest_Page
 
     Protected Sub jogBtn_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles jogBtn.MouseDown
         'Activate drive control
+        currentlyStopping = False
         If speedReferenceComboBox.Visible Then
             speedReferenceComboBox.Enabled = False
         End If
@@ -551,6 +552,7 @@ Public Class PF525_DirectionTest_Page
     Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
         ' Hiding the page forces the pending parameters to be rewritten on the next Start or Jog.
         If Not Me.Visible Then Me.needToWriteParameters = True
+        MyBase.OnVisibleChanged(e)
     End Sub
 
     Protected Sub CreatePendingChanges(ByVal first As Boolean)
