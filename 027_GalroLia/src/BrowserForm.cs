@@ -816,9 +816,13 @@ namespace GalroLia
                     // The default icon is icon 0 of the executable. The open command quotes both
                     // the path and %1, so paths with spaces stay intact.
                     rk.SetValue("", strPath + ",0");
+                    rk.Close();
                     rk = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("dxpfile\\Shell\\Open\\Command", true);
                     if (rk != null)
+                    {
                         rk.SetValue("", "\"" + strPath + "\"" + " \"%1\"");
+                        rk.Close();
+                    }
                 }
                 
                 // The open-command key is written only when the default-icon key already exists.
@@ -847,9 +851,13 @@ namespace GalroLia
                           if (rk != null)
                           {
                               rk.SetValue("", strPath + ",0");
+                              rk.Close();
                               rk = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("dxpfile\\Shell\\Open\\Command", true);
                               if (rk != null)
+                              {
                                   rk.SetValue("", "\"" + strPath + "\"" + " \"%1\"");
+                                  rk.Close();
+                              }
                           }
                       }
                       else
