@@ -164,7 +164,10 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Dim result As WriteResult = MyBase.ApplyChanges()
 
         'Abort now if we got major errors
-        If result.HasMajorErrors Then Return result
+        If result.HasMajorErrors Then
+            SetupForSafetyModeValue(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
+            Return result
+        End If
 
         ' Parameter 73 has no bound control; the radio buttons only change the cached value. Its
         ' cached internal value is written here, and only after the base write finished without
@@ -173,7 +176,10 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(pulseString), Param_PulseSLS)
 
         'Abort now if we got major errors
-        If result.HasMajorErrors Then Return result
+        If result.HasMajorErrors Then
+            SetupForSafetyModeValue(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
+            Return result
+        End If
 
         'No major errors, tag our success
         If Not result.HasAnyErrors Then Me.Dirty = False
