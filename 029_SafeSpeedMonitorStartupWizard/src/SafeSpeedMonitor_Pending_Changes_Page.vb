@@ -299,9 +299,9 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
         If Me.m_bLocked = False Then
             Dim errors As SylaTec.WriteResult
 
-            ' val starts nonzero, so the mode prompt runs unless the read yields 0.
+            ' A failed read counts as run mode, so the mode prompt runs unless the read yields 0.
             Dim val As Integer = 1
-            DeviceAccessObj.GetParameterValue(portNumber, Param_OperatingMode, val)
+            If DeviceAccessObj.GetParameterValue(portNumber, Param_OperatingMode, val) <> 0 Then val = 1
 
             If val <> 0 Then
                 Dim message As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ProgramModePrompt
