@@ -51,6 +51,31 @@ Public Class SafeSpeedMonitorWizardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PendingChangesPageAppliesNothingWhenProgramModeIsRefused()
+        m_Drive.Online = True
+        Using w = Open(ZenmeTro.eClientApp.DriveExplorer), closer As New ModalCloser("Yes")
+            WizardUi.Show(Of SafeSpeedMonitor_Safety_Mode_Page)(w, "StopType_SLS").Checked = True
+            Dim apply As Button = WizardUi.Show(Of SafeSpeedMonitor_Pending_Changes_Page)(w, "ApplyButton")
+            apply.Parent.Controls("passwordTextBox").Text = "1234"
+            WizardUi.Press(w, "Unlock")
+            WaitFor(Function() Not FindButton(w, "Unlock").Enabled)
+            m_Drive.Write(5, 1)
+            apply.PerformClick()
+            Assert.Equal(1, Value(21))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DuringDirectionMonitoringIsTurnedOffInSafeStopMode()
+        m_Drive.Write(42, 3)
+        Using w = Open()
+            Assert.False(WizardUi.Show(Of SafeSpeedMonitor_Safe_Direction_Monitoring_Page)(w, "SafeDirectionMonitoringCheckBox").Checked)
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(0, Value(42))
+        End Using
+    End Sub
+
     Private Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
         Return c.Controls.Cast(Of Control)().Select(Function(x) If(TypeOf x Is Button AndAlso x.Text.Replace("&", "") = text, DirectCast(x, Button), FindButton(x, text))).FirstOrDefault(Function(b) b IsNot Nothing)
     End Function
