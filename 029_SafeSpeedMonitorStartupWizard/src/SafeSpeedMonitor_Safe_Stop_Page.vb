@@ -320,6 +320,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
 
         Else ' Safe Torque Off=1, Safe Torque Off with Stand still speed and standstill position monitoring=2
             StopMonitoringDelayParameterTextBox.Enabled = True
+            StopMonitoringDelayParameterDescUnits.Enabled = True
         End If
 
         ' For safety modes above 0, stop input option 0 is not allowed. Mode 0 reloads the full
