@@ -76,6 +76,21 @@ Public Class SafeSpeedMonitorWizardTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StopMonitoringDelayIsZeroedInSafeLimitedSpeedAndEditableAgainInSafeStop()
+        m_Drive.Write(21, 3)
+        m_Drive.Write(46, 50)
+        Using w = Open()
+            Dim delay = WizardUi.Show(Of SafeSpeedMonitor_Safe_Stop_Page)(w, "StopMonitoringDelayParameterTextBox")
+            Assert.False(delay.Enabled)
+            WizardUi.Show(Of SafeSpeedMonitor_Safety_Mode_Page)(w, "StopType_SafeStop").Checked = True
+            Assert.True(WizardUi.Show(Of SafeSpeedMonitor_Safe_Stop_Page)(w, "StopMonitoringDelayParameterTextBox").Enabled)
+            WizardUi.Show(Of SafeSpeedMonitor_Safety_Mode_Page)(w, "StopType_SLS").Checked = True
+            WizardUi.Press(w, "Finish")
+            Assert.Equal(0, Value(46))
+        End Using
+    End Sub
+
     Private Shared Function FindButton(ByVal c As Control, ByVal text As String) As Button
         Return c.Controls.Cast(Of Control)().Select(Function(x) If(TypeOf x Is Button AndAlso x.Text.Replace("&", "") = text, DirectCast(x, Button), FindButton(x, text))).FirstOrDefault(Function(b) b IsNot Nothing)
     End Function
