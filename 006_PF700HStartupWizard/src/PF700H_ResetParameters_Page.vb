@@ -137,7 +137,6 @@ Public Class PF700H_ResetParameters_Page
             ' on this after a confirmed reset.
             parentWizard = myparent
 
-            'CR21293
             'Cannot change voltage from 6N-C to 6N-B without User/Defaults/Ready to be ready.
             'The only way to change is to see the bit "On".
             If (Me.DeviceAccessObj.SetParameterValue(Me.portNumber, 197, Me.voltageclassComboBox.SelectedIndex + 2) = 0) Then
@@ -169,7 +168,6 @@ Public Class PF700H_ResetParameters_Page
                         System.Threading.Thread.Sleep(1000)
                     End If
                 End While
-                'CR21293
                 'Only clear out the faults and then re-render the screen for the user to set values IF the reset is confirmed.
                 If (result2 = 0) Then
                     'Clear fault history screen. Reset this value to zero.
