@@ -32,11 +32,11 @@ Public Class PF700H_ResetParameters_Page
         descriptionLabel.Rtf = My.Resources.PF700H_ResetParameters_Page2.ResetDescription
         explanationLabel.Rtf = My.Resources.PF700H_ResetParameters_Page2.ResetExplanation
 
-        Dim param202_value As Integer = Me.Wizard.GetCachedParameter(PortNumber, 27).InternalValue
+        Dim param27_value As Integer = Me.Wizard.GetCachedParameter(PortNumber, 27).InternalValue
 
         ' Either branch adds exactly two entries, so SelectedIndex can only be 0, 1 or -1. A value
         ' of exactly 3000 gets the lower pair.
-        If (param202_value > 3000) Then
+        If (param27_value > 3000) Then
             Me.voltageclassComboBox.Items.AddRange(New Object() {My.Resources.PF700H_ResetParameters_Page2.GreaterThan3000Volts1, My.Resources.PF700H_ResetParameters_Page2.GreaterThan3000Volts2})
         Else
             Me.voltageclassComboBox.Items.AddRange(New Object() {My.Resources.PF700H_ResetParameters_Page2.LessThan3000Volts1, My.Resources.PF700H_ResetParameters_Page2.LessThan3000Volts2})
@@ -128,9 +128,9 @@ Public Class PF700H_ResetParameters_Page
             'Clear fault history screen. Reset this value to zero.
             DeviceAccessObj.ClearDeviceFaultOrEvent(Me.portNumber)
 
-            Dim dataparam207 As Integer
+            Dim dataparam197 As Integer
             'Get data before resetting the value
-            DeviceAccessObj.GetParameterValue(Me.portNumber, 197, dataparam207)
+            DeviceAccessObj.GetParameterValue(Me.portNumber, 197, dataparam197)
             Dim parentWizard As TreeWizardForm
 
             ' SetParent must have been called outside design mode, because RefreshPages is called
@@ -148,30 +148,30 @@ Public Class PF700H_ResetParameters_Page
                 'to discover a reset if it has been confirmed.
                 'To solve this problem. Wait for "User/Defaults/Reset" to be on (meaning drive can read 207)
                 'and then clear faults/event. Then and only then disable the reset screen.
-                Dim result2, loops As Integer
+                Dim accessResult, loops As Integer
                 Dim data As Integer
                 ' The loop reads 209 at most 10 times and pauses 1000 ms only after a failed read,
                 ' so the UI thread can block for about 10 s.
                 Dim resetConfirmBit As Integer = 128
                 loops = 0
                 ' Starting at -1 makes the loop read 209 at least once.
-                result2 = -1
+                accessResult = -1
                 'Looking for the reset confirm flag (128).
-                While (((result2 <> 0) And ((data And resetConfirmBit) <> resetConfirmBit)) And (loops < 10))
+                While (((accessResult <> 0) And ((data And resetConfirmBit) <> resetConfirmBit)) And (loops < 10))
                     'Get the status control bit
-                    result2 = DeviceAccessObj.GetParameterValue(Me.portNumber, 209, data)
+                    accessResult = DeviceAccessObj.GetParameterValue(Me.portNumber, 209, data)
                     'Increment loop count
                     loops = loops + 1
                     'Wait for 1000 ms for another try
-                    If (result2 <> 0) Then
+                    If (accessResult <> 0) Then
                         ' A successful read ends the wait without a pause.
                         System.Threading.Thread.Sleep(1000)
                     End If
                 End While
                 'Only clear out the faults and then re-render the screen for the user to set values IF the reset is confirmed.
-                If (result2 = 0) Then
+                If (accessResult = 0) Then
                     'Clear fault history screen. Reset this value to zero.
-                    result2 = DeviceAccessObj.ClearDeviceFaultOrEvent(Me.portNumber)
+                    accessResult = DeviceAccessObj.ClearDeviceFaultOrEvent(Me.portNumber)
                     'Refresh drive directory with the reset changes.
                     parentWizard.RefreshPages()
                     ' The wait cursor is set back to the default in both outcomes.
