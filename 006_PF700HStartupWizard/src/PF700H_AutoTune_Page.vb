@@ -267,12 +267,12 @@ Public Class PF700H_AutoTune_Page
 
         If TuneStep = 0 Then 'if no tunes are running
         ElseIf TuneStep = 1 Then '1 is checking the status of an autotune.  3 is drive online already for an autotune.
-            Dim driveTypeSelection As Integer
-            DeviceAccessObj.GetParameterValue(Me.portNumber, 210, driveTypeSelection)
+            Dim driveStatus As Integer
+            DeviceAccessObj.GetParameterValue(Me.portNumber, 210, driveStatus)
             ' The step only moves on once the bit with value 2 in P210 reads clear. Otherwise
             ' Counter counts messages, and the step gives up when Counter first exceeds 200, which
             ' is on the 202nd message.
-            If (driveTypeSelection And 2) = 0 Then
+            If (driveStatus And 2) = 0 Then
                 TuneStep = 2
             ElseIf Counter > 200 Then 'NOT STOPPING PROPERLY
                 If TuneType = 1 Then
@@ -304,23 +304,23 @@ Public Class PF700H_AutoTune_Page
             StartDrive()
         ElseIf TuneStep = 3 Then
             'wait for mode to change to tune type. wait up to X seconds.
-            Dim driveTypeSelection As Integer = TuneType
-            DeviceAccessObj.GetParameterValue(Me.portNumber, 61, driveTypeSelection)
+            Dim tuneState As Integer = TuneType
+            DeviceAccessObj.GetParameterValue(Me.portNumber, 61, tuneState)
             ' Stays in step 3 while P61 still reads TuneType, for at most 1001 messages. If P61
             ' never changes, step 4 then reads 1 or 2, which is neither 0 nor 3, so it is reported
             ' as a fault or a timeout.
-            If driveTypeSelection = TuneType And Counter <= 1000 Then
+            If tuneState = TuneType And Counter <= 1000 Then
                 Counter = Counter + 1
             Else
                 TuneStep = 4
             End If
         ElseIf TuneStep = 4 Then
-            Dim driveTypeSelection As Integer
-            DeviceAccessObj.GetParameterValue(Me.portNumber, 61, driveTypeSelection)
+            Dim tuneState As Integer
+            DeviceAccessObj.GetParameterValue(Me.portNumber, 61, tuneState)
             ' P61 back at 0 means the tune finished, 3 means it failed, and any other value means
             ' it faulted or timed out. The fault or timeout case is told apart by bit 7 of the
             ' logic status.
-            If driveTypeSelection = 0 Then
+            If tuneState = 0 Then
                 If TuneType = 1 Then
                     staticcompletedLabel.Text = My.Resources.PF700H_AutoTune_Page2.TestCompleteYes
                     staticcompletedPicture.Visible = True
@@ -330,7 +330,7 @@ Public Class PF700H_AutoTune_Page
                     rotatecompletedPicture.Visible = True
                     APPLIEDCHANGESTESTS = APPLIEDCHANGESTESTS & My.Resources.PF700H_AutoTune_Page2.RotateSuccess & Environment.NewLine
                 End If
-            ElseIf driveTypeSelection = 3 Then 'has converted to drive stop under control
+            ElseIf tuneState = 3 Then 'has converted to drive stop under control
                 If TuneType = 1 Then
                     staticcompletedLabel.Text = My.Resources.PF700H_AutoTune_Page2.TestCompleteNo
                     ' The failed, faulted and timeout branches replace APPLIEDCHANGESTESTS, while
@@ -378,9 +378,9 @@ Public Class PF700H_AutoTune_Page
             Counter = 0
             StopDrive()
         ElseIf TuneStep = 5 Then
-            Dim driveTypeSelection As Integer
-            DeviceAccessObj.GetParameterValue(Me.portNumber, 210, driveTypeSelection)
-            If (driveTypeSelection And 2) = 0 Then
+            Dim driveStatus As Integer
+            DeviceAccessObj.GetParameterValue(Me.portNumber, 210, driveStatus)
+            If (driveStatus And 2) = 0 Then
                 TuneStep = 6
             ElseIf Counter > 200 Then 'NOT STOPPING PROPERLY
                 If TuneType = 1 Then
