@@ -127,13 +127,13 @@ Public Class PF700H_AnalogOut_Page
     ''' </summary>
     Public Overrides Sub InitializePageParameters()
         absoluteComboBox.SelectedIndex = Convert.ToByte((CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.nValue) Mod 2)
-        Dim paramVal As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.nValue
-        absoluteComboBox.SelectedIndex = Convert.ToByte(paramVal Mod 2)
-        absoluteComboBox2.SelectedIndex = Convert.ToByte((paramVal Mod 4 - paramVal Mod 2) / 2)
+        Dim absoluteBits As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.nValue
+        absoluteComboBox.SelectedIndex = Convert.ToByte(absoluteBits Mod 2)
+        absoluteComboBox2.SelectedIndex = Convert.ToByte((absoluteBits Mod 4 - absoluteBits Mod 2) / 2)
 
-        Dim paramVal2 As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).pi.nValue
-        outputmodeComboBox.SelectedIndex = Convert.ToByte(paramVal2 Mod 2)
-        outputmodeComboBox2.SelectedIndex = Convert.ToByte((paramVal2 Mod 4 - paramVal2 Mod 2) / 2)
+        Dim outputModeBits As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).pi.nValue
+        outputmodeComboBox.SelectedIndex = Convert.ToByte(outputModeBits Mod 2)
+        outputmodeComboBox2.SelectedIndex = Convert.ToByte((outputModeBits Mod 4 - outputModeBits Mod 2) / 2)
 
         ' The select handlers are called directly to set the setpoint enable state. They ignore
         ' sender and e, so Nothing is passed.
