@@ -55,14 +55,14 @@ Partial Public Class PF4_DigitalIn_Page
 
 
         'THE PORPERTIES OF STOP AND START COMBOBOX MUST BE EQUALS!
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(startLabel, "[P36 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 36).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(stopLabel, "[P37 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 37).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(digin1Label, "[P51 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 51).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(digin2Label, "[P52 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 52).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(preset0Label, "[P70 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 70).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(preset1Label, "[P71 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 71).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(preset2Label, "[P72 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 72).pi.strName + "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(preset3Label, "[P73 - " + CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(Me.portNumber, 73).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(startLabel, "[P36 - " + Wizard.GetCachedParameter(Me.portNumber, 36).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(stopLabel, "[P37 - " + Wizard.GetCachedParameter(Me.portNumber, 37).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(digin1Label, "[P51 - " + Wizard.GetCachedParameter(Me.portNumber, 51).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(digin2Label, "[P52 - " + Wizard.GetCachedParameter(Me.portNumber, 52).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(preset0Label, "[P70 - " + Wizard.GetCachedParameter(Me.portNumber, 70).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(preset1Label, "[P71 - " + Wizard.GetCachedParameter(Me.portNumber, 71).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(preset2Label, "[P72 - " + Wizard.GetCachedParameter(Me.portNumber, 72).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(preset3Label, "[P73 - " + Wizard.GetCachedParameter(Me.portNumber, 73).pi.strName + "]")
         ' Setting up the page should not count as a user edit.
         Dirty = False
         MyBase.OnLoad(e)
