@@ -16,12 +16,12 @@ Public Class PF700H_AnalogOut_Page
 
         ' Each tooltip shows the parameter number and its cached name, for example "[P345 -
         ' name]".
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout2selectLabel, "[P345 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 345).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analog2outhiLabel, "[P346 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 346).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout2loLabel, "[P347 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 347).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(absolute2Label, "[P341 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(outputmode2Label, "[P340 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout2setpointLabel, "[P378 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 378).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout2selectLabel, "[P345 - " & Wizard.GetCachedParameter(portNumber, 345).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analog2outhiLabel, "[P346 - " & Wizard.GetCachedParameter(portNumber, 346).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout2loLabel, "[P347 - " & Wizard.GetCachedParameter(portNumber, 347).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(absolute2Label, "[P341 - " & Wizard.GetCachedParameter(portNumber, 341).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(outputmode2Label, "[P340 - " & Wizard.GetCachedParameter(portNumber, 340).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout2setpointLabel, "[P378 - " & Wizard.GetCachedParameter(portNumber, 378).pi.strName & "]")
         analogout2selectComboBox.ParameterNumber = 345
         analogout2hiTextBox.ParameterNumber = 346
         analogout2loTextBox.ParameterNumber = 347
@@ -41,12 +41,12 @@ Public Class PF700H_AnalogOut_Page
         line1.Height = 2
         line2.Height = 2
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout1selectLabel, "[P342 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 342).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(outputmodeLabel, "[P340 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(absoluteLabel, "[P341 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analog1outhiLabel, "[P343 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 343).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout1loLabel, "[P344 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 344).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(analogout1setpointLabel, "[P377 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 377).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout1selectLabel, "[P342 - " & Wizard.GetCachedParameter(portNumber, 342).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(outputmodeLabel, "[P340 - " & Wizard.GetCachedParameter(portNumber, 340).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(absoluteLabel, "[P341 - " & Wizard.GetCachedParameter(portNumber, 341).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analog1outhiLabel, "[P343 - " & Wizard.GetCachedParameter(portNumber, 343).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout1loLabel, "[P344 - " & Wizard.GetCachedParameter(portNumber, 344).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(analogout1setpointLabel, "[P377 - " & Wizard.GetCachedParameter(portNumber, 377).pi.strName & "]")
         ' Cleared before the base OnLoad runs, so the setup above does not leave the page marked
         ' as changed.
         Me.Dirty = False
@@ -80,7 +80,7 @@ Public Class PF700H_AnalogOut_Page
         End If
         ' Start from the cached string rather than the combo boxes. Output 2's digit was already
         ' placed there by its handlers, and only the last digit is replaced for output 1.
-        temp = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).piEng.strEngValue
+        temp = Wizard.GetCachedParameter(portNumber, 341).piEng.strEngValue
         temp = temp.Substring(0, temp.Length - 1) + absoluteComboBox.SelectedIndex.ToString
         tempResult += Wizard.WriteStringValueToParameter(temp, 341, portNumber, False)
         If tempResult.HasMajorErrors = True Then
@@ -88,7 +88,7 @@ Public Class PF700H_AnalogOut_Page
         End If
         ' P340 is written only while output 1's mode selector is enabled.
         If outputmodeComboBox.Enabled = True Then
-            temp = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).piEng.strEngValue
+            temp = Wizard.GetCachedParameter(portNumber, 340).piEng.strEngValue
             temp = temp.Substring(0, temp.Length - 1) + outputmodeComboBox.SelectedIndex.ToString
             tempResult += Wizard.WriteStringValueToParameter(temp, 340, portNumber, False)
             If tempResult.HasMajorErrors = True Then
@@ -109,13 +109,13 @@ Public Class PF700H_AnalogOut_Page
         returnpendingChanges.AddRange(MyBase.GetPendingChanges())
 
         ' Then get the pending changes for this page
-        temp = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).piEng.strEngValue
+        temp = Wizard.GetCachedParameter(portNumber, 341).piEng.strEngValue
         temp = temp.Substring(0, temp.Length - 1) + absoluteComboBox.SelectedIndex.ToString
-        returnpendingChanges.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(341, temp, portNumber))
+        returnpendingChanges.AddRange(Wizard.GetPendingChangesForParameter(341, temp, portNumber))
         If outputmodeComboBox.Enabled = True Then
-            temp = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).piEng.strEngValue
+            temp = Wizard.GetCachedParameter(portNumber, 340).piEng.strEngValue
             temp = temp.Substring(0, temp.Length - 1) + outputmodeComboBox.SelectedIndex.ToString
-            returnpendingChanges.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(340, temp, portNumber))
+            returnpendingChanges.AddRange(Wizard.GetPendingChangesForParameter(340, temp, portNumber))
         End If
         Return returnPendingChanges
     End Function
@@ -126,12 +126,12 @@ Public Class PF700H_AnalogOut_Page
     ''' and 0 for output 1.
     ''' </summary>
     Public Overrides Sub InitializePageParameters()
-        absoluteComboBox.SelectedIndex = Convert.ToByte((CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.nValue) Mod 2)
-        Dim absoluteBits As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).pi.nValue
+        absoluteComboBox.SelectedIndex = Convert.ToByte((Wizard.GetCachedParameter(portNumber, 341).pi.nValue) Mod 2)
+        Dim absoluteBits As Integer = Wizard.GetCachedParameter(portNumber, 341).pi.nValue
         absoluteComboBox.SelectedIndex = Convert.ToByte(absoluteBits Mod 2)
         absoluteComboBox2.SelectedIndex = Convert.ToByte((absoluteBits Mod 4 - absoluteBits Mod 2) / 2)
 
-        Dim outputModeBits As Integer = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).pi.nValue
+        Dim outputModeBits As Integer = Wizard.GetCachedParameter(portNumber, 340).pi.nValue
         outputmodeComboBox.SelectedIndex = Convert.ToByte(outputModeBits Mod 2)
         outputmodeComboBox2.SelectedIndex = Convert.ToByte((outputModeBits Mod 4 - outputModeBits Mod 2) / 2)
 
@@ -148,16 +148,16 @@ Public Class PF700H_AnalogOut_Page
     ''' </summary>
     Protected Sub SetMinMax(ByRef myTextBox As ParameterTextBox, ByVal newMax As String, ByVal newMin As String)
         If (myTextBox.ParameterNumber > 0) Then
-            If Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-                CType(Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AnalogOut_Page2.NewMaxChange, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
+            If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AnalogOut_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 ' The box text and the cache are both set to the limit, so validation and later
                 ' writes see the clamped value.
                 myTextBox.Text = newMax
-                CType(Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
-            ElseIf Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-                CType(Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AnalogOut_Page2.NewMinChange, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
+                Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
+            ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_AnalogOut_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
-                CType(Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
+                Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
             myTextBox.UserEngMaxValue = newMax
             myTextBox.UserEngMinValue = newMin
@@ -196,11 +196,11 @@ Public Class PF700H_AnalogOut_Page
     Private Sub outputmodeComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles outputmodeComboBox2.SelectedIndexChanged
         If (MyBase.WizardPageLoaded = True) Then
             MyBase.Dirty = True
-            Dim temp As String = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).piEng.strEngValue
+            Dim temp As String = Wizard.GetCachedParameter(portNumber, 340).piEng.strEngValue
             ' Replaces the second-to-last digit and keeps the last one (output 1's). For example,
             ' "00" with index 1 becomes "10". The string needs at least two characters.
             temp = temp.Substring(0, temp.Length - 2) + outputmodeComboBox2.SelectedIndex.ToString + temp.Substring(temp.Length - 1, 1)
-            CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).SetValue(temp)
+            Wizard.GetCachedParameter(portNumber, 340).SetValue(temp)
         End If
 
         If outputmodeComboBox2.SelectedIndex = 0 Then
@@ -221,11 +221,11 @@ Public Class PF700H_AnalogOut_Page
     Private Sub absoluteComboBox2_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles absoluteComboBox2.SelectedIndexChanged
         If (MyBase.WizardPageLoaded = True) Then
             MyBase.Dirty = True
-            Dim temp As String = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).piEng.strEngValue
+            Dim temp As String = Wizard.GetCachedParameter(portNumber, 341).piEng.strEngValue
             ' Same digit placement as the mode handler: output 2 owns the second-to-last digit of
             ' P341.
             temp = temp.Substring(0, temp.Length - 2) + absoluteComboBox2.SelectedIndex.ToString + temp.Substring(temp.Length - 1, 1)
-            CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).SetValue(temp)
+            Wizard.GetCachedParameter(portNumber, 341).SetValue(temp)
         End If
         IsPageLegal()
     End Sub
@@ -249,21 +249,21 @@ Public Class PF700H_AnalogOut_Page
     Protected Sub absoluteComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles absoluteComboBox.SelectedIndexChanged
         If (MyBase.WizardPageLoaded = True) Then
             MyBase.Dirty = True
-            Dim temp As String = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).piEng.strEngValue
+            Dim temp As String = Wizard.GetCachedParameter(portNumber, 341).piEng.strEngValue
             ' Output 1 owns the last digit, so the digit before it (output 2's) is preserved.
             temp = temp.Substring(0, temp.Length - 1) + absoluteComboBox.SelectedIndex.ToString
-            CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 341).SetValue(temp)
+            Wizard.GetCachedParameter(portNumber, 341).SetValue(temp)
         End If
         IsPageLegal()
     End Sub
     Protected Sub outputmodeComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles outputmodeComboBox.SelectedIndexChanged
         If (MyBase.WizardPageLoaded = True) Then
             MyBase.Dirty = True
-            Dim temp As String = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).piEng.strEngValue
+            Dim temp As String = Wizard.GetCachedParameter(portNumber, 340).piEng.strEngValue
             ' Only the last digit changes here; output 2's digit, set by its own handler, stays in
             ' the cached string.
             temp = temp.Substring(0, temp.Length - 1) + outputmodeComboBox.SelectedIndex.ToString
-            CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 340).SetValue(temp)
+            Wizard.GetCachedParameter(portNumber, 340).SetValue(temp)
         End If
 
         If outputmodeComboBox.SelectedIndex = 0 Then

@@ -24,10 +24,10 @@ Public Class PF700H_DigitalOut_Page
         dig1nc.Text = "21"
         dig1com.Text = "22"
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout3Label, "[P" & 388 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 388).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout3levelLabel, "[P" & 389 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 389).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(ontime3Label, "[P" & 390 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 390).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(offtime3Label, "[P" & 391 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 391).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout3Label, "[P" & 388 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 388).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout3levelLabel, "[P" & 389 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 389).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(ontime3Label, "[P" & 390 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 390).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(offtime3Label, "[P" & 391 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 391).pi.strName & "]")
         dig2no.Text = "25"
         dig2com.Text = "24"
 
@@ -38,14 +38,14 @@ Public Class PF700H_DigitalOut_Page
         line4.Height = 2
         line5.Height = 2
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout1Label, "[P" & 380 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 380).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout1levelLabel, "[P" & 381 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 381).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout2Label, "[P" & 384 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 384).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(digout2levelLabel, "[P" & 385 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 385).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(ontimeLabel, "[P" & 382 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 382).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(offtimeLabel, "[P" & 383 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 383).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(ontime2Label, "[P" & 386 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 386).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(offtime2Label, "[P" & 387 & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 387).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout1Label, "[P" & 380 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 380).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout1levelLabel, "[P" & 381 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 381).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout2Label, "[P" & 384 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 384).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(digout2levelLabel, "[P" & 385 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 385).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(ontimeLabel, "[P" & 382 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 382).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(offtimeLabel, "[P" & 383 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 383).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(ontime2Label, "[P" & 386 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 386).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(offtime2Label, "[P" & 387 & " - " & Wizard.GetCachedParameter(Me.PortNumber, 387).pi.strName & "]")
 
         ' Clearing Dirty here means the text and tooltip setup does not count as a change.
         Me.Dirty = False
@@ -80,7 +80,7 @@ Public Class PF700H_DigitalOut_Page
 
         ' The disabled output 1 change is listed before the base page's changes.
         If Not dig1Panel.Enabled Then
-            res.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(380, "Run", Me.PortNumber))
+            res.AddRange(Wizard.GetPendingChangesForParameter(380, "Run", Me.PortNumber))
         End If
 
         res.AddRange(MyBase.GetPendingChanges)
@@ -185,7 +185,7 @@ Public Class PF700H_DigitalOut_Page
 
     Protected Sub digout1ComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles digout1ComboBox.SelectedIndexChanged
         ' Enable/Disable Levels
-        Select Case CInt(CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 380).InternalValue) - 1
+        Select Case Wizard.GetCachedParameter(Me.PortNumber, 380).InternalValue - 1
             Case 9 To 14
                 digout1levelTextBox.Enabled = True
                 digout1levelLabel.Enabled = True
@@ -199,7 +199,7 @@ Public Class PF700H_DigitalOut_Page
 
     Protected Sub digout2ComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles digout2ComboBox.SelectedIndexChanged
         ' Enable/Disable Levels
-        Select Case CInt(CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 384).InternalValue) - 1
+        Select Case Wizard.GetCachedParameter(Me.PortNumber, 384).InternalValue - 1
             Case 9 To 14
                 digout2levelTextBox.Enabled = True
                 digout2levelLabel.Enabled = True
@@ -213,7 +213,7 @@ Public Class PF700H_DigitalOut_Page
 
     Private Sub digout3ComboBox_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles digout3ComboBox.SelectedIndexChanged
         ' Enable/Disable Levels
-        Select Case CInt(CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.PortNumber, 388).InternalValue) - 1
+        Select Case Wizard.GetCachedParameter(Me.PortNumber, 388).InternalValue - 1
             Case 9 To 14
                 digout3levelTextBox.Enabled = True
                 digout3levelLabel.Enabled = True
