@@ -6,7 +6,7 @@ Public Class PF523_RelayOut_Page
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
         ' The designer fixes PortNumber at 0, so each control gets the parent wizard's port to
         ' read and write the connected drive.
         cmbFunction.PortNumber = portNumber

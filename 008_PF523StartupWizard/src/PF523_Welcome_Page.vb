@@ -9,7 +9,7 @@ Public Class PF523_Welcome_Page
         InitializeComponent()
 
         ' Add any initialization after the InitializeComponent() call.
-        portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
 
         TreeItemText = Label1.Text
     End Sub
