@@ -21,14 +21,14 @@ Public Class PF523_Welcome_Page
             Exit Sub
         End If
 
-        Dim strRef As Assembly
-        strRef = Assembly.GetAssembly(Wizard.GetType)
-        Dim strVersion As New Version(FileVersionInfo.GetVersionInfo(strRef.Location).ProductVersion)
+        Dim wizardAssembly As Assembly
+        wizardAssembly = Assembly.GetAssembly(Wizard.GetType)
+        Dim wizardVersion As New Version(FileVersionInfo.GetVersionInfo(wizardAssembly.Location).ProductVersion)
 
         Dim errT As System.Exception
         Dim nInhibit As Integer
 
-        revLabel.Text = strVersion.Major.ToString & "." & strVersion.Minor.ToString & "." & strVersion.Build.ToString
+        revLabel.Text = wizardVersion.Major.ToString & "." & wizardVersion.Minor.ToString & "." & wizardVersion.Build.ToString
 
         ' Bit 0 of parameter 6 set means the drive is running. Throwing here skips the RTF text,
         ' the Dirty reset and the base OnLoad.
