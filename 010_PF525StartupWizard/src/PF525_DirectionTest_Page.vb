@@ -15,9 +15,9 @@ Public Class PF525_DirectionTest_Page
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
-        ' The parent must be a RADrvAPIForm, or this cast throws. Both parameter-bound controls
-        ' are pointed at the same port so their reads and writes go to this drive.
-        portNumber = CType(parent, RADrvAPIForm).PortNumber
+        ' Both parameter-bound controls are pointed at the same port so their reads and writes
+        ' go to this drive.
+        portNumber = parent.PortNumber
         jogRefTextBox.PortNumber = portNumber
         speedReferenceComboBox.PortNumber = portNumber
 
@@ -58,9 +58,9 @@ Public Class PF525_DirectionTest_Page
     Protected Overrides Sub OnLoad(ByVal e As System.EventArgs)
         If DesignMode Then MyBase.OnLoad(e) : Return
         CautionText.Rtf = My.Resources.PF525_DirectionTest_Page2.CautionText
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(jogBtn, My.Resources.PF525_DirectionTest_Page2.JogTooltip)
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(stopBtn, My.Resources.PF525_DirectionTest_Page2.StopTooltip)
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(startBtn, My.Resources.PF525_DirectionTest_Page2.StartTooltip)
+        Wizard.WizardToolTip.SetToolTip(jogBtn, My.Resources.PF525_DirectionTest_Page2.JogTooltip)
+        Wizard.WizardToolTip.SetToolTip(stopBtn, My.Resources.PF525_DirectionTest_Page2.StopTooltip)
+        Wizard.WizardToolTip.SetToolTip(startBtn, My.Resources.PF525_DirectionTest_Page2.StartTooltip)
 
         'PF525 Direction Test Page
         parametersToWrite.Add(39)
@@ -84,7 +84,7 @@ Public Class PF525_DirectionTest_Page
         Dim family As Integer
         Dim productRev As Integer
         Dim IDType As Integer
-        Dim device As Integer = CType(Wizard, RADrvAPIForm).PortNumber 'Get the product code by the port of the connected device
+        Dim device As Integer = Wizard.PortNumber 'Get the product code by the port of the connected device
         Dim pCatalogNumber As String = ""
         DeviceAccessObj.GetFamilyCode(portNumber, family)
         DeviceAccessObj.GetProductRev(device, productRev, IDType, pCatalogNumber)
@@ -116,7 +116,7 @@ Public Class PF525_DirectionTest_Page
         Dim hidden As Boolean
         ' If parameter 378 is hidden, the encoder display stays hidden, and OnPageShow then never
         ' starts the polling thread.
-        hidden = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 378).DescriptorAttributes.bParameterHiddenType
+        hidden = Wizard.GetCachedParameter(portNumber, 378).DescriptorAttributes.bParameterHiddenType
         If hidden = True Then
             Me.encoderCount.Visible = False
             Me.encoderCountLabel.Visible = False
@@ -392,12 +392,12 @@ Public Class PF525_DirectionTest_Page
             ' The originals are read from the cache only on the first press, so later presses
             ' cannot capture the already cleared values. Only inputs that are not already 0 are
             ' written.
-            DigIn2 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 62).InternalValue
-            DigIn3 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 63).InternalValue
-            DigIn5 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 65).InternalValue
-            DigIn6 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 66).InternalValue
-            DigIn7 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 67).InternalValue
-            DigIn8 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 68).InternalValue
+            DigIn2 = Wizard.GetCachedParameter(portNumber, 62).InternalValue
+            DigIn3 = Wizard.GetCachedParameter(portNumber, 63).InternalValue
+            DigIn5 = Wizard.GetCachedParameter(portNumber, 65).InternalValue
+            DigIn6 = Wizard.GetCachedParameter(portNumber, 66).InternalValue
+            DigIn7 = Wizard.GetCachedParameter(portNumber, 67).InternalValue
+            DigIn8 = Wizard.GetCachedParameter(portNumber, 68).InternalValue
 
             If DigIn2 <> 0 Then
                 Wizard.WriteInternalValueToParameter(0L, 62, portNumber, False)
@@ -431,7 +431,7 @@ Public Class PF525_DirectionTest_Page
             Dim parameterID As Integer
             For Each parameterID In Me.parametersToWrite
                 Wizard.WriteInternalValueToParameter( _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.portNumber, parameterID).pi.nValue, parameterID, Me.portNumber, False)
+                    Wizard.GetCachedParameter(Me.portNumber, parameterID).pi.nValue, parameterID, Me.portNumber, False)
             Next
             Me.needToWriteParameters = False
             System.Threading.Thread.Sleep(250)
@@ -473,7 +473,7 @@ Public Class PF525_DirectionTest_Page
             Dim parameterID As Integer
             For Each parameterID In Me.parametersToWrite
                 Wizard.WriteInternalValueToParameter( _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(Me.portNumber, parameterID).pi.nValue, parameterID, Me.portNumber, False)
+                    Wizard.GetCachedParameter(Me.portNumber, parameterID).pi.nValue, parameterID, Me.portNumber, False)
             Next
             Me.needToWriteParameters = False
             System.Threading.Thread.Sleep(250)
@@ -515,7 +515,7 @@ Public Class PF525_DirectionTest_Page
 
         DeviceAccessObj.GetConnectedPortValue(actualConnectedPort)
         expectedStartSource = GetStartSourceEnumForConnectedPort()
-        currentStartSource = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 46).InternalValue
+        currentStartSource = Wizard.GetCachedParameter(portNumber, 46).InternalValue
 
         If (currentStartSource <> expectedStartSource) Then
             startSourceEnumForConnectedPort = False
@@ -640,7 +640,7 @@ Public Class PF525_DirectionTest_Page
         ' Only the first override records the original. If 46 already matches, StartSourceSet
         ' stays False and nothing is restored later.
         If (StartSourceSet = False) Then
-            StartSource = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 46).InternalValue
+            StartSource = Wizard.GetCachedParameter(portNumber, 46).InternalValue
             If (StartSource <> expectedStartSource) Then
                 Wizard.WriteInternalValueToParameter(expectedStartSource, 46, portNumber, False)
                 StartSourceSet = True
@@ -660,7 +660,7 @@ Public Class PF525_DirectionTest_Page
 
         If (actualConnectedPort = 0) Then
             'Connected to ethernet
-            If (CType(Wizard, RADrvAPIForm).PortNumber = 0) Then
+            If (Wizard.PortNumber = 0) Then
                 expectedStartSource = ETHERNET_START_SOURCE
             Else
                 expectedStartSource = DSI_START_SOURCE
@@ -673,7 +673,7 @@ Public Class PF525_DirectionTest_Page
                 expectedStartSource = DSI_START_SOURCE
             ElseIf (productCode = 30) Then
                 'Connected to a network option
-                If (CType(Wizard, RADrvAPIForm).PortNumber = 0) Then
+                If (Wizard.PortNumber = 0) Then
                     expectedStartSource = NETWORK_OPTION_START_SOURCE
                 Else
                     expectedStartSource = DSI_START_SOURCE
@@ -695,7 +695,7 @@ Public Class PF525_DirectionTest_Page
             expectedSpeedRef = 0
             If (actualConnectedPort = 0) Then
                 'Connected to ethernet
-                If (CType(Wizard, RADrvAPIForm).PortNumber = 0) Then
+                If (Wizard.PortNumber = 0) Then
                     expectedSpeedRef = ETHERNET_SPEED_REF
                 Else
                     expectedSpeedRef = DSI_SPEED_REF
@@ -709,7 +709,7 @@ Public Class PF525_DirectionTest_Page
                     expectedSpeedRef = DSI_SPEED_REF
                 ElseIf (productCode = 30) Then
                     'Connected to a network option
-                    If (CType(Wizard, RADrvAPIForm).PortNumber = 0) Then
+                    If (Wizard.PortNumber = 0) Then
                         expectedSpeedRef = NETWORK_OPTION_SPEED_REF
                     Else
                         expectedSpeedRef = DSI_SPEED_REF
@@ -732,7 +732,7 @@ Public Class PF525_DirectionTest_Page
                     ' The value is read back from the device so the wizard's cached copy of the
                     ' combo's parameter matches what was written.
                     DeviceAccessObj.GetParameterEngineerValueString(portNumber, Me.speedReferenceComboBox.ParameterNumber, engstring)
-                    CType(Wizard, RADrvAPIForm).SetCachedParameter(Me.portNumber, Me.speedReferenceComboBox.ParameterNumber, engstring)
+                    Wizard.SetCachedParameter(Me.portNumber, Me.speedReferenceComboBox.ParameterNumber, engstring)
 
                 End If
             End If
@@ -759,9 +759,9 @@ Public Class PF525_DirectionTest_Page
         ' A True result means the text is not a legal reference, so the error is shown. False
         ' clears it.
         If driveControl.SetDriveReferenceText(referenceTextBox.Text) Then
-            CType(Wizard, RADrvAPIForm).WizardErrorProvider.SetError(referenceTextBox, My.Resources.PF525_DirectionTest_Page2.NonLegalRefValue)
+            Wizard.WizardErrorProvider.SetError(referenceTextBox, My.Resources.PF525_DirectionTest_Page2.NonLegalRefValue)
         Else
-            CType(Wizard, RADrvAPIForm).WizardErrorProvider.SetError(referenceTextBox, "")
+            Wizard.WizardErrorProvider.SetError(referenceTextBox, "")
         End If
     End Sub
 

@@ -6,9 +6,8 @@ Public Class PF525_Feedback_Page
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
         'call initialize component to create all the pages
         InitializeComponent()
-        ' Every control leaves the designer's port 0 for the parent form's port. The parent must
-        ' be an RADrvAPIForm.
-        portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        ' Every control leaves the designer's port 0 for the parent form's port.
+        portNumber = parent.PortNumber
         cmbMotorFdbkType.PortNumber = portNumber
         txtEncoderPPR.PortNumber = portNumber
         txtPulseInScale.PortNumber = portNumber
@@ -21,20 +20,20 @@ Public Class PF525_Feedback_Page
 
         If Me.DesignMode Then Return
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblMotorFdbkType, "[P535 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 535).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblMotorFdbkType, "[P535 - " & _
+        Wizard.GetCachedParameter(portNumber, 535).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblEncoderPPR, "[P536 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 536).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblEncoderPPR, "[P536 - " & _
+        Wizard.GetCachedParameter(portNumber, 536).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblPulseInScale, "[P537 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 537).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblPulseInScale, "[P537 - " & _
+        Wizard.GetCachedParameter(portNumber, 537).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblKiSpeedLoop, "[P538 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 538).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblKiSpeedLoop, "[P538 - " & _
+        Wizard.GetCachedParameter(portNumber, 538).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblKpSpeedLoop, "[P539 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 539).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblKpSpeedLoop, "[P539 - " & _
+        Wizard.GetCachedParameter(portNumber, 539).pi.strName & "]")
 
         'toggle feedback on load
         toggleMotorFdbk()
@@ -100,20 +99,20 @@ Public Class PF525_Feedback_Page
         End If
 
         'Check if it is bigger than the new max
-        If Convert.ToDouble(DirectCast(Me.Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
+        If Convert.ToDouble(Me.Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
             ' Above the new max, warn with the old value and the max, then write the max to both
             ' box and cache. For example, a cached 1200 with a max of 1000 becomes 1000.
-            DirectCast(Me.Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, _
+            Me.Wizard.WizardInfoProvider.SetError(myTextBox, _
                    String.Format(My.Resources.PF525_Feedback_Page2.NewMaxChange, _
-                   CStr(DirectCast(Me.Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue), newMax))
+                   Me.Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
             myTextBox.Text = newMax
-            DirectCast(Me.Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
-        ElseIf Convert.ToDouble(DirectCast(Me.Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-            DirectCast(Me.Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, _
+            Me.Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
+        ElseIf Convert.ToDouble(Me.Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
+            Me.Wizard.WizardInfoProvider.SetError(myTextBox, _
                    String.Format(My.Resources.PF525_Feedback_Page2.NewMinChange, _
-                   CStr(DirectCast(Me.Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue), newMin))
+                   Me.Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
             myTextBox.Text = newMin
-            DirectCast(Me.Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
+            Me.Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
         End If
 
         ' Limits are set even when the value was already in range, so later entries are checked

@@ -12,7 +12,7 @@ Public Class PF525_Language_Page
         'call initialize component to create all the pages
         InitializeComponent()
         ' Replace the designer's port 0 with the parent form's port.
-        portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
         cmbLanguage.PortNumber = portNumber
     End Sub
 
@@ -22,8 +22,8 @@ Public Class PF525_Language_Page
         ' The tooltip reads parameter 30 through the wizard, so it is skipped in the designer.
         If Me.DesignMode Then Return
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.lblLanguage, "[P30 - " & _
-        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 30).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.lblLanguage, "[P30 - " & _
+        Wizard.GetCachedParameter(portNumber, 30).pi.strName & "]")
 
     End Sub
 End Class

@@ -23,20 +23,16 @@ Partial Public Class PF525_SpeedControl_Page
         End Try
     End Sub
 
-    ''' <summary>
-    ''' The parent must be an RADrvAPIForm, or the DirectCast that reads the port number throws
-    ''' InvalidCastException.
-    ''' </summary>
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
 
         'This call is required by the Windows Form Designer.
         InitializeComponent()
         'Add the port number
-        portNumber = DirectCast(parent, SylaTec.RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
         ' Runs after InitializeComponent and after portNumber is read, so every designer-created
         ' control exists and receives the drive's port. Controls added to the page later are not
         ' covered.
-        Me.recursiveSetPortNumber(DirectCast(Me, Control))
+        Me.recursiveSetPortNumber(Me)
         'Add any initialization after the InitializeComponent() call
         CBToLabelDictionary.Add(cmbSpeedReference, lblSpeedReferenceErrorLabel)
         CBToLabelDictionary.Add(cmbSpeedReference2, lblSpeedReference2ErrorLabel)
