@@ -65,7 +65,7 @@ Public Class PF40P_OptoOut_Page
 
         ' Output 1's unit, enabled state and bounds are refreshed from the cached selection before
         ' the base initialization runs.
-        Me.digout1ComboBox_SelectedIndexChanged(Me, Nothing)
+        Me.optoout1ComboBox_SelectedIndexChanged(Me, Nothing)
 
         MyBase.InitializePageParameters()
     End Sub
@@ -105,7 +105,7 @@ Public Class PF40P_OptoOut_Page
     ''' <summary>
     ''' Also called directly with sender Me and e Nothing, so neither argument may be relied on.
     ''' </summary>
-    Protected Sub digout1ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optoout1ComboBox.SelectedIndexChanged
+    Protected Sub optoout1ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optoout1ComboBox.SelectedIndexChanged
         Dim digout1Min As Integer = 0
         Dim digout1Max As Integer = 0
         EnumValues(optoout1ComboBox.SelectedEnum, optooutlevel1Label.Text, digout1Min, digout1Max)

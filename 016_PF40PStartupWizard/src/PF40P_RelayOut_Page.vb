@@ -46,7 +46,7 @@ Partial Public Class PF40P_RelayOut_Page
   Public Overrides Sub InitializePageParameters()
     ' Call this function for any combo box event handlers to set the combination
     ' textbox max/min values    
-    digout1ComboBox_SelectedIndexChanged(Me, Nothing)
+    relayout1ComboBox_SelectedIndexChanged(Me, Nothing)
     MyBase.InitializePageParameters()
   End Sub
   'set min and max values
@@ -72,7 +72,7 @@ Partial Public Class PF40P_RelayOut_Page
   End Sub
 
   'event handler for combo changes
-  Protected Sub digout1ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles relayout1ComboBox.SelectedIndexChanged
+  Protected Sub relayout1ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles relayout1ComboBox.SelectedIndexChanged
 
     Dim minVal As Int32
     Dim maxVal As Int32
