@@ -106,9 +106,9 @@ Public Class PF40P_OptoOut_Page
     ''' Also called directly with sender Me and e Nothing, so neither argument may be relied on.
     ''' </summary>
     Protected Sub optoout1ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optoout1ComboBox.SelectedIndexChanged
-        Dim digout1Min As Integer = 0
-        Dim digout1Max As Integer = 0
-        EnumValues(optoout1ComboBox.SelectedEnum, optooutlevel1Label.Text, digout1Min, digout1Max)
+        Dim optoout1Min As Integer = 0
+        Dim optoout1Max As Integer = 0
+        EnumValues(optoout1ComboBox.SelectedEnum, optooutlevel1Label.Text, optoout1Min, optoout1Max)
         ' An empty unit means the function has no level. Function 20 returns a space rather than
         ' an empty string, so its box stays enabled with range 0..1.
         If optooutlevel1Label.Text = "" Then
@@ -117,21 +117,21 @@ Public Class PF40P_OptoOut_Page
         Else
             optoout1levelTextBox.Enabled = True
             optoout1levelLabel.Enabled = True
-            SetMinMax(optoout1levelTextBox, digout1Max, digout1Min)
+            SetMinMax(optoout1levelTextBox, optoout1Max, optoout1Min)
         End If
     End Sub
 
     Private Sub optoout2ComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optoout2ComboBox.SelectedIndexChanged
-        Dim digout1Min As Integer = 0
-        Dim digout1Max As Integer = 0
-        EnumValues(optoout2ComboBox.SelectedEnum, optooutlevel2Label.Text, digout1Min, digout1Max)
+        Dim optoout2Min As Integer = 0
+        Dim optoout2Max As Integer = 0
+        EnumValues(optoout2ComboBox.SelectedEnum, optooutlevel2Label.Text, optoout2Min, optoout2Max)
         If optooutlevel2Label.Text = "" Then
             optoout2levelTextBox.Enabled = False
             optoout2levelLabel.Enabled = False
         Else
             optoout2levelTextBox.Enabled = True
             optoout2levelLabel.Enabled = True
-            SetMinMax(optoout2levelTextBox, digout1Max, digout1Min)
+            SetMinMax(optoout2levelTextBox, optoout2Max, optoout2Min)
         End If
     End Sub
 
