@@ -87,7 +87,7 @@ Public Class PF40PStartupWizard
       ' other case the base finish runs.
       If retValue = 0 And (Disable And 1) <> 0 Then
 
-         Dim listInstruction As DialogResult = MessageBox.Show(Me, My.Resources.Resources.CannotFinishWhileRunning, My.Resources.Resources.IsRunning, MessageBoxButtons.OK, MessageBoxIcon.Question)
+         MessageBox.Show(Me, My.Resources.Resources.CannotFinishWhileRunning, My.Resources.Resources.IsRunning, MessageBoxButtons.OK, MessageBoxIcon.Question)
 
       Else
          MyBase.OnFinish()
