@@ -76,33 +76,33 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
         End If
 
         ' This help info will serve as the parameters tool tips
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(RadioSelect_DisableDevice, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(RadioSelect_SingleDevice, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(RadioSelect_FirstDevice, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(StopType_SafeStop, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(StopType_SLS, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(SafetyFunctionsBox, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(SafetyOptionsBox, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Safety_StatusOnly, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Safety_DM, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Safety_ESM, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(SafetyModeDescLabel, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(SafetyModeLabel, "[" + Param_SafetyMode.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(RadioSelect_DisableDevice, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(RadioSelect_SingleDevice, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(RadioSelect_FirstDevice, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(StopType_SafeStop, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(StopType_SLS, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(SafetyFunctionsBox, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(SafetyOptionsBox, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Safety_StatusOnly, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Safety_DM, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Safety_ESM, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(SafetyModeDescLabel, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(SafetyModeLabel, "[" + Param_SafetyMode.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_SafetyMode).pi.strName + "]")
 
         ' These help parts serve as the module # parameters tool tips
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(RadioSelect_MiddleDevice, "[" + Param_CascadedConfig.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(RadioSelect_LastDevice, "[" + Param_CascadedConfig.ToString + " - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(RadioSelect_MiddleDevice, "[" + Param_CascadedConfig.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(RadioSelect_LastDevice, "[" + Param_CascadedConfig.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).pi.strName + "]")
 
         ' Add to the ParameterValueChangeEvent handler for the parameters used on this page
-        AddHandler CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
-        AddHandler CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, AddressOf ChangeEventCascadedConfig
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, AddressOf ChangeEventCascadedConfig
 
 
         ' Prepare the page to show current configuration settings.
-        CurrentSafetyMode = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        CurrentSafetyMode = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
         ' The stored cascaded value is one less than DeviceMode. For example, a stored 0 gives
         ' SingleDevice (1) and a stored 3 gives LastDevice (4).
-        CurrentDeviceMode = CType(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue + 1, DeviceMode)
+        CurrentDeviceMode = CType(Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue + 1, DeviceMode)
         ' The page is built from the cached values, not from control defaults. That way it opens
         ' on the drive's current configuration.
         SetupForSafetyMode(CurrentSafetyMode, CType(CurrentDeviceMode, Integer))
@@ -156,10 +156,10 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
 
 
         ' Write the Safety_Mode
-        In_CommThreshold = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        In_CommThreshold = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
         ' The handlers only change the cached values, and this is where they reach the drive. The
         ' safety mode is written before the cascaded configuration.
-        Result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(In_CommThreshold), Param_SafetyMode)
+        Result += Wizard.WriteInternalValueToParameter(CLng(In_CommThreshold), Param_SafetyMode)
         ' A failed safety mode write stops the cascaded configuration write, so the drive never
         ' receives a new configuration without its mode.
         If Result.HasMajorErrors Then
@@ -167,8 +167,8 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
         End If
 
         'Write the Cascaded Config
-        In_ErrorStopMode = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
-        Result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(In_ErrorStopMode), Param_CascadedConfig)
+        In_ErrorStopMode = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
+        Result += Wizard.WriteInternalValueToParameter(CLng(In_ErrorStopMode), Param_CascadedConfig)
         If Result.HasMajorErrors Then
             Return Result
         End If
@@ -207,11 +207,11 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
         ' each parameter on the page.  Pass paramNum = the parameter number and curEngValue = the numeric part of
         ' one of the controls associated with the parameter.  Note that this assumes the control value would
         ' map number-for-number with the engineering value.
-        tempAry = CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_SafetyMode, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).piEng.strEngValue)
+        tempAry = Wizard.GetPendingChangesForParameter(Param_SafetyMode, Wizard.GetCachedParameter(portNumber, Param_SafetyMode).piEng.strEngValue)
         ' The cached engineering values of parameters 21 and 20 are compared against the drive to
         ' list what is still unwritten.
         PendingChanges.AddRange(tempAry)
-        tempAry = CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_CascadedConfig, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).piEng.strEngValue)
+        tempAry = Wizard.GetPendingChangesForParameter(Param_CascadedConfig, Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).piEng.strEngValue)
         PendingChanges.AddRange(tempAry)
 
         Return PendingChanges
@@ -688,15 +688,15 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
 
 
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+            If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
                 ' The cached value is written only when it differs. This keeps Dirty false and
                 ' avoids a change event when the selection already matches.
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+                Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
                 Dirty = True
             End If
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode)
+            If Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode Then
+                Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode)
                 Dirty = True
             End If
 
@@ -718,13 +718,13 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
             SetSafetyLabel(CurrentSafetyMode)
 
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+            If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+                Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
                 Dirty = True
             End If
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
+            If Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
                 Dirty = True
             End If
 
@@ -747,13 +747,13 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
 
 
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+            If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+                Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
                 Dirty = True
             End If
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
+            If Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
                 Dirty = True
             End If
 
@@ -774,13 +774,13 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
             SetSafetyLabel(CurrentSafetyMode)
 
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+            If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+                Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
                 Dirty = True
             End If
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
+            If Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
                 Dirty = True
             End If
 
@@ -802,13 +802,13 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
             SetSafetyLabel(CurrentSafetyMode)
 
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+            If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+                Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
                 Dirty = True
             End If
             ' Do the parameter write
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
+            If Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue <> CurrentDeviceMode - 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).SetInternalValue(CurrentDeviceMode - 1)
                 Dirty = True
             End If
 
@@ -829,8 +829,8 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
         SetSafetyLabel(CurrentSafetyMode)
 
         ' Do the parameter write
-        If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
-            CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
+        If Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue <> CurrentSafetyMode Then
+            Wizard.GetCachedParameter(portNumber, Param_SafetyMode).SetInternalValue(CurrentSafetyMode)
             Dirty = True
         End If
 
