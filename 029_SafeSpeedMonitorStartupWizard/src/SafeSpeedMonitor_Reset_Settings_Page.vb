@@ -60,7 +60,7 @@ Public Class SafeSpeedMonitor_Reset_Settings_Page : Inherits WizardPage
 
         myAL.AddRange(MyBase.GetPendingChanges)
 
-        myAL.AddRange(DirectCast(Me.Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_ResetType, DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ResetType).piEng.strEngValue))
+        myAL.AddRange(Me.Wizard.GetPendingChangesForParameter(Param_ResetType, Wizard.GetCachedParameter(portNumber, Param_ResetType).piEng.strEngValue))
 
         Return myAL
     End Function
