@@ -43,7 +43,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         InitializeComponent()
 
         'Get Axis number from Parent
-        portNumber = CType(CType(parent, SafeSpeedMonitorStartupWizard), RADrvAPIForm).PortNumber
+        portNumber = CType(parent, SafeSpeedMonitorStartupWizard).PortNumber
 
         ' The voltage monitor holder has a plain ComboBox inside, not a parameter control, so only
         ' its ParameterID gets the port. Its value is written by the page's own handlers.
@@ -80,16 +80,16 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
             Dim Value As Integer
 
             'Add tooltips (set here due to localization issues)
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(FeedbackModeGroupBox, "[" & Param_FeedbackMode.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(EnableEncoder2, "[" & Param_FeedbackMode.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(FeedbackModeRadioButton_1, "[" & Param_FeedbackMode.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(FeedbackModeRadioButton_2, "[" & Param_FeedbackMode.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(FeedbackModeRadioButton_3, "[" & Param_FeedbackMode.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(FeedbackModeGroupBox, "[" & Param_FeedbackMode.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(EnableEncoder2, "[" & Param_FeedbackMode.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(FeedbackModeRadioButton_1, "[" & Param_FeedbackMode.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(FeedbackModeRadioButton_2, "[" & Param_FeedbackMode.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(FeedbackModeRadioButton_3, "[" & Param_FeedbackMode.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).pi.strName & "]")
 
             'Add parameter value change event handlers for managing updates while the page is loaded
-            AddHandler CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackMode
+            AddHandler Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackMode
             'Setup the page to reflect the current parameter values
-            Value = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
+            Value = Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
             ' Mode is applied before the voltage combos, and both before the base OnLoad. Either
             ' step may write 0 to an out-of-range cached value and set Dirty.
             SetupFeedbackMode(Value)
@@ -123,14 +123,14 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         If Result.HasMajorErrors Then Return Result
         ' The cached value goes through a String and back with CLng. For an integer value this
         ' leaves it unchanged.
-        Value1 = CStr(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue)
-        Result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(Value1), Param_FeedbackMode)
+        Value1 = CStr(Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue)
+        Result += Wizard.WriteInternalValueToParameter(CLng(Value1), Param_FeedbackMode)
         If Result.HasMajorErrors Then Return Result
-        Value2 = CStr(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue)
-        Result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(Value2), Param_1_FeedbackVoltageMonitoring)
+        Value2 = CStr(Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue)
+        Result += Wizard.WriteInternalValueToParameter(CLng(Value2), Param_1_FeedbackVoltageMonitoring)
         If Result.HasMajorErrors Then Return Result
-        Value3 = CStr(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue)
-        Result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(Value3), Param_2_FeedbackVoltageMonitoring)
+        Value3 = CStr(Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue)
+        Result += Wizard.WriteInternalValueToParameter(CLng(Value3), Param_2_FeedbackVoltageMonitoring)
         If Result.HasMajorErrors Then Return Result
 
         'Reset dirty state
@@ -140,7 +140,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         End If
 
         ' Read again after the write so the encoder 2 controls match what was written.
-        Value4 = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
+        Value4 = Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
 
         SetupFeedbackMode(Value4)
 
@@ -155,11 +155,11 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         Dim list As New ArrayList()
         list.AddRange(MyBase.GetPendingChanges)
 
-        list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_FeedbackMode, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).piEng.strEngValue))
-        list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_1_FeedbackVoltageMonitoring, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).piEng.strEngValue))
-        list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_2_FeedbackVoltageMonitoring, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).piEng.strEngValue))
-        If FeedbackPolarity2ParameterDescUnits.Enabled = False Then list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(FeedbackPolarity2ParameterDescUnits.ParameterID.Number, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, FeedbackPolarity2ParameterDescUnits.ParameterID.Number).piEng.strEngValue))
-        If FeedbackResolution2ParameterDescUnits.Enabled = False Then list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(FeedbackResolution2ParameterDescUnits.ParameterID.Number, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, FeedbackResolution2ParameterDescUnits.ParameterID.Number).piEng.strEngValue))
+        list.AddRange(Wizard.GetPendingChangesForParameter(Param_FeedbackMode, Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).piEng.strEngValue))
+        list.AddRange(Wizard.GetPendingChangesForParameter(Param_1_FeedbackVoltageMonitoring, Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).piEng.strEngValue))
+        list.AddRange(Wizard.GetPendingChangesForParameter(Param_2_FeedbackVoltageMonitoring, Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).piEng.strEngValue))
+        If FeedbackPolarity2ParameterDescUnits.Enabled = False Then list.AddRange(Wizard.GetPendingChangesForParameter(FeedbackPolarity2ParameterDescUnits.ParameterID.Number, Wizard.GetCachedParameter(portNumber, FeedbackPolarity2ParameterDescUnits.ParameterID.Number).piEng.strEngValue))
+        If FeedbackResolution2ParameterDescUnits.Enabled = False Then list.AddRange(Wizard.GetPendingChangesForParameter(FeedbackResolution2ParameterDescUnits.ParameterID.Number, Wizard.GetCachedParameter(portNumber, FeedbackResolution2ParameterDescUnits.ParameterID.Number).piEng.strEngValue))
 
         Return list
     End Function
@@ -178,7 +178,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
             FeedbackResolution2ParameterTextBox.OverrideParameterBounds = True
             FeedbackResolution2ParameterTextBox.UserEngMinValue = "1"
             'Same max value as feedback resolution
-            FeedbackResolution2ParameterTextBox.UserEngMaxValue = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, FeedbackResolutionParameterTextBox.ParameterNumber).piEng.strEngValue
+            FeedbackResolution2ParameterTextBox.UserEngMaxValue = Wizard.GetCachedParameter(portNumber, FeedbackResolutionParameterTextBox.ParameterNumber).piEng.strEngValue
 
             ' 0 is what the off branch writes. It is raised to the new minimum so a re-enabled
             ' encoder starts inside its bounds.
@@ -201,8 +201,8 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         If FeedbackModeRadioButton_1.Checked = True Then
             ' The compare keeps SetupFeedbackMode from marking the page dirty when it only checks
             ' the radio for the value already cached. An unchecked radio never writes.
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 1 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(1)
+            If Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(1)
                 Dirty = True
             End If
         End If
@@ -211,8 +211,8 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
     Private Sub FeedbackModeRadioButton_2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackModeRadioButton_2.CheckedChanged
         If Wizard Is Nothing Then Exit Sub
         If FeedbackModeRadioButton_2.Checked = True Then
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 2 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(2)
+            If Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 2 Then
+                Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(2)
                 Dirty = True
             End If
         End If
@@ -221,8 +221,8 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
     Private Sub FeedbackModeRadioButton_3_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackModeRadioButton_3.CheckedChanged
         If Wizard Is Nothing Then Exit Sub
         If FeedbackModeRadioButton_3.Checked = True Then
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 3 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(3)
+            If Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 3 Then
+                Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(3)
                 Dirty = True
             End If
         End If
@@ -231,14 +231,14 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
     Private Sub FeedbackUnits2ParameterComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackUnits2ParameterComboBox.SelectedIndexChanged
         ' The choice comes from the cached parameter, not from the combo's index. Internal value 0
         ' gives pulses/rev; any other value gives pulses/mm.
-        If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, FeedbackUnits2ParameterComboBox.ParameterNumber).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, FeedbackUnits2ParameterComboBox.ParameterNumber).InternalValue = 0 Then
             FeedbackResolution2ParameterDescUnits.Units = "pulses/rev"
         Else
             FeedbackResolution2ParameterDescUnits.Units = "pulses/mm"
         End If
     End Sub
     Private Sub FeedbackUnitsParameterComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FeedbackUnitsParameterComboBox.SelectedIndexChanged
-        If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, FeedbackUnitsParameterComboBox.ParameterNumber).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, FeedbackUnitsParameterComboBox.ParameterNumber).InternalValue = 0 Then
             FeedbackResolutionParameterDescUnits.Units = "pulses/rev"
         Else
             FeedbackResolutionParameterDescUnits.Units = "pulses/mm"
@@ -289,8 +289,8 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
                 FeedbackPolarity2ParameterDescUnits.Enabled = True
             Case Else
                 'Out of range values are set to zero
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(0)
                     Dirty = True
                 End If
                 EnableEncoder2.Checked = False
@@ -316,14 +316,14 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
             FeedbackModeRadioButton_3.Checked = False
 
             'Check if the value has changed
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 0 Then
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(0)
                 Dirty = True
             End If
             FeedbackPolarity2ParameterComboBox.SelectedEnum = 0
         Else
             Encoder2Panel.Visible = True
-            Select Case CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
+            Select Case Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
                 Case 1
                     FeedbackModeRadioButton_1.Checked = True
                 Case 2
@@ -331,7 +331,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
                 Case 3
                     FeedbackModeRadioButton_3.Checked = True
                 Case Else
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(1)
+                    Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).SetInternalValue(1)
                     FeedbackModeRadioButton_1.Checked = True
                     Dirty = True
             End Select
@@ -345,33 +345,33 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         ' gives 12.
         Select Case FeedbackVoltageMonComboBox.SelectedItem
             Case "0V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
                     Dirty = True
                 End If
             Case "5V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 5 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(5)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 5 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(5)
                     Dirty = True
                 End If
             Case "9V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 9 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(9)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 9 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(9)
                     Dirty = True
                 End If
             Case "12V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 12 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(12)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 12 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(12)
                     Dirty = True
                 End If
             Case "14V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 14 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(14)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 14 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(14)
                     Dirty = True
                 End If
             Case Else
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
                     Dirty = True
                 End If
         End Select
@@ -384,33 +384,33 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         If Wizard Is Nothing Then Exit Sub
         Select Case FeedbackVoltageMon2ComboBox.SelectedItem
             Case "0V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
                     Dirty = True
                 End If
             Case "5V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 5 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(5)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 5 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(5)
                     Dirty = True
                 End If
             Case "9V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 9 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(9)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 9 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(9)
                     Dirty = True
                 End If
             Case "12V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 12 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(12)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 12 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(12)
                     Dirty = True
                 End If
             Case "14V"
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 14 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(14)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 14 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(14)
                     Dirty = True
                 End If
             Case Else
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
                     Dirty = True
                 End If
         End Select
@@ -422,7 +422,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
     ''' </summary>
     Private Sub SetFeedbackVoltageMonitoring()
         'Get value from Param_1_FeedbackVoltageMonitoring
-        Select Case CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).piEng.strEngValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).piEng.strEngValue
             Case "0"
                 FeedbackVoltageMonComboBox.SelectedItem = "0V"
             Case "5"
@@ -435,12 +435,12 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
                 FeedbackVoltageMonComboBox.SelectedItem = "14V"
             Case Else
                 FeedbackVoltageMonComboBox.SelectedItem = "0V"
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).SetInternalValue(0)
                 Dirty = True
         End Select
 
         'Same for param2
-        Select Case CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).piEng.strEngValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).piEng.strEngValue
             Case "0"
                 FeedbackVoltageMon2ComboBox.SelectedItem = "0V"
             Case "5"
@@ -453,7 +453,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
                 FeedbackVoltageMon2ComboBox.SelectedItem = "14V"
             Case Else
                 FeedbackVoltageMon2ComboBox.SelectedItem = "0V"
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).SetInternalValue(0)
                 Dirty = True
         End Select
 
