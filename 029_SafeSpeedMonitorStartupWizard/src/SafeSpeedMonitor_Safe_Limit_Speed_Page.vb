@@ -108,20 +108,20 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
             BlueLinePenWithArrow.CustomStartCap = New Drawing2D.AdjustableArrowCap(BlueLinePenWithArrow.Width * 2, BlueLinePenWithArrow.Width * 2)
 
             ' The tooltip reads "[73 - name]", using the cached name of parameter 73.
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseGroupBox, "[" & Param_PulseSLS.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOn, "[" & Param_PulseSLS.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOff, "[" & Param_PulseSLS.ToString & " - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(PulseGroupBox, "[" & Param_PulseSLS.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(PulseTestOn, "[" & Param_PulseSLS.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(PulseTestOff, "[" & Param_PulseSLS.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseSLS).pi.strName & "]")
 
             ' These handlers rerun the setup whenever the safety mode or feedback units change in
             ' the cached parameters.
-            AddHandler CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
-            AddHandler CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
+            AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
+            AddHandler Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
 
             Dim nFeedbackUnitsValue As Integer = 0
             Dim nSafetyModeValue As Integer = 0
 
-            nSafetyModeValue = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
-            nFeedbackUnitsValue = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
+            nSafetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+            nFeedbackUnitsValue = Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
 
             ' Safety mode is set up first because it rebuilds the input list and the graph. Pulse
             ' test setup follows, and its Case Else can mark the page dirty.
@@ -172,8 +172,8 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' Parameter 73 has no bound control; the radio buttons only change the cached value. Its
         ' cached internal value is written here, and only after the base write finished without
         ' major errors.
-        Dim pulseString As String = CStr(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).InternalValue)
-        result += CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(pulseString), Param_PulseSLS)
+        Dim pulseString As String = CStr(Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue)
+        result += Wizard.WriteInternalValueToParameter(CLng(pulseString), Param_PulseSLS)
 
         'Abort now if we got major errors
         If result.HasMajorErrors Then
@@ -188,8 +188,8 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Dim nFeedbackUnitsValue As Integer = 0
         ' After the write, the page is set up again from the cached safety mode and feedback
         ' units. This also restores the enabled state that the code above overrode.
-        nSafetyModeValue = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
-        nFeedbackUnitsValue = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
+        nSafetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        nFeedbackUnitsValue = Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
         SetupForSafetyModeValue(nSafetyModeValue)
         SetupFeedbackUnits(nFeedbackUnitsValue)
 
@@ -207,24 +207,24 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' A disabled field reports a pending value of 0, the value SetupForSafetyModeValue gives
         ' it in those modes.
         If Not (Me.LimitSpeedMonDelayParameterTextBox.Enabled) Then
-            list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber, CStr(0)))
         End If
 
         If Not (Me.SafeSpeedLimitParameterTextBox.Enabled) Then
-            list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Me.SafeSpeedLimitParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SafeSpeedLimitParameterTextBox.ParameterNumber, CStr(0)))
         End If
 
         If Not (Me.SpeedHysteresisParameterTextBox.Enabled) Then
-            list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Me.SpeedHysteresisParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SpeedHysteresisParameterTextBox.ParameterNumber, CStr(0)))
         End If
 
         If Not (Me.LimitSpeedInputParameterComboBox.Enabled) Then
-            list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Me.LimitSpeedInputParameterComboBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedInputParameterComboBox.ParameterNumber, CStr(0)))
         End If
 
         ' The pulse test parameter is always listed, using its current engineering string, whether
         ' or not it changed.
-        list.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_PulseSLS, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).piEng.strEngValue))
+        list.AddRange(Wizard.GetPendingChangesForParameter(Param_PulseSLS, Wizard.GetCachedParameter(portNumber, Param_PulseSLS).piEng.strEngValue))
         Return list
 
     End Function
@@ -262,10 +262,10 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' only when its cached value is nonzero.
         If SafetyModeValue = 1 Or SafetyModeValue = 2 Or SafetyModeValue = 8 Then
             PageTabs.SelectTab(DisabledTabControl)
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedMonDelayParameterTextBox.Text = CStr(0)
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.SafeSpeedLimitParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SafeSpeedLimitParameterTextBox.Text = CStr(0)
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.LimitSpeedInputParameterComboBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedInputParameterComboBox.SelectedEnum = 0
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SpeedHysteresisParameterTextBox.Text = CStr(0)
+            If Wizard.GetCachedParameter(portNumber, Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedMonDelayParameterTextBox.Text = CStr(0)
+            If Wizard.GetCachedParameter(portNumber, Me.SafeSpeedLimitParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SafeSpeedLimitParameterTextBox.Text = CStr(0)
+            If Wizard.GetCachedParameter(portNumber, Me.LimitSpeedInputParameterComboBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedInputParameterComboBox.SelectedEnum = 0
+            If Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SpeedHysteresisParameterTextBox.Text = CStr(0)
         Else
             PageTabs.SelectTab(EnabledTabControl)
             ' Modes 7 and 10 replace this value with STATUS_ONLY just below.
@@ -280,7 +280,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
                 Me.SpeedHysteresisParameterTextBox.Enabled = True
                 Me.SpeedHysteresisParameterDescUnits.Enabled = True
 
-                If (CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue < 10 * CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).pi.nMultiplier) Then Me.SpeedHysteresisParameterTextBox.Text = "10"
+                If (Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue < 10 * Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).pi.nMultiplier) Then Me.SpeedHysteresisParameterTextBox.Text = "10"
                 oStatusCatagory = StatusCatagory.STATUS_ONLY
             ElseIf Not SafetyModeValue = 0 Then
                 Me.SpeedHysteresisParameterTextBox.Text = CStr(0)
@@ -323,8 +323,8 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         safelimitspeedCustomGraph.ClearGraph() 'This will clear out the old graph
 
         'Setup base line values
-        nSafeSpeedLimitValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SafeSpeedLimitParameterTextBox.ParameterNumber).piEng.strEngValue)
-        nSafeLimitedSpeedMonitoringDelayValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, LimitSpeedMonDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+        nSafeSpeedLimitValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, SafeSpeedLimitParameterTextBox.ParameterNumber).piEng.strEngValue)
+        nSafeLimitedSpeedMonitoringDelayValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, LimitSpeedMonDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
         'Setup X and Y Axis range
         safelimitspeedCustomGraph.XAxisRangeZeroTo = (nSafeLimitedSpeedRequest + nSafeLimitedSpeedMonitoringDelayValue) * 1.5
@@ -402,7 +402,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
 
         ElseIf oStatusCatagory = StatusCatagory.STATUS_ONLY Then
             safelimitspeedCustomGraph.ShowGraph = True
-            nSafeLimitedSpeedHysterisisValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SpeedHysteresisParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeLimitedSpeedHysterisisValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, SpeedHysteresisParameterTextBox.ParameterNumber).piEng.strEngValue)
             ' In STATUS_ONLY the monitoring range ends a third of the X range after the delay, not
             ' at the right edge. The output-off arrow sits a little earlier, at X range / 3.5.
             safelimitspeedCustomGraph.AddVerticalLine("EndSafeLimitedSpeedMonitoring", nSafeLimitedSpeedRequest + nSafeLimitedSpeedMonitoringDelayValue + (safelimitspeedCustomGraph.XAxisRangeZeroTo / 3), "", Pens.Black)
@@ -425,7 +425,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
     ''' </summary>
     Private Sub SpeedHysteresisParameterTextBox_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles SpeedHysteresisParameterTextBox.Validated
         If oStatusCatagory = StatusCatagory.STATUS_ONLY Then
-            nSafeLimitedSpeedHysterisisValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SpeedHysteresisParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeLimitedSpeedHysterisisValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, SpeedHysteresisParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             'Add Horizontal Line for Hysterisis
             safelimitspeedCustomGraph.ChangeHorizontalLineLocation("Hysterisis", nSafeSpeedLimitValue * (1 - (nSafeLimitedSpeedHysterisisValue / 100)), nSafeLimitedSpeedRequest + nSafeLimitedSpeedMonitoringDelayValue, Double.NaN)
@@ -436,7 +436,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Dim bRefresh As Boolean = False
 
         'Setup X and Y Axis range
-        nSafeSpeedLimitValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SafeSpeedLimitParameterTextBox.ParameterNumber).piEng.strEngValue)
+        nSafeSpeedLimitValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, SafeSpeedLimitParameterTextBox.ParameterNumber).piEng.strEngValue)
         ' The axis is rewritten, and the graph fully refreshed, only when 3 * limit differs
         ' exactly from the current range.
         If Not safelimitspeedCustomGraph.YAxisRangeZeroTo = 3 * nSafeSpeedLimitValue Then
@@ -510,7 +510,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         Dim bRefresh As Boolean = False
 
         'Setup values across page
-        nSafeLimitedSpeedMonitoringDelayValue = Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, LimitSpeedMonDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+        nSafeLimitedSpeedMonitoringDelayValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, LimitSpeedMonDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
         'Setup X and Y Axis range
         If Not safelimitspeedCustomGraph.XAxisRangeZeroTo = (nSafeLimitedSpeedRequest + nSafeLimitedSpeedMonitoringDelayValue) * 1.5 Then
@@ -574,8 +574,8 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' cache.
         If Not Wizard Is Nothing Then
             If PulseTestOn.Checked Then
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 0 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(0)
                     'Mark the page as dirty for hitting Apply
                     Dirty = True
                 End If
@@ -586,8 +586,8 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
     Private Sub PulseTestOff_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles PulseTestOff.CheckedChanged
         If Not Wizard Is Nothing Then
             If PulseTestOff.Checked Then
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 1 Then
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(1)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 1 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(1)
                     'Mark the page as dirty for hitting Apply
                     Dirty = True
                 End If
@@ -601,7 +601,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
     ''' value that already matches.
     ''' </summary>
     Private Sub SetupPulseTest()
-        Select Case CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue
 
             Case 0
                 PulseTestOn.Checked = True
@@ -613,9 +613,9 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
             ' the next apply writes 0.
             Case Else
                 'Default the parameter on this page to 0 (On Enable...)
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue <> 0 Then
                     Dirty = True
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(0)
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSLS).SetInternalValue(0)
                 End If
                 PulseTestOn.Checked = True
 
