@@ -32,8 +32,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
     End Sub
 
     ''' <summary>
-    ''' The parent must be an RADrvAPIForm, or CType throws. The port number it supplies selects the
-    ''' cached parameters that every call on this page uses.
+    ''' The port number the parent supplies selects the cached parameters that every call on this
+    ''' page uses.
     ''' </summary>
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
         MyBase.new()
@@ -41,7 +41,7 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        Me.portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        Me.portNumber = parent.PortNumber
     End Sub
 
 #End Region
@@ -60,35 +60,35 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         End If
 
         'Control ToolTips
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LockMonitoringCheckBox, _
-                                        "[" & Param_LockMonitoringEnabled.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LockMonitorInputLabel, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LockMonitoringCheckBox, _
+                                        "[" & Param_LockMonitoringEnabled.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LockMonitorInputLabel, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_1, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_2, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_3, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_4, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_5, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_6, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(LMRadioButton_7, _
-                                        "[" & Param_LockMonitorInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_1, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_2, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_3, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_4, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_5, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_6, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(LMRadioButton_7, _
+                                        "[" & Param_LockMonitorInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).pi.strName & "]")
 
         'Handle value change events
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
         ' These handlers rerun SetupLockMonitor whenever safety mode or cascade config changes
         ' elsewhere in the wizard, so the allowed choices on this page stay current.
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, AddressOf ChangeEventCascadedConfig
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, AddressOf ChangeEventCascadedConfig
 
         'Set up form elements
-        localSafetyModeValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
-        localCascadedConfigValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
+        localSafetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        localCascadedConfigValue = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
         ' Controls are set from the cached parameter values after both handlers are attached.
         ' Dirty can already become true here if the cached values break the safety-mode or cascade
         ' rules.
@@ -127,15 +127,15 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
 
         '''''''''''''''''''''''''''''''''''''
         'Write Params
-        temp = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue, String)
+        temp = CType(Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue, String)
         ' The input is written before the enable flag. If this write reports a major error, the
         ' enable flag is not written at all. CLng throws if the cached value's text is not
         ' numeric.
-        ret += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(temp), Param_LockMonitorInput)
+        ret += Wizard.WriteInternalValueToParameter(CLng(temp), Param_LockMonitorInput)
         If ret.HasMajorErrors Then Return ret
 
-        temp = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue, String)
-        ret += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(temp), Param_LockMonitoringEnabled)
+        temp = CType(Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue, String)
+        ret += Wizard.WriteInternalValueToParameter(CLng(temp), Param_LockMonitoringEnabled)
         If ret.HasMajorErrors Then Return ret
 
         ' Dirty is cleared only when neither write reported any error. Minor errors keep the page
@@ -157,8 +157,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
 
         ' Pending changes list base entries first, then the input, then the enable flag. Each
         ' entry uses the parameter's engineering value text.
-        pendingList.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_LockMonitorInput, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).piEng.strEngValue))
-        pendingList.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_LockMonitoringEnabled, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).piEng.strEngValue))
+        pendingList.AddRange(Wizard.GetPendingChangesForParameter(Param_LockMonitorInput, Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).piEng.strEngValue))
+        pendingList.AddRange(Wizard.GetPendingChangesForParameter(Param_LockMonitoringEnabled, Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).piEng.strEngValue))
 
         Return pendingList
     End Function
@@ -175,7 +175,7 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         Dim localCascadedConfigValue As Integer
 
         'Get current CascadedConfig value from Param object
-        localCascadedConfigValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
+        localCascadedConfigValue = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
         'Call common routine
         SetupLockMonitor(e.InternalValue, localCascadedConfigValue)
     End Sub
@@ -187,7 +187,7 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         Dim localSafetyModeValue As Integer
 
         'Get current SafetyMode value from Param object
-        localSafetyModeValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        localSafetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
         'Call common routine
         SetupLockMonitor(localSafetyModeValue, e.InternalValue)
     End Sub
@@ -208,10 +208,10 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
             '
             'Check if we need to update parameter Lock Monitoring Enabled 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 0 Then
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 0 Then
                 ' SetInternalValue changes only the cached value. ApplyChanges sends it to the
                 ' device later.
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(0)
                 Dirty = True
             End If
             LockMonitoringCheckBox.Enabled = False
@@ -221,16 +221,16 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         End If
 
         'Get current LockMonitoringEnabled value from Param object
-        If (CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue = 0) Then
+        If (Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue = 0) Then
             'If Lock Monitoring Enabled = 0 disable all fields allow
             '   user to check box.
             '
             'First, check if we need to update parameter Lock Monitor Input 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
                 ' The input is held at 0 whenever monitoring is off, so a disabled feature never
                 ' keeps a stale input.
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
                 Dirty = True
             End If
 
@@ -257,8 +257,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
                 '   before disabling rotory button 1
                 '   (this should only occure if a change (or beta) is pooled into the hardware) and
                 '   safety mode selection that requires it (6,1)
-                If (CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue = 0) Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
+                If (Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue = 0) Then
+                    Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
                     Dirty = True
                 End If
                 ' In a nonzero safety mode, button 1 stays disabled while monitoring is on.
@@ -276,7 +276,7 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
             'Get current LockMonitorInput value from Param object and
             '   set corrosponding radio button.
             '
-            Select Case CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue
+            Select Case Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue
                 Case 0 'Select Radio Button 1
                     LMRadioButton_1.Checked = True
                 Case 1 'Select Radio Button 2
@@ -297,15 +297,15 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
                 Case Else 'Unknown (Should never occure!!!)
                     If LMRadioButton_1.Enabled = True Then
                         'Select Radio Button 1
-                        If (CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0) Then
-                            CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
+                        If (Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0) Then
+                            Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
                             Dirty = True
                         End If
                         LMRadioButton_1.Checked = True
                     Else
                         'Select Radio Button 2
-                        If (CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 1) Then
-                            CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
+                        If (Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 1) Then
+                            Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
                             Dirty = True
                         End If
                         LMRadioButton_2.Checked = True
@@ -335,20 +335,20 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
             '
             'First, check if we need to update parameter LockMonitoringEnabled 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(1)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(1)
                 Dirty = True
             End If
 
             ' Leaving safety mode 0 makes input 0 invalid. A stored 0 is moved to input 1 (button
             ' 2). A stored value that is already nonzero is left alone.
-            If (CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue > 0) Then
+            If (Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue > 0) Then
                 'If any safety mode is selected except 0, disable the selection
                 '   of the first input input check box
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue = 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue = 0 Then
                     'Check if we need to update parameter LockMonitorInput 
                     '(this should only occur if a change (or beta) is pooled into the hardware): 
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
+                    Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
                     Dirty = True
                     ' Checking button 2 fires its handler, which finds the value already 1. Button
                     ' 1 is disabled only after the selection has moved off it.
@@ -365,15 +365,15 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
 
             'Check if we need to update parameter LockMonitoringEnabled 
             '(this should only occur if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).SetInternalValue(0)
                 Dirty = True
             End If
 
             'Check if we need to update parameter LockMonitorInput 
             '(this should only occur if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
                 Dirty = True
                 LMRadioButton_1.Checked = True
                 LMRadioButton_1.Enabled = False
@@ -398,8 +398,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_1.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(0)
                 Dirty = True
             End If
         End If
@@ -412,8 +412,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_2.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(1)
                 Dirty = True
             End If
         End If
@@ -426,8 +426,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_3.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 2 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(2)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 2 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(2)
                 Dirty = True
             End If
         End If
@@ -440,8 +440,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_4.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 3 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(3)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 3 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(3)
                 Dirty = True
             End If
         End If
@@ -454,8 +454,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_5.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 4 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(4)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 4 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(4)
                 Dirty = True
             End If
         End If
@@ -468,8 +468,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_6.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 5 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(5)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 5 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(5)
                 Dirty = True
             End If
         End If
@@ -482,8 +482,8 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
         If LMRadioButton_7.Checked = True Then
             'Check if we need to update parameter LockMonitorInput 
             '   (this should only occure if a change (or beta) is pooled into the hardware): 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 6 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(6)
+            If Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue <> 6 Then
+                Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).SetInternalValue(6)
                 Dirty = True
             End If
         End If
