@@ -9,7 +9,7 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         ' skipped.
         If DesignMode Then MyBase.OnLoad(e) : Exit Sub
 
-        With CType(Wizard, SylaTec.RADrvAPIForm)
+        With Wizard
             'Give the radio buttons a tool tip with the parameter name and number.
             .WizardToolTip.SetToolTip(ESMRadioButton_1, "[" & Param_ESM.ToString & " - " & .GetCachedParameter(portNumber, Param_ESM).pi.strName & "]")
             ' All seven buttons select values of the same parameter, so they share one tool tip
@@ -46,10 +46,10 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
 
         'Write changes to drive
 
-        ESMValue = CType(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue, String)
+        ESMValue = CType(Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue, String)
         ' The cached ESM value is written even if it was not changed on this page. The results are
         ' added into the running total.
-        WriteResultTotal = WriteResultTotal + CType(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(ESMValue), Param_ESM)
+        WriteResultTotal = WriteResultTotal + Wizard.WriteInternalValueToParameter(CLng(ESMValue), Param_ESM)
         If WriteResultTotal.HasMajorErrors Then Return WriteResultTotal
 
 
@@ -66,7 +66,7 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         ' (this will look in the "ParameterList" arraylist property of this WizardPage)
         arr.AddRange(MyBase.GetPendingChanges())
         ' The pending ESM entry shows the engineering value text, not the internal number.
-        arr.AddRange(CType(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_ESM, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).piEng.strEngValue))
+        arr.AddRange(Wizard.GetPendingChangesForParameter(Param_ESM, Wizard.GetCachedParameter(portNumber, Param_ESM).piEng.strEngValue))
 
         Return arr
 
@@ -96,9 +96,9 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         ElseIf SafetyModeValue = 5 Or SafetyModeValue = 6 Then
             'cForcedSLS,
             ' cSTO_with_SLS = 6, cSTO_with_SSM=7
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue = 0 Then
+            If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue = 0 Then
                 'must do STOID before other option
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1)
+                Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1)
                 ' Corrections made here mark the page dirty just as a user's choice does, even
                 ' though no radio button was clicked.
                 Dirty = True
@@ -114,9 +114,9 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
             ESMRadioButton_7.Enabled = True
         Else
             'all other modes before cForcedSLS, cToggleSS2SOS = 4
-            If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then
+            If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then
                 'must do STOID before other option
-                CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0)
                 ' Any mode other than 0, 5 or 6 permits only ESM value 0.
                 Dirty = True
             End If
@@ -131,7 +131,7 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         End If
 
         'Now update the esm page
-        Select Case CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue
             ' Setting Checked raises the CheckedChanged handler. The cached value already matches,
             ' so the handler neither writes it again nor marks the page dirty.
             Case 0 : ESMRadioButton_1.Checked = True
@@ -146,18 +146,18 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
             ' enabled, otherwise to 1.
             Case Else
                 If ESMRadioButton_1.Enabled = True Then
-                    If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then
+                    If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then
                         'set to 0 (cPowerOffSTOID) if it isn't already
-                        CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0)
+                        Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0)
                         Dirty = True
                     End If
                     ESMRadioButton_1.Checked = True
                 Else
                     ' Button 1 is disabled only in modes 5 and 6, so 1 is the lowest value allowed
                     ' here.
-                    If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 1 Then
+                    If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 1 Then
                         'set to 1 in case enabled from a teach after a previously disabled attempt (and page was re-visited, so PropertyManagerObject>0)
-                        CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1)
+                        Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1)
                         Dirty = True
                     End If
                     ESMRadioButton_2.Checked = True
@@ -175,8 +175,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_1.Checked Then
                 'cPowerOffSTOID = 0
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 0 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(0) : Dirty = True
             End If
         End If
     End Sub
@@ -184,8 +184,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_2.Checked Then
                 'cSafeTorqueOFF = 1
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 1 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 1 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(1) : Dirty = True
             End If
         End If
     End Sub
@@ -193,8 +193,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_3.Checked Then
                 'cSS2_with_Delay = 2
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 2 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(2) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 2 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(2) : Dirty = True
             End If
         End If
     End Sub
@@ -202,8 +202,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_4.Checked Then
                 'cSS2_then_STO = 3
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 3 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(3) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 3 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(3) : Dirty = True
             End If
         End If
     End Sub
@@ -211,8 +211,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_5.Checked Then
                 'cToggleSS2SOS = 4
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 4 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(4) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 4 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(4) : Dirty = True
             End If
         End If
     End Sub
@@ -220,8 +220,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_6.Checked Then
                 'cSTO_with_SLS = 5
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 5 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(5) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 5 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(5) : Dirty = True
             End If
         End If
     End Sub
@@ -229,8 +229,8 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
         If Not Wizard Is Nothing Then
             If ESMRadioButton_7.Checked Then
                 'cSTO_with_SSM = 6
-                If CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).InternalValue <> 6 Then _
-                    CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_ESM).SetInternalValue(6) : Dirty = True
+                If Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue <> 6 Then _
+                    Wizard.GetCachedParameter(portNumber, Param_ESM).SetInternalValue(6) : Dirty = True
             End If
         End If
     End Sub
