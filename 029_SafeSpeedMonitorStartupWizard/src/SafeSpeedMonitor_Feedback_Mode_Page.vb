@@ -111,26 +111,17 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         FeedbackPolarity2ParameterDescUnits.Enabled = True
         FeedbackResolution2ParameterDescUnits.Enabled = True
 
-        Dim Value1 As String
-        Dim Value2 As String
-        Dim Value3 As String
-        Dim Value4 As Integer
         Dim Result As WriteResult
 
         'Call base to apply changes
         Result = MyBase.ApplyChanges()
 
         If Result.HasMajorErrors Then Return Result
-        ' The cached value goes through a String and back with CLng. For an integer value this
-        ' leaves it unchanged.
-        Value1 = CStr(Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue)
-        Result += Wizard.WriteInternalValueToParameter(CLng(Value1), Param_FeedbackMode)
+        Result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue, Param_FeedbackMode)
         If Result.HasMajorErrors Then Return Result
-        Value2 = CStr(Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue)
-        Result += Wizard.WriteInternalValueToParameter(CLng(Value2), Param_1_FeedbackVoltageMonitoring)
+        Result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_1_FeedbackVoltageMonitoring).InternalValue, Param_1_FeedbackVoltageMonitoring)
         If Result.HasMajorErrors Then Return Result
-        Value3 = CStr(Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue)
-        Result += Wizard.WriteInternalValueToParameter(CLng(Value3), Param_2_FeedbackVoltageMonitoring)
+        Result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_2_FeedbackVoltageMonitoring).InternalValue, Param_2_FeedbackVoltageMonitoring)
         If Result.HasMajorErrors Then Return Result
 
         'Reset dirty state
@@ -140,9 +131,7 @@ Public Class SafeSpeedMonitor_Feedback_Mode_Page
         End If
 
         ' Read again after the write so the encoder 2 controls match what was written.
-        Value4 = Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue
-
-        SetupFeedbackMode(Value4)
+        SetupFeedbackMode(Wizard.GetCachedParameter(portNumber, Param_FeedbackMode).InternalValue)
 
         Return Result
 
