@@ -33,7 +33,6 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
 
     End Sub
     Public Overrides Function ApplyChanges() As SylaTec.WriteResult
-        Dim ESMValue As String
         Dim WriteResultTotal As WriteResult
         Dim bDuplexMessage As Boolean = False
 
@@ -46,10 +45,9 @@ Public Class SafeSpeedMonitor_Enabling_Switch_Input_Page
 
         'Write changes to drive
 
-        ESMValue = CType(Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue, String)
         ' The cached ESM value is written even if it was not changed on this page. The results are
         ' added into the running total.
-        WriteResultTotal = WriteResultTotal + Wizard.WriteInternalValueToParameter(CLng(ESMValue), Param_ESM)
+        WriteResultTotal = WriteResultTotal + Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_ESM).InternalValue, Param_ESM)
         If WriteResultTotal.HasMajorErrors Then Return WriteResultTotal
 
 

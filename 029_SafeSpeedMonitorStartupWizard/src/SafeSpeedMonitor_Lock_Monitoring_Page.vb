@@ -106,7 +106,6 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
     '   have been made by the user in this page.
     Public Overrides Function ApplyChanges() As SylaTec.WriteResult
         Dim ret As SylaTec.WriteResult
-        Dim temp As String
         Dim restartNeeded As Boolean = False
 
         ''''''''''''''''''''''''''''''''''''
@@ -127,15 +126,12 @@ Public Class SafeSpeedMonitor_Lock_Monitoring_Page : Inherits SylaTec.WizardPage
 
         '''''''''''''''''''''''''''''''''''''
         'Write Params
-        temp = CType(Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue, String)
         ' The input is written before the enable flag. If this write reports a major error, the
-        ' enable flag is not written at all. CLng throws if the cached value's text is not
-        ' numeric.
-        ret += Wizard.WriteInternalValueToParameter(CLng(temp), Param_LockMonitorInput)
+        ' enable flag is not written at all.
+        ret += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_LockMonitorInput).InternalValue, Param_LockMonitorInput)
         If ret.HasMajorErrors Then Return ret
 
-        temp = CType(Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue, String)
-        ret += Wizard.WriteInternalValueToParameter(CLng(temp), Param_LockMonitoringEnabled)
+        ret += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_LockMonitoringEnabled).InternalValue, Param_LockMonitoringEnabled)
         If ret.HasMajorErrors Then Return ret
 
         ' Dirty is cleared only when neither write reported any error. Minor errors keep the page

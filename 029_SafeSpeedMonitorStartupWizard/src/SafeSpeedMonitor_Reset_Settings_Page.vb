@@ -45,9 +45,7 @@ Public Class SafeSpeedMonitor_Reset_Settings_Page : Inherits WizardPage
         Dim wrt As WriteResult = MyBase.ApplyChanges()
         If wrt.HasMajorErrors Then Return wrt
 
-        Dim ResetTypeValue As String = CStr(Wizard.GetCachedParameter(portNumber, Param_ResetType).InternalValue)
-
-        wrt += Wizard.WriteInternalValueToParameter(CLng(ResetTypeValue), Param_ResetType)
+        wrt += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_ResetType).InternalValue, Param_ResetType)
         If wrt.HasMajorErrors Then Return wrt
 
         ' Any error, even a minor one, leaves the page dirty, so the write is tried again.

@@ -172,8 +172,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' Parameter 73 has no bound control; the radio buttons only change the cached value. Its
         ' cached internal value is written here, and only after the base write finished without
         ' major errors.
-        Dim pulseString As String = CStr(Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue)
-        result += Wizard.WriteInternalValueToParameter(CLng(pulseString), Param_PulseSLS)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_PulseSLS).InternalValue, Param_PulseSLS)
 
         'Abort now if we got major errors
         If result.HasMajorErrors Then

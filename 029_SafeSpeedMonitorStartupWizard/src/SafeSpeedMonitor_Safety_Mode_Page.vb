@@ -126,8 +126,6 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
     '1 OUTPUT:      WriteResult object
     '*******************************************************************************************************************
     Public Overrides Function ApplyChanges() As SylaTec.WriteResult
-        Dim In_CommThreshold As String
-        Dim In_ErrorStopMode As String
         ' This variable will hold the resulting status from the writes performed
         Dim Result As SylaTec.WriteResult
 
@@ -156,10 +154,9 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
 
 
         ' Write the Safety_Mode
-        In_CommThreshold = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
         ' The handlers only change the cached values, and this is where they reach the drive. The
         ' safety mode is written before the cascaded configuration.
-        Result += Wizard.WriteInternalValueToParameter(CLng(In_CommThreshold), Param_SafetyMode)
+        Result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue, Param_SafetyMode)
         ' A failed safety mode write stops the cascaded configuration write, so the drive never
         ' receives a new configuration without its mode.
         If Result.HasMajorErrors Then
@@ -167,8 +164,7 @@ Public Class SafeSpeedMonitor_Safety_Mode_Page
         End If
 
         'Write the Cascaded Config
-        In_ErrorStopMode = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
-        Result += Wizard.WriteInternalValueToParameter(CLng(In_ErrorStopMode), Param_CascadedConfig)
+        Result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue, Param_CascadedConfig)
         If Result.HasMajorErrors Then
             Return Result
         End If
