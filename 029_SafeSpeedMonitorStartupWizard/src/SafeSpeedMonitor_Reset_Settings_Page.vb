@@ -110,12 +110,12 @@ Public Class SafeSpeedMonitor_Reset_Settings_Page : Inherits WizardPage
         Else
             PageTabs.SelectTab(EnabledTabControl)
 
-            Select Case CStr(Wizard.GetCachedParameter(portNumber, Param_ResetType).InternalValue)
-                Case CStr(0)
+            Select Case Wizard.GetCachedParameter(portNumber, Param_ResetType).InternalValue
+                Case 0
                     ResetTypeRadioButton_Automatic.Checked = True
-                Case CStr(1)
+                Case 1
                     ResetTypeRadioButton_Manual.Checked = True
-                Case CStr(2)
+                Case 2
                     ResetTypeRadioButton_ManualMonitored.Checked = True
                 ' Any value outside 0 to 2 shows Automatic. If Automatic was not already checked,
                 ' its handler then writes 0 to the cache and marks the page dirty.

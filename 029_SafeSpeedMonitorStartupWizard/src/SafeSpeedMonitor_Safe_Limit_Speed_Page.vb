@@ -206,19 +206,19 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' A disabled field reports a pending value of 0, the value SetupForSafetyModeValue gives
         ' it in those modes.
         If Not (Me.LimitSpeedMonDelayParameterTextBox.Enabled) Then
-            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber, "0"))
         End If
 
         If Not (Me.SafeSpeedLimitParameterTextBox.Enabled) Then
-            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SafeSpeedLimitParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SafeSpeedLimitParameterTextBox.ParameterNumber, "0"))
         End If
 
         If Not (Me.SpeedHysteresisParameterTextBox.Enabled) Then
-            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SpeedHysteresisParameterTextBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.SpeedHysteresisParameterTextBox.ParameterNumber, "0"))
         End If
 
         If Not (Me.LimitSpeedInputParameterComboBox.Enabled) Then
-            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedInputParameterComboBox.ParameterNumber, CStr(0)))
+            list.AddRange(Wizard.GetPendingChangesForParameter(Me.LimitSpeedInputParameterComboBox.ParameterNumber, "0"))
         End If
 
         ' The pulse test parameter is always listed, using its current engineering string, whether
@@ -261,10 +261,10 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
         ' only when its cached value is nonzero.
         If SafetyModeValue = 1 Or SafetyModeValue = 2 Or SafetyModeValue = 8 Then
             PageTabs.SelectTab(DisabledTabControl)
-            If Wizard.GetCachedParameter(portNumber, Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedMonDelayParameterTextBox.Text = CStr(0)
-            If Wizard.GetCachedParameter(portNumber, Me.SafeSpeedLimitParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SafeSpeedLimitParameterTextBox.Text = CStr(0)
+            If Wizard.GetCachedParameter(portNumber, Me.LimitSpeedMonDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedMonDelayParameterTextBox.Text = "0"
+            If Wizard.GetCachedParameter(portNumber, Me.SafeSpeedLimitParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SafeSpeedLimitParameterTextBox.Text = "0"
             If Wizard.GetCachedParameter(portNumber, Me.LimitSpeedInputParameterComboBox.ParameterNumber).InternalValue <> 0 Then Me.LimitSpeedInputParameterComboBox.SelectedEnum = 0
-            If Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SpeedHysteresisParameterTextBox.Text = CStr(0)
+            If Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue <> 0 Then Me.SpeedHysteresisParameterTextBox.Text = "0"
         Else
             PageTabs.SelectTab(EnabledTabControl)
             ' Modes 7 and 10 replace this value with STATUS_ONLY just below.
@@ -282,7 +282,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
                 If (Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).InternalValue < 10 * Wizard.GetCachedParameter(portNumber, Me.SpeedHysteresisParameterTextBox.ParameterNumber).pi.nMultiplier) Then Me.SpeedHysteresisParameterTextBox.Text = "10"
                 oStatusCatagory = StatusCatagory.STATUS_ONLY
             ElseIf Not SafetyModeValue = 0 Then
-                Me.SpeedHysteresisParameterTextBox.Text = CStr(0)
+                Me.SpeedHysteresisParameterTextBox.Text = "0"
                 Me.SpeedHysteresisParameterTextBox.Enabled = False
                 Me.SpeedHysteresisParameterDescUnits.Enabled = False
                 Me.SpeedHysteresisParameterTextBox.OverrideParameterBounds = False
