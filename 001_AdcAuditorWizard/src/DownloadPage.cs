@@ -63,7 +63,7 @@ namespace AdcAuditorWizard
             // Cached values are dropped so later reads reflect what the device holds after this
             // download.
             m_form.AdcInfo.FullDA.ClearOnlineCache();
-            ((SylaTec.RADrvAPIForm)m_form).ClearCachedParameters();
+            m_form.ClearCachedParameters();
 
             m_form.WriteErrorPage.HasEdits = false;
 

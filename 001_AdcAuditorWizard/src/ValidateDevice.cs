@@ -578,7 +578,7 @@ namespace AdcAuditorWizard
          else
          {
             // get the attempted value into a double for simplicity in comparing
-            CachedParameter cParameter = ((RADrvAPIForm)m_apiForm).GetCachedParameter(parameter);
+            CachedParameter cParameter = m_apiForm.GetCachedParameter(parameter);
             double value;
             // Turns the raw bits into the value they mean. For REAL the bits are reread as a
             // float. For unsigned types the int is widened through UInt32, so 0xFFFFFFFF compares
@@ -593,8 +593,8 @@ namespace AdcAuditorWizard
             // see if min parameter
             if (offlineInfo.nMinParameterInstance != 0)
             {
-               ParameterID minParameter = new ParameterID(parameter.Port, (int)offlineInfo.nMinParameterInstance, parameter.Type);
-               CachedParameter cMinParameter = ((RADrvAPIForm)m_apiForm).GetCachedParameter(parameter.Port, (int)offlineInfo.nMinParameterInstance);
+               ParameterID minParameter = new ParameterID(parameter.Port, offlineInfo.nMinParameterInstance, parameter.Type);
+               CachedParameter cMinParameter = m_apiForm.GetCachedParameter(parameter.Port, offlineInfo.nMinParameterInstance);
                // assume current value should be in range
                int minValueInt = cMinParameter.InternalValue;
                double minValue;
@@ -611,8 +611,8 @@ namespace AdcAuditorWizard
             // see if max parameter
             if (offlineInfo.nMaxParameterInstance != 0)
             {
-               ParameterID maxParameter = new ParameterID(parameter.Port, (int)offlineInfo.nMaxParameterInstance, parameter.Type);
-               CachedParameter cMaxParameter = ((RADrvAPIForm)m_apiForm).GetCachedParameter(parameter.Port, (int)offlineInfo.nMaxParameterInstance);
+               ParameterID maxParameter = new ParameterID(parameter.Port, offlineInfo.nMaxParameterInstance, parameter.Type);
+               CachedParameter cMaxParameter = m_apiForm.GetCachedParameter(parameter.Port, offlineInfo.nMaxParameterInstance);
                // assume current value should be in range
                int maxValueInt = cMaxParameter.InternalValue;
                double maxValue;
