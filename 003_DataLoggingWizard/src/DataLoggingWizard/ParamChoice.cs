@@ -224,7 +224,7 @@ namespace DataLoggingWizard
                     strBuiltValue.Add(My.Resources.ParamChoice2.All);
                     for (int j = 0; j < nMax; j++)
                     {
-                        if (((RADrvAPIForm)base.Wizard).IsParameterBitStateLegal(true, (uint)j, paramID))
+                        if (base.Wizard.IsParameterBitStateLegal(true, (uint)j, paramID))
                         {
                             if (j < res.FullInfo.nMaxValue)
                             {
