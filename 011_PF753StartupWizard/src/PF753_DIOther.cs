@@ -93,7 +93,7 @@ namespace PF753_StartupWizard {
             // Parameter 308 decides the jog layout: 1 offers separate forward and reverse jog
             // inputs, any other value offers the single jog input. It is re-read on every page
             // show, so a change made on an earlier page takes effect here.
-            CachedParameter cp1 = ((RADrvAPIForm)Wizard).GetCachedParameter(new ParameterID(0, 308, ParameterType.RealParameter));
+            CachedParameter cp1 = Wizard.GetCachedParameter(new ParameterID(0, 308, ParameterType.RealParameter));
 
             // Only the exact value 1 selects forward/reverse jog; every other value, including 2
             // or higher, falls through to the single-jog branch.
@@ -102,7 +102,7 @@ namespace PF753_StartupWizard {
                 // The unused jog input is cleared to "0" as well as disabled, so a value picked
                 // earlier cannot stay assigned to a function that no longer applies.
                 Jog1DescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 166, ParameterType.RealParameter), "0");
+                Wizard.SetCachedParameter(new ParameterID(0, 166, ParameterType.RealParameter), "0");
 
                 Jog1ForwardDescUnits.Enabled = true;
                 Jog1ReverseDescUnits.Enabled = true;
@@ -115,10 +115,10 @@ namespace PF753_StartupWizard {
                 Jog1DescUnits.Enabled = true;
                 
                 Jog1ForwardDescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 167, ParameterType.RealParameter), "0");
+                Wizard.SetCachedParameter(new ParameterID(0, 167, ParameterType.RealParameter), "0");
                 
                 Jog1ReverseDescUnits.Enabled = false;
-                ((RADrvAPIForm)Wizard).SetCachedParameter(new ParameterID(0, 168, ParameterType.RealParameter), "0");
+                Wizard.SetCachedParameter(new ParameterID(0, 168, ParameterType.RealParameter), "0");
             }
             
         }
