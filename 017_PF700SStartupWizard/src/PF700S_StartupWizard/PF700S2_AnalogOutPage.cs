@@ -63,7 +63,7 @@ namespace PF700S_StartupWizard
             // The data-type bit chooses whether the offset is the integer (DINT) or the real parameter.
             if (!DesignMode)
             {
-                int mode = ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, analogOutputModeRadioButton.ParameterNumber).InternalValue;
+                int mode = Wizard.GetCachedParameter(portNumber, analogOutputModeRadioButton.ParameterNumber).InternalValue;
                 SelectOffsetParameter((mode >> analogOutputModeRadioButton.BitNumber & 1) != 0);
                 analogOutputModeRadioButton.BitStateChanged += (s, a) => SelectOffsetParameter(analogOutputModeRadioButton.Checked);
             }

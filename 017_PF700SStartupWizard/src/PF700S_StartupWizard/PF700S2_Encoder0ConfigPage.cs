@@ -22,7 +22,7 @@ namespace PF700S_StartupWizard
 
             // Reads p233 from the port 0 cached parameter, but the local is never used after this
             // and the combo boxes are filled in OnPageShow.
-            CachedParameter p233CachedParameter = ((RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+            CachedParameter p233CachedParameter = Wizard.GetCachedParameter(0, 233);
             var p233 = p233CachedParameter.pi.nValue;
 
             base.OnLoad(e);
@@ -37,7 +37,7 @@ namespace PF700S_StartupWizard
                 return new WriteResult();
             }
 
-            var p233 = ((RADrvAPIForm)Wizard).GetCachedParameter(0, 233).pi.nValue;
+            var p233 = Wizard.GetCachedParameter(0, 233).pi.nValue;
 
             // Bits 0-3 hold the input filter time, so the combo box index (0-15) is written
             // straight into them. Clearing the field first stops old bits from surviving an OR.
@@ -54,7 +54,7 @@ namespace PF700S_StartupWizard
             // the cached value.
             p233 |= (encoder0FIRFilterComboBox.SelectedIndex << 10);
 
-            CachedParameter p233CachedParameter = ((RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+            CachedParameter p233CachedParameter = Wizard.GetCachedParameter(0, 233);
             p233CachedParameter.SetInternalValue(p233);
 
             return base.ApplyChanges();
@@ -66,7 +66,7 @@ namespace PF700S_StartupWizard
 
             RefreshPageParameters();
 
-            CachedParameter p233CachedParameter = ((RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+            CachedParameter p233CachedParameter = Wizard.GetCachedParameter(0, 233);
             var p233 = p233CachedParameter.pi.nValue;
 
             // These are the same masks and shifts that ApplyChanges uses. The index counts in the

@@ -228,7 +228,7 @@ namespace PF700S_StartupWizard
 			}
 
 			//General Getting/Setting WizardForm data
-			SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+			SylaTec.CachedParameter internalParameter = Wizard.GetCachedParameter(0, 233);
 			int parameterValue = internalParameter.pi.nValue;
 
 			//Do not perform any Writes here
@@ -243,7 +243,7 @@ namespace PF700S_StartupWizard
 
 			//if the wizard page has been shown (not just cached), make our Get/Modify/Set call
 			if (WizardPageShown) {
-				SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233);
+				SylaTec.CachedParameter internalParameter = Wizard.GetCachedParameter(0, 233);
 				int parameterValue = internalParameter.pi.nValue;
 
 				// Read-modify-write: clear bits 16-19, then OR in the combo index, so other bits
@@ -279,7 +279,7 @@ namespace PF700S_StartupWizard
 			this.RefreshPageParameters();
 
 			// RefreshPageParameters runs first so the fields are unpacked from fresh values.
-			int parameterValue = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 233).pi.nValue;
+			int parameterValue = Wizard.GetCachedParameter(0, 233).pi.nValue;
 
 			// Mask then shift: 0x50000 & 0xF0000 = 0x50000, >> 16 gives index 5. Each field width
 			// matches its item count, so the index stays in range.

@@ -225,7 +225,7 @@ namespace PF700S_StartupWizard
 			}
 
 			//General Getting/Setting WizardForm data
-			SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
+			SylaTec.CachedParameter internalParameter = Wizard.GetCachedParameter(0, 263);
 			int parameterValue = internalParameter.pi.nValue;
 
 			//Do not perform any Writes here
@@ -240,7 +240,7 @@ namespace PF700S_StartupWizard
 
 			//if the wizard page has been shown (not just cached), make our Get/Modify/Set call
 			if (WizardPageShown) {
-				SylaTec.CachedParameter internalParameter = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263);
+				SylaTec.CachedParameter internalParameter = Wizard.GetCachedParameter(0, 263);
 				int parameterValue = internalParameter.pi.nValue;
 
 				// Clears bits 10-12 and puts in the combo index, leaving the other bits of 263 as
@@ -253,7 +253,7 @@ namespace PF700S_StartupWizard
 				internalParameter.SetInternalValue(parameterValue);
 
 				// No control on this page is bound to 263, so its value is written here.
-				return base.ApplyChanges() + ((SylaTec.RADrvAPIForm)Wizard).WriteInternalValueToParameter(parameterValue, 263, 0, false);
+				return base.ApplyChanges() + Wizard.WriteInternalValueToParameter(parameterValue, 263, 0, false);
 			} else {
 				// A page never shown has controls that were never loaded, so nothing is written.
 				return new WriteResult();
@@ -268,7 +268,7 @@ namespace PF700S_StartupWizard
 			this.RefreshPageParameters();
 
 			// Read after RefreshPageParameters so the combo matches the current value.
-			int parameterValue = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(0, 263).pi.nValue;
+			int parameterValue = Wizard.GetCachedParameter(0, 263).pi.nValue;
 
 			// 0xC00 & 0x1C00 = 0xC00, >> 10 gives index 3; only indices 0 to 7 can come back.
 			heidenhainFilterSampleSizeComboBox.SelectedIndex = (parameterValue & (7 << 10)) >> 10;

@@ -58,14 +58,14 @@ protected override void Dispose(bool disposing)
             // primary and secondary must differ when the alternate device is used
             if (alternateFeedbackDeviceRadioButton.Checked && ((ComboBox)motorFeedbackSelectPrimaryComboBox).SelectedItem.ToString() == ((ComboBox)motorFeedbackSelectSecondaryComboBox).SelectedItem.ToString())
             {
-                ((SylaTec.RADrvAPIForm)base.Wizard).WizardErrorProvider.SetError(this.motorFeedbackSelectPrimaryComboBox, My.Resources.PF700S2_MotorFeedbackConfigPage2.PrimAndSecCannotBeSame);
-                ((SylaTec.RADrvAPIForm)base.Wizard).WizardErrorProvider.SetError(this.motorFeedbackSelectSecondaryComboBox, My.Resources.PF700S2_MotorFeedbackConfigPage2.PrimAndSecCannotBeSame);
+                base.Wizard.WizardErrorProvider.SetError(this.motorFeedbackSelectPrimaryComboBox, My.Resources.PF700S2_MotorFeedbackConfigPage2.PrimAndSecCannotBeSame);
+                base.Wizard.WizardErrorProvider.SetError(this.motorFeedbackSelectSecondaryComboBox, My.Resources.PF700S2_MotorFeedbackConfigPage2.PrimAndSecCannotBeSame);
                 return false;  //prevent moving forward
             }
             else
             {
-                ((SylaTec.RADrvAPIForm)base.Wizard).WizardErrorProvider.SetError(this.motorFeedbackSelectPrimaryComboBox, string.Empty);
-                ((SylaTec.RADrvAPIForm)base.Wizard).WizardErrorProvider.SetError(this.motorFeedbackSelectSecondaryComboBox, string.Empty);
+                base.Wizard.WizardErrorProvider.SetError(this.motorFeedbackSelectPrimaryComboBox, string.Empty);
+                base.Wizard.WizardErrorProvider.SetError(this.motorFeedbackSelectSecondaryComboBox, string.Empty);
                 return true;
             }
 
@@ -168,7 +168,7 @@ protected override void Dispose(bool disposing)
             if (!((CheckBox)fullPF700SCheckBox).Checked)
             {
                 // Simple
-                nFeedbackSelect = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 222).InternalValue;
+                nFeedbackSelect = base.Wizard.GetCachedParameter(0, 222).InternalValue;
                 switch (nFeedbackSelect)
                 {
                     case (int)Defines.MTFB_SOURCE.eEncoder0:
@@ -184,13 +184,13 @@ protected override void Dispose(bool disposing)
                         {
                             // Falls back to Encoder 2 when the secondary already holds Encoder 0,
                             // otherwise to Encoder 0, so the two selections do not end up equal.
-                            if (((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 223).InternalValue == (int)Defines.MTFB_SOURCE.eEncoder0)
+                            if (base.Wizard.GetCachedParameter(0, 223).InternalValue == (int)Defines.MTFB_SOURCE.eEncoder0)
                             {   // secondary is Encoder 0
-                                ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 222).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder2);
+                                base.Wizard.GetCachedParameter(0, 222).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder2);
                                 break;
                             }
                             // moving primary back to E0
-                            ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 222).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder0);
+                            base.Wizard.GetCachedParameter(0, 222).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder0);
                             break;
                         }
                 }
@@ -199,7 +199,7 @@ protected override void Dispose(bool disposing)
             else
             {
                 //Full
-                nFeedbackSelect = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 222).InternalValue;
+                nFeedbackSelect = base.Wizard.GetCachedParameter(0, 222).InternalValue;
                 switch (nFeedbackSelect)
                 {
                     case (int)Defines.MTFB_SOURCE.eEncoder0:
@@ -218,7 +218,7 @@ protected override void Dispose(bool disposing)
                     // page to add; a type not listed here adds no page.
                     case (int)Defines.MTFB_SOURCE.eEncoder5:
                         {
-                            nFullPF700S2 = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 249).pi.nValue;
+                            nFullPF700S2 = base.Wizard.GetCachedParameter(0, 249).pi.nValue;
                             switch (nFullPF700S2 & (int)Defines.ENCODER_TYPE_MASK.FB_Device_Selection_Mask)
                             {
                                 case (int)Defines.ENCODER_TYPE.eResolver:
@@ -297,7 +297,7 @@ protected override void Dispose(bool disposing)
             if (!((CheckBox)fullPF700SCheckBox).Checked)
             {
                 // Simple
-                nFeedbackSelect = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 223).InternalValue;   // secondary
+                nFeedbackSelect = base.Wizard.GetCachedParameter(0, 223).InternalValue;   // secondary
                 switch (nFeedbackSelect)
                 {
                     case (int)Defines.MTFB_SOURCE.eEncoder0:
@@ -321,13 +321,13 @@ protected override void Dispose(bool disposing)
                         {
                             // Mirrors the primary fallback: Encoder 2 when the primary is Encoder
                             // 0, otherwise Encoder 0.
-                            if (((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 222).InternalValue == (int)Defines.MTFB_SOURCE.eEncoder0)
+                            if (base.Wizard.GetCachedParameter(0, 222).InternalValue == (int)Defines.MTFB_SOURCE.eEncoder0)
                             {  // Primary is Encoder 0
-                                ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 223).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder2);
+                                base.Wizard.GetCachedParameter(0, 223).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder2);
                                 break;
                             }
                             // moving secondary back to E0
-                            ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 223).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder0);
+                            base.Wizard.GetCachedParameter(0, 223).SetInternalValue((int)Defines.MTFB_SOURCE.eEncoder0);
                             break;
                         }
                 }
@@ -336,7 +336,7 @@ protected override void Dispose(bool disposing)
             else
             {
                 //Full
-                nFeedbackSelect = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 223).InternalValue; //secondary feedback
+                nFeedbackSelect = base.Wizard.GetCachedParameter(0, 223).InternalValue; //secondary feedback
                 switch (nFeedbackSelect)
                 {
                     case (int)Defines.MTFB_SOURCE.eEncoder0:
@@ -384,7 +384,7 @@ protected override void Dispose(bool disposing)
                         }
                     case (int)Defines.MTFB_SOURCE.eEncoder5:
                         {
-                            nFullPF700S2 = ((SylaTec.RADrvAPIForm)base.Wizard).GetCachedParameter(0, 249).pi.nValue;
+                            nFullPF700S2 = base.Wizard.GetCachedParameter(0, 249).pi.nValue;
                             switch (nFullPF700S2 & (int)Defines.ENCODER_TYPE_MASK.FB_Device_Selection_Mask)
                             {
                                 case (int)Defines.ENCODER_TYPE.eResolver:
