@@ -49,8 +49,8 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
             m_AcqUpdate.ParametersUpdate += new Parameters_ValIDEventHandler(m_AcqUpdate_ParametersUpdate);
             // The cached parameter objects for 701 and 25 are subscribed to the same update event,
             // so their values follow each poll as well as this page's handler.
-            m_AcqUpdate.ParametersUpdate += ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, 701).ParameterUpdateDelegate;
-            m_AcqUpdate.ParametersUpdate += ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, 25).ParameterUpdateDelegate;
+            m_AcqUpdate.ParametersUpdate += Wizard.GetCachedParameter(portNumber, 701).ParameterUpdateDelegate;
+            m_AcqUpdate.ParametersUpdate += Wizard.GetCachedParameter(portNumber, 25).ParameterUpdateDelegate;
 
             IParameterControl[] controlArray = new IParameterControl[] { UnitsTraveledTextBox, SpeedFeedbackTextBox };
             Label[] labelArray = new Label[] { UnitsTraveledLabel, SpeedFeedbackLabel };
@@ -59,72 +59,72 @@ namespace PF700VCProfileWizard.PF700VC_MonitorPage
                 // The tooltip uses the first parameter the control reports. The cache lookups for
                 // tooltips use port 0, while polling uses portNumber.
                 int parameterNumber = controlArray[i].GetUsedParameterIDs()[0].Number;
-                ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(labelArray[i], "[P" + parameterNumber + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, parameterNumber).pi.strName + "]");
+                Wizard.WizardToolTip.SetToolTip(labelArray[i], "[P" + parameterNumber + " - " + Wizard.GetCachedParameter(0, parameterNumber).pi.strName + "]");
             }
 
             int parmNumberActiveStep = 700;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ActiveStepLabel, "[P" + parmNumberActiveStep + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, parmNumberActiveStep).pi.strName + "]");
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ActiveStepTextBox, "[P" + parmNumberActiveStep + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, parmNumberActiveStep).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(ActiveStepLabel, "[P" + parmNumberActiveStep + " - " + Wizard.GetCachedParameter(0, parmNumberActiveStep).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(ActiveStepTextBox, "[P" + parmNumberActiveStep + " - " + Wizard.GetCachedParameter(0, parmNumberActiveStep).pi.strName + "]");
 
             //Label Tool Tips
             int paramNumberStatus = 210;
             // This bit number, like the ones below, must match the mask used for the same lamp in
             // m_AcqUpdate_ParametersUpdate.
             int bit = 7;
-            string paramNameStatus = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNumberStatus).pi.strName;
+            string paramNameStatus = Wizard.GetCachedParameter(0, paramNumberStatus).pi.strName;
             string paramValueStatus;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(DBActiveLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(DBActiveLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 10;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(CurrentLimitLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(CurrentLimitLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             paramNumberStatus = 211;
             bit = 5;
-            paramNameStatus = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNumberStatus).pi.strName;
+            paramNameStatus = Wizard.GetCachedParameter(0, paramNumberStatus).pi.strName;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(InternalDBOHLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(InternalDBOHLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             paramNumberStatus = 212;
             bit = 13;
-            paramNameStatus = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNumberStatus).pi.strName;
+            paramNameStatus = Wizard.GetCachedParameter(0, paramNumberStatus).pi.strName;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ProfileStepConflictLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(ProfileStepConflictLabel, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             paramNumberStatus = 700;
             bit = 8;
-            paramNameStatus = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNumberStatus).pi.strName;
+            paramNameStatus = Wizard.GetCachedParameter(0, paramNumberStatus).pi.strName;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts08Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts08Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 9;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts09Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts09Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 10;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts10Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts10Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
             
             bit = 11;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts11Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts11Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 12;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts12Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts12Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 13;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts13Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts13Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
 
             bit = 14;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts14Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts14Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
             
             bit = 15;
             DeviceAccessObj.GetEnumText(portNumber, paramNumberStatus, bit, out paramValueStatus);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Sts15Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
+            Wizard.WizardToolTip.SetToolTip(Sts15Label, string.Format(My.Resources.PF700VC_Monitor_Page2.bitParam, paramNumberStatus, bit, Environment.NewLine, paramNameStatus, paramValueStatus));
         }
 
         private void m_AcqUpdate_ParametersUpdate(object sender, Parameters_ValIDEventArgs e)

@@ -65,8 +65,8 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
             {
                 // Compares each parameter's cached value against the drive, so only the settings
                 // changed by UpdatePage show as pending.
-                pendingChanges.AddRange(((RADrvAPIForm)Wizard).GetPendingChangesForParameter(m_SettingsParameters[i],
-                    ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, m_SettingsParameters[i]).Value, portNumber));
+                pendingChanges.AddRange(Wizard.GetPendingChangesForParameter(m_SettingsParameters[i],
+                    Wizard.GetCachedParameter(portNumber, m_SettingsParameters[i]).Value, portNumber));
             }
             return pendingChanges;
         }
@@ -77,7 +77,7 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
 
             for (int i = 0; i < m_SettingsParameters.Length; i++)
             {
-                appliedChanges.AddRange(((RADrvAPIForm)Wizard).GetAppliedChangesForParameter(m_SettingsParameters[i], portNumber));
+                appliedChanges.AddRange(Wizard.GetAppliedChangesForParameter(m_SettingsParameters[i], portNumber));
             }
             return appliedChanges;
         }
@@ -91,7 +91,7 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
 
                 // Writes the cached internal value of every settings parameter, whether or not
                 // UpdatePage changed it, and adds each result into wr.
-                wr += ((RADrvAPIForm)Wizard).WriteInternalValueToParameter(((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, m_SettingsParameters[i]).InternalValue, m_SettingsParameters[i], portNumber);
+                wr += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, m_SettingsParameters[i]).InternalValue, m_SettingsParameters[i], portNumber);
             }
             return wr;
         }
@@ -145,11 +145,11 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
             {
                 if (bRefresh)
                 {
-                    cp = ((RADrvAPIForm)Wizard).RefreshAndGetCachedParameter(portNumber, currParam);
+                    cp = Wizard.RefreshAndGetCachedParameter(portNumber, currParam);
                 }
                 else
                 {
-                    cp = ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, currParam);
+                    cp = Wizard.GetCachedParameter(portNumber, currParam);
                 }
 
                 if (cp.InternalValue == cp.pi.nDefaultValue)
@@ -181,11 +181,11 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
             {
                 if (bRefresh)
                 {
-                    cp = ((RADrvAPIForm)Wizard).RefreshAndGetCachedParameter(portNumber, paramNewValues[i]);
+                    cp = Wizard.RefreshAndGetCachedParameter(portNumber, paramNewValues[i]);
                 }
                 else
                 {
-                    cp = ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, paramNewValues[i]);
+                    cp = Wizard.GetCachedParameter(portNumber, paramNewValues[i]);
                 }
 
                 // The test uses the drive's value, not the cached one. A value set into the cache
@@ -211,11 +211,11 @@ namespace PF700VCProfileWizard.PF700VC_WelcomePage
             {
                 if (bRefresh)
                 {
-                    cp = ((RADrvAPIForm)Wizard).RefreshAndGetCachedParameter(portNumber, bitsToDisable[i]);
+                    cp = Wizard.RefreshAndGetCachedParameter(portNumber, bitsToDisable[i]);
                 }
                 else
                 {
-                    cp = ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, bitsToDisable[i]);
+                    cp = Wizard.GetCachedParameter(portNumber, bitsToDisable[i]);
                 }
 
                 if ((cp.DriveInternalValue & mask) != 0)
