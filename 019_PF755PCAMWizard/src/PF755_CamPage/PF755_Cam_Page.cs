@@ -1272,7 +1272,7 @@ namespace PF755_PCAMWizard.PF755_CamPage
             {
                 SylaTec.CachedParameter oldParam;
                 PointF newPoint = m_MasterPointList[i];
-                oldParam = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, Param);
+                oldParam = Wizard.GetCachedParameter(portNumber, Param);
                 // Changes are detected by comparing strings. Any difference in formatting between
                 // the cached text and float.ToString counts as a change.
                 if (oldParam.OriginalEngineeringValue != newPoint.X.ToString())
@@ -1281,7 +1281,7 @@ namespace PF755_PCAMWizard.PF755_CamPage
                 }
 
                 Param++;
-                oldParam = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, Param);
+                oldParam = Wizard.GetCachedParameter(portNumber, Param);
                 if (oldParam.OriginalEngineeringValue != newPoint.Y.ToString())
                 {
                     pendingChanges.Add(string.Format(My.Resources.PF755_Cam_Page2.ChangeParameter, Param, oldParam.pi.strName, oldParam.OriginalEngineeringValue, newPoint.Y));
@@ -1290,7 +1290,7 @@ namespace PF755_PCAMWizard.PF755_CamPage
             }
 
             SylaTec.CachedParameter oldTypeParam;
-            oldTypeParam = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, m_CamInfo.CamTypeParam);
+            oldTypeParam = Wizard.GetCachedParameter(portNumber, m_CamInfo.CamTypeParam);
 
 
             // Types are compared and written as the raw internal value, because CamTypes is a
@@ -1327,20 +1327,20 @@ namespace PF755_PCAMWizard.PF755_CamPage
             for (; j < m_MasterPointList.Count; j++)
             {
                 changeValue = m_MasterPointList[j];
-                oldParam = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, startParam);
+                oldParam = Wizard.GetCachedParameter(portNumber, startParam);
                 if (oldParam.OriginalEngineeringValue != changeValue.X.ToString())
-                    ((SylaTec.RADrvAPIForm)Wizard).WriteStringValueToParameter(changeValue.X.ToString(), startParam);
+                    Wizard.WriteStringValueToParameter(changeValue.X.ToString(), startParam);
                 startParam++;
 
-                oldParam = ((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, startParam);
+                oldParam = Wizard.GetCachedParameter(portNumber, startParam);
                 if (oldParam.OriginalEngineeringValue != changeValue.Y.ToString())
-                    ((SylaTec.RADrvAPIForm)Wizard).WriteStringValueToParameter(changeValue.Y.ToString(), startParam);
+                    Wizard.WriteStringValueToParameter(changeValue.Y.ToString(), startParam);
                 startParam++;
             }
 
-            if (((SylaTec.RADrvAPIForm)Wizard).GetCachedParameter(portNumber, m_CamInfo.CamTypeParam).OriginalInternalValue != m_CamInfo.CamTypes)
+            if (Wizard.GetCachedParameter(portNumber, m_CamInfo.CamTypeParam).OriginalInternalValue != m_CamInfo.CamTypes)
             {
-                ((SylaTec.RADrvAPIForm)Wizard).WriteInternalValueToParameter((long)m_CamInfo.CamTypes, m_CamInfo.CamTypeParam);
+                Wizard.WriteInternalValueToParameter((long)m_CamInfo.CamTypes, m_CamInfo.CamTypeParam);
             }
             return base.ApplyChanges();
         }
