@@ -226,7 +226,7 @@ namespace PF755_StartupWizard
             m_PageIsShown = true;
 
             //Check if online each time we go to this page
-            ((RADrvAPIForm)this.Wizard).DeviceAccessObj.IsDeviceOnline(out m_IsOnline);
+            this.Wizard.DeviceAccessObj.IsDeviceOnline(out m_IsOnline);
 
             if (m_IsOnline)
             {
@@ -959,7 +959,7 @@ namespace PF755_StartupWizard
             int iSendLen = 8;
             // A class-1 write of 8 bytes. The reads in this class use 0, and the arguments after
             // it are the same as in GetDriveDateTime except the last.
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 1, 2, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 1, 2, ref pPassData, ref iSendLen);
 
             if (0 != ret)
             {
@@ -984,7 +984,7 @@ namespace PF755_StartupWizard
             DriveDateTime = dtBase1970;
 
             // The reply is read into a 128-byte buffer. Only bytes 16-25 are used below.
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 1, 0, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 1, 0, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
@@ -1027,7 +1027,7 @@ namespace PF755_StartupWizard
             int retVal = 0;
             isSynchronized = false;
             batteryLow = false;
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 1, 6, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 1, 6, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
@@ -1057,7 +1057,7 @@ namespace PF755_StartupWizard
             int retVal = 0;
             numTimeZones = 0;
 
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 5, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 5, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
@@ -1084,7 +1084,7 @@ namespace PF755_StartupWizard
             int iSendLen = 0;
             int retVal = 0;
             timeZoneID = 0;
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 10, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 10, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
@@ -1113,7 +1113,7 @@ namespace PF755_StartupWizard
             pPassData[0] = (byte)timeZoneID;
             pPassData[1] = (byte)(timeZoneID >> 8);
 
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 0, 7, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 0, 7, ref pPassData, ref iSendLen);
                      
             if (0 != ret)
             {
@@ -1140,7 +1140,7 @@ namespace PF755_StartupWizard
             int retVal = 0;
             timeZoneItem.TimeZoneID = 0;
             timeZoneItem.TimeZoneName = "";
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 6, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 6, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
@@ -1184,7 +1184,7 @@ namespace PF755_StartupWizard
             activeTimeZoneData.DaylightMinute = 0;
             activeTimeZoneData.DaylightSecond = 0;
 
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 8, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 8, ref pPassData, ref iSendLen);
             
             if (0 == ret)
             {
@@ -1244,7 +1244,7 @@ namespace PF755_StartupWizard
 
             // This writes with the same last argument (9) that ReadTimeObjectCustomTimeZoneData
             // reads with, so the rules go to the custom zone record.
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 0, 9, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 1, 24, 0, 9, ref pPassData, ref iSendLen);
                      
             if (0 != ret)
             {
@@ -1268,7 +1268,7 @@ namespace PF755_StartupWizard
             // A default struct is returned when the read fails.
             customTimeZoneData = new RA_TIME_ZONE_DATA();
 
-            int ret = ((RADrvAPIForm)this.Wizard).DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 9, ref pPassData, ref iSendLen);
+            int ret = this.Wizard.DeviceAccessObj.SendGeneric(portNumber, false, 0, 24, 0, 9, ref pPassData, ref iSendLen);
                      
             if (0 == ret)
             {
