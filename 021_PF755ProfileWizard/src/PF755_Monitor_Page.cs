@@ -53,15 +53,15 @@ namespace PF755ProfileWizard
             m_AcqUpdate.ParametersUpdate += this.m_AcqUpdate_ParametersUpdate;
             // The cached parameter subscribers are added after this page's own handler, so they
             // run in that order on each update.
-            m_AcqUpdate.ParametersUpdate += ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, UnitsTraveledParam).ParameterUpdateDelegate;
-            m_AcqUpdate.ParametersUpdate += ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, FeedbackVelocityParam).ParameterUpdateDelegate;
+            m_AcqUpdate.ParametersUpdate += Wizard.GetCachedParameter(portNumber, UnitsTraveledParam).ParameterUpdateDelegate;
+            m_AcqUpdate.ParametersUpdate += Wizard.GetCachedParameter(portNumber, FeedbackVelocityParam).ParameterUpdateDelegate;
 
             // Set the tool-tips on the status bit indicators.
             // Trajectory status word
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ActiveStepLabel,
-                "[P" + TrajectoryStatusParam + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, TrajectoryStatusParam).pi.strName + "]");
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ActiveStepTextBox,
-                "[P" + TrajectoryStatusParam + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, TrajectoryStatusParam).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(ActiveStepLabel,
+                "[P" + TrajectoryStatusParam + " - " + Wizard.GetCachedParameter(0, TrajectoryStatusParam).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(ActiveStepTextBox,
+                "[P" + TrajectoryStatusParam + " - " + Wizard.GetCachedParameter(0, TrajectoryStatusParam).pi.strName + "]");
 
             // paramNum and trajState are reused for every bit below. trajState takes whatever
             // GetEnumText returns for the current bit.
@@ -71,75 +71,75 @@ namespace PF755ProfileWizard
 
             // Trajectory status word
             paramNum = TrajectoryStatusParam;
-            string trajParamName = ((RADrvAPIForm)Wizard).GetCachedParameter(0, paramNum).pi.strName;
+            string trajParamName = Wizard.GetCachedParameter(0, paramNum).pi.strName;
 
             // Each status indicator gets a tooltip with the parameter number, the bit number and
             // the drive's enumeration text for that bit, in the bitParam resource format.
             bitNum = 8;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts08Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts08Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 9;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts09Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts09Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 10;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts10Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts10Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 11;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts11Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts11Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 12;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts12Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts12Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 13;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts13Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts13Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 14;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts14Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts14Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 15;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts15Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts15Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 16;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts16Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts16Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 17;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts17Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts17Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 18;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts18Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts18Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 19;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts19Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts19Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             // ActivePDisable
             paramNum = ActivePDisableParam;
             bitNum = 3;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts3Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts3Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             // System status word
@@ -147,37 +147,37 @@ namespace PF755ProfileWizard
 
             bitNum = 0;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts0Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts0Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 1;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts1Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts1Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 6;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts6Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts6Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 7;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts7Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts7Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 20;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts20Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts20Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 26;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts26Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts26Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
 
             bitNum = 27;
             DeviceAccessObj.GetEnumText(this.portNumber, paramNum, bitNum, out trajState);
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(sts27Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
+            Wizard.WizardToolTip.SetToolTip(sts27Label, String.Format(My.Resources.PF755_Monitor_Page2.bitParam,
                 paramNum, bitNum, Environment.NewLine, trajParamName, trajState));
         }
 
