@@ -83,12 +83,12 @@ namespace PFDCStartupWizard.PFDC_AnalogIn_Page
                 // Relies on each control reporting its own parameter first. The two arrays must
                 // stay the same length and in matching order.
                 int parmNum = parmControls[i].GetUsedParameterIDs()[0].Number;
-                ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(Labels[i], ("[P" + parmNum.ToString() + " - "
-                                            + ((RADrvAPIForm)Wizard).GetCachedParameter((int)PortType.LOCAL_PORT,
+                Wizard.WizardToolTip.SetToolTip(Labels[i], ("[P" + parmNum.ToString() + " - "
+                                            + Wizard.GetCachedParameter((int)PortType.LOCAL_PORT,
                                                                       parmNum).pi.strName + "]"));
             }
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(AnalogIn1TuneLabel, ("[P" + TuneParameter.ToString() + " - "
-                                           + ((RADrvAPIForm)Wizard).GetCachedParameter((int)PortType.LOCAL_PORT,
+            Wizard.WizardToolTip.SetToolTip(AnalogIn1TuneLabel, ("[P" + TuneParameter.ToString() + " - "
+                                           + Wizard.GetCachedParameter((int)PortType.LOCAL_PORT,
                                                                      TuneParameter).pi.strName + "]"));
             // init tune checkbox
             bool bOnline = false;
@@ -129,7 +129,7 @@ namespace PFDCStartupWizard.PFDC_AnalogIn_Page
                     break;
                 System.Threading.Thread.Sleep(50);
             }
-            ((RADrvAPIForm)Wizard).GetCachedParameter((int)PortType.LOCAL_PORT, nRefresh).Refresh();
+            Wizard.GetCachedParameter((int)PortType.LOCAL_PORT, nRefresh).Refresh();
             Cursor.Current = Cursors.Default;
         }
 
@@ -156,7 +156,7 @@ namespace PFDCStartupWizard.PFDC_AnalogIn_Page
                 default:
                     break;
             }
-            ((RADrvAPIForm)Wizard).WizardInfoProvider.SetError(comboBox, hintText);
+            Wizard.WizardInfoProvider.SetError(comboBox, hintText);
         }
 
         public override void GetCircuitBoardWiring(ref Dictionary<CircuitBoardChanges, String> Wirings)

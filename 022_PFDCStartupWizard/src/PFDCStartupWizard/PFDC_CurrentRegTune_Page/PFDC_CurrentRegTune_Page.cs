@@ -147,12 +147,12 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
 
         // Turn on the tool tips for the labels to show format of Parameter # + Parameter Name
         int nParNum = ArmInductanceTextBox.ParameterNumber;
-        ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ArmInductanceLabel, "[P" + nParNum.ToString() + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, nParNum).pi.strName + "]");
+        Wizard.WizardToolTip.SetToolTip(ArmInductanceLabel, "[P" + nParNum.ToString() + " - " + Wizard.GetCachedParameter(0, nParNum).pi.strName + "]");
 
         nParNum = ArmResistanceTextBox.ParameterNumber;
-        ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(ArmResistanceLabel, "[P" + nParNum.ToString() + " - " + ((RADrvAPIForm)Wizard).GetCachedParameter(0, nParNum).pi.strName + "]");
+        Wizard.WizardToolTip.SetToolTip(ArmResistanceLabel, "[P" + nParNum.ToString() + " - " + Wizard.GetCachedParameter(0, nParNum).pi.strName + "]");
 
-        ((RADrvAPIForm)Wizard).CPWritesPendingChanged += new EventHandler(Wizard_CPWritesPendingChanged);
+        Wizard.CPWritesPendingChanged += new EventHandler(Wizard_CPWritesPendingChanged);
     }
 
     private void Wizard_CPWritesPendingChanged(object sender, EventArgs e)
@@ -181,13 +181,13 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
 
         m_bAbleToTune = bOnline;
         m_bAbleToTune &= !DeviceAccessObj.ReadOnlyMode;
-        m_bAbleToTune &= !((RADrvAPIForm)Wizard).CachedParameterWritesPending;
+        m_bAbleToTune &= !Wizard.CachedParameterWritesPending;
 
         bool bStartInhibits = false;
         if (m_bAbleToTune)
         {
             //If we can, double check for start inhibits
-            int val = ((RADrvAPIForm)Wizard).RefreshAndGetCachedParameter(portNumber, 1403).InternalValue;
+            int val = Wizard.RefreshAndGetCachedParameter(portNumber, 1403).InternalValue;
             bStartInhibits |= !(val == 0);
         }
         m_bAbleToTune &= !bStartInhibits;
@@ -209,7 +209,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
             infoLabel.Text = My.Resources.PFDC_CurrentRegTune_Page2.DriveOffline;
         else if (DeviceAccessObj.ReadOnlyMode)
             infoLabel.Text = My.Resources.PFDC_CurrentRegTune_Page2.ReadOnlyMode;
-        else if (((RADrvAPIForm)Wizard).CachedParameterWritesPending)
+        else if (Wizard.CachedParameterWritesPending)
             infoLabel.Text = My.Resources.PFDC_CurrentRegTune_Page2.ApplyChangesNeeded;
         else
         {
@@ -342,7 +342,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
         }
         
         // Show the note only for this setting of parameter 469
-        if (((RADrvAPIForm)Wizard).GetCachedParameter(0, 469).InternalValue == 2)
+        if (Wizard.GetCachedParameter(0, 469).InternalValue == 2)
         {
             NoPowerText.Visible = true;
         }
@@ -698,7 +698,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
                     nValue = 0;
                     SylaTec.CachedParameter cpArmResistance = null;
                     DeviceAccessObj.GetParameterValue(0, ArmResistanceTextBox.ParameterNumber, out nValue);
-                    cpArmResistance = ((RADrvAPIForm)Wizard).GetCachedParameter(0, ArmResistanceTextBox.ParameterNumber);
+                    cpArmResistance = Wizard.GetCachedParameter(0, ArmResistanceTextBox.ParameterNumber);
                     cpArmResistance.SetInternalValue(nValue);
                     cpArmResistance.DriveInternalValue = nValue;
 
@@ -706,7 +706,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
 
                     SylaTec.CachedParameter cpArmInductance = null;
                     DeviceAccessObj.GetParameterValue(0, ArmInductanceTextBox.ParameterNumber, out nValue);
-                    cpArmInductance = ((RADrvAPIForm)Wizard).GetCachedParameter(0, ArmInductanceTextBox.ParameterNumber);
+                    cpArmInductance = Wizard.GetCachedParameter(0, ArmInductanceTextBox.ParameterNumber);
                     cpArmInductance.SetInternalValue(nValue);
                     cpArmInductance.DriveInternalValue = nValue;
                     break;
@@ -783,9 +783,9 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
 
                             if(DeviceAccessObj.GetParameterValue(ptb.PortNumber, ptb.ParameterNumber, out nValue) == 0)
                             {
-                                ((RADrvAPIForm)Wizard).GetCachedParameter(ptb.PortNumber, ptb.ParameterNumber).Refresh();
+                                Wizard.GetCachedParameter(ptb.PortNumber, ptb.ParameterNumber).Refresh();
 
-                                ArrayList changeArray = ((RADrvAPIForm)Wizard).GetAppliedChangesForParameter(ptb.ParameterNumber, ptb.PortNumber);
+                                ArrayList changeArray = Wizard.GetAppliedChangesForParameter(ptb.ParameterNumber, ptb.PortNumber);
                                 // Each parameter gets its own range of ten keys, so for parameter
                                 // 453 the keys are 4530 to 4539 and for 454 they are 4540 to 4549;
                                 // repeated tunes overwrite the same keys instead of adding new

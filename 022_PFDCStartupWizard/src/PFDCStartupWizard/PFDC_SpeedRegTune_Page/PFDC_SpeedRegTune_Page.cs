@@ -125,7 +125,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
 
             this.FreeRotationText.Rtf = My.Resources.PFDC_SpeedRegTune_Page2.FreeRotationText; 
 
-            string ipName = ((RADrvAPIForm)Wizard).GetCachedParameter(portNumber, 1013).pi.strName;
+            string ipName = Wizard.GetCachedParameter(portNumber, 1013).pi.strName;
             string impPage = Wizard.GetPage("PFDC_MotorData_Page").TreeItemText;
 
             this.SelfTuneButton.Text = My.Resources.PFDC_SpeedRegTune_Page2.Go;
@@ -134,30 +134,30 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
 
 
             int param = SelfTuneDirComboBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(SelfTuneDirLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(SelfTuneDirLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
             param = SelfTuneCurrentTextBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(SelfTuneCurrentLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(SelfTuneCurrentLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
             param = InertiaTextBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(InertiaLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(InertiaLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
             param = FrictionTextBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(FrictionLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(FrictionLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
             param = KpSpeedTextBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(KpSpeelLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(KpSpeelLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
             param = KiSpeedTextBox.ParameterNumber;
-            ((RADrvAPIForm)Wizard).WizardToolTip.SetToolTip(KiSpeedLabel, "[P" + param.ToString() + " - " +
-                                      ((RADrvAPIForm)Wizard).GetCachedParameter(0, param).pi.strName + "]");
+            Wizard.WizardToolTip.SetToolTip(KiSpeedLabel, "[P" + param.ToString() + " - " +
+                                      Wizard.GetCachedParameter(0, param).pi.strName + "]");
 
-            ((RADrvAPIForm)Wizard).CPWritesPendingChanged += new EventHandler(Wizard_CPWritesPendingChanged);
+            Wizard.CPWritesPendingChanged += new EventHandler(Wizard_CPWritesPendingChanged);
         }
 
 
@@ -185,10 +185,10 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             m_bAbleToTune = bDriveOnline;
             m_bAbleToTune = m_bAbleToTune && !DeviceAccessObj.ReadOnlyMode;
 
-            if (((RADrvAPIForm)Wizard).CachedParameterWritesPending)
+            if (Wizard.CachedParameterWritesPending)
             {
                 // if the changed parameters are only the 2 that this page writes, it's ok. Anything else needs to be handled first though.
-                foreach (ParameterID wp in ((RADrvAPIForm)Wizard).PendingCachedParameterWrites.Keys)
+                foreach (ParameterID wp in Wizard.PendingCachedParameterWrites.Keys)
                 {
                     // SelfTuneButton writes P1048 and P1029 itself, so those two may be pending.
                     // Any other pending write must be applied before tuning.
@@ -206,7 +206,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
             {
                 // enable/disable controls on page so can only tune when appropriate -- some things can't be checked on the page
                 // check some bit fields too
-                data = ((RADrvAPIForm)Wizard).RefreshAndGetCachedParameter(portNumber, 1403).InternalValue;
+                data = Wizard.RefreshAndGetCachedParameter(portNumber, 1403).InternalValue;
                 // [1403] - Start Inhibits
 
                 if (data != 0)
@@ -237,7 +237,7 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
                     return;
                 }
 
-                if (((RADrvAPIForm)Wizard).CachedParameterWritesPending)
+                if (Wizard.CachedParameterWritesPending)
                 {
                     infoLabel.Text = My.Resources.PFDC_SpeedRegTune_Page2.ApplyChangesNeeded; 
                     return;
@@ -610,23 +610,23 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
                         // shows no pending write for them.
                         drvvalue = 0;
                         DeviceAccessObj.GetParameterValue(0, InertiaTextBox.ParameterNumber, out drvvalue);
-                        CachedParameter cparam = ((RADrvAPIForm)Wizard).GetCachedParameter(0, InertiaTextBox.ParameterNumber);
+                        CachedParameter cparam = Wizard.GetCachedParameter(0, InertiaTextBox.ParameterNumber);
                         cparam.SetInternalValue(drvvalue);
                         cparam.DriveInternalValue = drvvalue;
                         // Yields the rest of the time slice between drive reads.
                         Thread.Sleep(0);
                         DeviceAccessObj.GetParameterValue(0, FrictionTextBox.ParameterNumber, out drvvalue);
-                        cparam = ((RADrvAPIForm)Wizard).GetCachedParameter(0, FrictionTextBox.ParameterNumber);
+                        cparam = Wizard.GetCachedParameter(0, FrictionTextBox.ParameterNumber);
                         cparam.SetInternalValue(drvvalue);
                         cparam.DriveInternalValue = drvvalue;
                         Thread.Sleep(0);
                         DeviceAccessObj.GetParameterValue(0, KpSpeedTextBox.ParameterNumber, out drvvalue);
-                        cparam = ((RADrvAPIForm)Wizard).GetCachedParameter(0, KpSpeedTextBox.ParameterNumber);
+                        cparam = Wizard.GetCachedParameter(0, KpSpeedTextBox.ParameterNumber);
                         cparam.SetInternalValue(drvvalue);
                         cparam.DriveInternalValue = drvvalue;
                         Thread.Sleep(0);
                         DeviceAccessObj.GetParameterValue(0, KiSpeedTextBox.ParameterNumber, out drvvalue);
-                        cparam = ((RADrvAPIForm)Wizard).GetCachedParameter(0, KiSpeedTextBox.ParameterNumber);
+                        cparam = Wizard.GetCachedParameter(0, KiSpeedTextBox.ParameterNumber);
                         cparam.SetInternalValue(drvvalue);
                         cparam.DriveInternalValue = drvvalue;
 
@@ -687,9 +687,9 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
 
                                 if (DeviceAccessObj.GetParameterValue(ptb.PortNumber, ptb.ParameterNumber, out drvvalue) == 0)
                                 {
-                                    ((RADrvAPIForm)Wizard).GetCachedParameter(ptb.PortNumber, ptb.ParameterNumber).Refresh();
+                                    Wizard.GetCachedParameter(ptb.PortNumber, ptb.ParameterNumber).Refresh();
 
-                                    System.Collections.ArrayList alist = ((RADrvAPIForm)Wizard).GetAppliedChangesForParameter(ptb.ParameterNumber, ptb.PortNumber);
+                                    System.Collections.ArrayList alist = Wizard.GetAppliedChangesForParameter(ptb.ParameterNumber, ptb.PortNumber);
 
                                     // Each parameter gets a block of ten keys, so at most ten
                                     // change lines are kept per parameter. For example, P1014 uses
