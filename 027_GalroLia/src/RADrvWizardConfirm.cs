@@ -142,27 +142,27 @@ namespace GalroLia
             string presentationUrl = authenticodeHelper.FileInfoUrl;
 
             string wizardDescriptionToUse = (wizardDescription == null || wizardDescription.Length == 0) ? myFile : wizardDescription;
-            string str1 = "";
+            string messageText = "";
 
             if (signingTime != null && signingTime != "")
             {
-                str1 = String.Format(My.Resources.GalroLiaResource.install_run_wizard + Environment.NewLine + Environment.NewLine, wizardDescriptionToUse, signingTime);
+                messageText = String.Format(My.Resources.GalroLiaResource.install_run_wizard + Environment.NewLine + Environment.NewLine, wizardDescriptionToUse, signingTime);
             }
             else
             {
-                str1 = String.Format(My.Resources.GalroLiaResource.unkwn_date_time + Environment.NewLine + Environment.NewLine, wizardDescriptionToUse);
+                messageText = String.Format(My.Resources.GalroLiaResource.unkwn_date_time + Environment.NewLine + Environment.NewLine, wizardDescriptionToUse);
             }
 
-            int prev_index = str1.Length;
+            int prev_index = messageText.Length;
 
-            str1 += publisherName;
+            messageText += publisherName;
 
-            str1 += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.publisher_auth, caName);
-            str1 += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.assert_wizard_safe, publisherName);
-            str1 = str1 + Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.run_no_prompt;
-            str1 += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.trust_from_publisher, publisherName);
+            messageText += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.publisher_auth, caName);
+            messageText += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.assert_wizard_safe, publisherName);
+            messageText = messageText + Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.run_no_prompt;
+            messageText += String.Format(Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.trust_from_publisher, publisherName);
 
-            confirmationMessage.Text = str1;
+            confirmationMessage.Text = messageText;
 
             int msgHeight = confirmationMessage.PreferredHeight;
 
@@ -183,12 +183,12 @@ namespace GalroLia
 
         public void SetUnsignedWizardInfo(string myFile)
         {
-            string str1 = String.Format(My.Resources.GalroLiaResource.install_run_undistributed
+            string messageText = String.Format(My.Resources.GalroLiaResource.install_run_undistributed
                                        + Environment.NewLine + Environment.NewLine
                                        + My.Resources.GalroLiaResource.not_signed, myFile);
-            str1 += Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.trust_not_signed + Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.run_no_prompt;
+            messageText += Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.trust_not_signed + Environment.NewLine + Environment.NewLine + My.Resources.GalroLiaResource.run_no_prompt;
 
-            confirmationMessage.Text = str1;
+            confirmationMessage.Text = messageText;
 
             confirmationMessage.Links.Clear();
 
