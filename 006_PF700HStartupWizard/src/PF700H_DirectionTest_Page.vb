@@ -116,7 +116,7 @@ Public Class PF700H_DirectionTest_Page
 
         DoNotBotherSpeedRef = False
 
-        temp_value = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 79).pi.nValue, Integer)
+        temp_value = Wizard.GetCachedParameter(portNumber, 79).pi.nValue
         ' Parameter 79 values 0 and 2 are shown in Hz, all others in RPM. This runs after
         ' EnableDriveControl, so it replaces the unit text taken from the drive's reference info.
         If temp_value = 0 Or temp_value = 2 Then
@@ -144,7 +144,6 @@ Public Class PF700H_DirectionTest_Page
 
         If wMouseDown Then
             wMouseDown = False
-            Dim temp As Integer
             Dim valueStruct As Integer
             Dim retVal As Integer = -1
             Dim count As Integer = 0
@@ -284,12 +283,12 @@ Public Class PF700H_DirectionTest_Page
         ' The inputs are captured only once. A second press would otherwise read back the zeros
         ' written below and later restore zeros instead of the technician's settings.
         If Not DigInsSet Then
-            DigIn1 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 361).InternalValue
-            DigIn2 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 362).InternalValue
-            DigIn3 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 363).InternalValue
-            DigIn4 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 364).InternalValue
-            DigIn5 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 365).InternalValue
-            DigIn6 = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, 366).InternalValue
+            DigIn1 = Wizard.GetCachedParameter(portNumber, 361).InternalValue
+            DigIn2 = Wizard.GetCachedParameter(portNumber, 362).InternalValue
+            DigIn3 = Wizard.GetCachedParameter(portNumber, 363).InternalValue
+            DigIn4 = Wizard.GetCachedParameter(portNumber, 364).InternalValue
+            DigIn5 = Wizard.GetCachedParameter(portNumber, 365).InternalValue
+            DigIn6 = Wizard.GetCachedParameter(portNumber, 366).InternalValue
 
             ' Only inputs that are not already 0 are written. DigInsSet stays True until
             ' OnPageUnshow writes the saved values back.
@@ -312,7 +311,7 @@ Public Class PF700H_DirectionTest_Page
         ' page pushes them again.
         If needToWriteParameters Then
             For Each nParameter As Integer In parametersToWrite
-                Wizard.WriteInternalValueToParameter(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, nParameter).pi.nValue, nParameter, portNumber, False)
+                Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, nParameter).pi.nValue, nParameter, portNumber, False)
             Next
             needToWriteParameters = False
         End If
@@ -346,7 +345,7 @@ Public Class PF700H_DirectionTest_Page
 
         If needToWriteParameters = True Then
             For Each nParameter As Integer In parametersToWrite
-                Wizard.WriteInternalValueToParameter(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, nParameter).pi.nValue, nParameter, portNumber, False)
+                Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, nParameter).pi.nValue, nParameter, portNumber, False)
             Next
             needToWriteParameters = False
         End If
@@ -508,7 +507,7 @@ Public Class PF700H_DirectionTest_Page
                     ' The cache is refreshed because the push loops in startBtn_MouseDown and
                     ' jogBtn_MouseDown write cached values, including parameter 90. A stale cache
                     ' would put the old reference back.
-                    CType(Wizard, SylaTec.RADrvAPIForm).SetCachedParameter(Me.portNumber, 90, getValStr)
+                    Wizard.SetCachedParameter(Me.portNumber, 90, getValStr)
                 End If
             End If
             ' This is set whether the user answers Yes or No, or the values already match, so the
@@ -522,9 +521,9 @@ Public Class PF700H_DirectionTest_Page
             CheckForReference()
             ' A True return marks the entered text as not a legal reference.
             If driveControl.SetDriveReferenceText(referenceTextBox.Text) Then
-                CType(Wizard, SylaTec.RADrvAPIForm).WizardErrorProvider.SetError(referenceTextBox, My.Resources.PF700H_DirectionTest_Page2.NonLegalRefValue)
+                Wizard.WizardErrorProvider.SetError(referenceTextBox, My.Resources.PF700H_DirectionTest_Page2.NonLegalRefValue)
             Else
-                CType(Wizard, SylaTec.RADrvAPIForm).WizardErrorProvider.SetError(referenceTextBox, "")
+                Wizard.WizardErrorProvider.SetError(referenceTextBox, "")
             End If
         End If
     End Sub
@@ -555,9 +554,9 @@ Public Class PF700H_DirectionTest_Page
 
         CautionText.Rtf = My.Resources.PF700H_DirectionTest_Page2.CautionText
         parametersToWrite.Add(49)
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(jogBtn, My.Resources.PF700H_DirectionTest_Page2.JogTooltip)
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(stopBtn, My.Resources.PF700H_DirectionTest_Page2.StopTooltip)
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(startBtn, My.Resources.PF700H_DirectionTest_Page2.StartTooltip)
+        Wizard.WizardToolTip.SetToolTip(jogBtn, My.Resources.PF700H_DirectionTest_Page2.JogTooltip)
+        Wizard.WizardToolTip.SetToolTip(stopBtn, My.Resources.PF700H_DirectionTest_Page2.StopTooltip)
+        Wizard.WizardToolTip.SetToolTip(startBtn, My.Resources.PF700H_DirectionTest_Page2.StartTooltip)
 
         parametersToWrite.Add(41)
         parametersToWrite.Add(42)
