@@ -85,7 +85,7 @@ Public Class PF700H_DirectionTest_Page
     ''' </summary>
     ''' <remarks></remarks>
     Public Overrides Sub OnPageShow()
-        Dim temp_value As Integer
+        Dim speedUnits As Integer
 
         Dim is_online As Boolean
         DeviceAccessObj.IsDeviceOnline(is_online)
@@ -116,10 +116,10 @@ Public Class PF700H_DirectionTest_Page
 
         DoNotBotherSpeedRef = False
 
-        temp_value = Wizard.GetCachedParameter(portNumber, 79).pi.nValue
+        speedUnits = Wizard.GetCachedParameter(portNumber, 79).pi.nValue
         ' Parameter 79 values 0 and 2 are shown in Hz, all others in RPM. This runs after
         ' EnableDriveControl, so it replaces the unit text taken from the drive's reference info.
-        If temp_value = 0 Or temp_value = 2 Then
+        If speedUnits = 0 Or speedUnits = 2 Then
             Me.referenceUnitsLabel.Text = My.Resources.PF700H_DirectionTest_Page2.Hz
             Me.jogReferenceUnitsLabel.Text = My.Resources.PF700H_DirectionTest_Page2.Hz
         Else
