@@ -22,10 +22,10 @@ Public Class PF700H_MotorData_Page
             motorpolesTextBox.Visible = True
             Me.powerunitsComboBox.Visible = False
             Me.powerunitsComboBox2.Visible = True
-            Dim templ As Integer = Me.Wizard.GetCachedParameter(Me.portNumber, Me.powerunitsComboBox.ParameterNumber).InternalValue
+            Dim powerUnits As Integer = Me.Wizard.GetCachedParameter(Me.portNumber, Me.powerunitsComboBox.ParameterNumber).InternalValue
             ' P46 values 0 and 2 both show as the first entry, and any other value shows as the
             ' second.
-            If templ = 0 Or templ = 2 Then
+            If powerUnits = 0 Or powerUnits = 2 Then
                 powerunitsComboBox2.SelectedIndex = 0
             Else
                 powerunitsComboBox2.SelectedIndex = 1
@@ -167,12 +167,12 @@ Public Class PF700H_MotorData_Page
 
     ' Returns a multiplied value in engineering units in string format
     Protected Function MultInternaltoEng(ByVal Parameter As Integer, ByVal MultFactor As Double) As String
-        Dim TempInt As Integer
+        Dim multipliedValue As Integer
         Dim strValue As String = ""
         ' Assigning the Double product to an Integer rounds it. A product beyond the Integer range
         ' throws an OverflowException.
-        TempInt = Me.Wizard.GetCachedParameter(Me.portNumber, Parameter).pi.nValue * MultFactor
-        DeviceAccessObj.ConvertParameterInternalValueToEngineer(Me.portNumber, Parameter, TempInt, strValue)
+        multipliedValue = Me.Wizard.GetCachedParameter(Me.portNumber, Parameter).pi.nValue * MultFactor
+        DeviceAccessObj.ConvertParameterInternalValueToEngineer(Me.portNumber, Parameter, multipliedValue, strValue)
         Return strValue
     End Function
 
