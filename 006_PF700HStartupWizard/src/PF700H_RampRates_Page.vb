@@ -35,9 +35,8 @@ Public Class PF700H_RampRates_Page
             Me.revspeedTextBox.OverrideParameterBounds = True
 
             ' setup tooltips
-            'CR57736- moved up
-            Wizard.WizardToolTip.SetToolTip(maxspeedLabel, "[P82 - " & Wizard.GetCachedParameter(Me.portnumber, 82).pi.strName & "]") ' user-defined 1 changed to maximum frequency reference CMGMM00002620
-            Wizard.WizardToolTip.SetToolTip(minspeedLabel, "[P81 - " & Wizard.GetCachedParameter(Me.portnumber, 81).pi.strName & "]") ' user-defined 1 changed to minimum frequency reference CMGMM00002620
+            Wizard.WizardToolTip.SetToolTip(maxspeedLabel, "[P82 - " & Wizard.GetCachedParameter(Me.portnumber, 82).pi.strName & "]")
+            Wizard.WizardToolTip.SetToolTip(minspeedLabel, "[P81 - " & Wizard.GetCachedParameter(Me.portnumber, 81).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(acceltime1Label, "[P140 - " & Wizard.GetCachedParameter(Me.portnumber, 140).pi.strName & "]")
             Wizard.WizardToolTip.SetToolTip(Me.acceltime2Label, My.Resources.PF700H_RampRates_Page2.ActualAccelTime)
             Wizard.WizardToolTip.SetToolTip(Me.deceltime1Label, "[P142 - " & Wizard.GetCachedParameter(Me.portnumber, 142).pi.strName & "]")
@@ -205,16 +204,13 @@ Public Class PF700H_RampRates_Page
     End Sub
     Protected Sub SetMinMax(ByRef myTextBox As ParameterTextBox, ByVal newMax As String, ByVal newMin As String)
 
-        'Added for CR 57108
         If myTextBox.ParameterNumber > 0 Then
 
             If (Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax)) Then
-                'CMGMM00003439 modified the warning message
                 Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_RampRates_Page2.NewMaxChange, Wizard.GetCachedParameter(Me.portnumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
                 Wizard.SetCachedParameter(Me.portnumber, myTextBox.ParameterNumber, newMax)
             ElseIf (Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin)) Then
-                'CMGMM00003439 modified the warning message
                 Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF700H_RampRates_Page2.NewMinChange, Wizard.GetCachedParameter(Me.portnumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
                 Wizard.SetCachedParameter(Me.portnumber, myTextBox.ParameterNumber, newMin)
@@ -231,7 +227,6 @@ Public Class PF700H_RampRates_Page
         ' ceiling of 19200 is 320 × 60.
         Dim igrid As Integer = Wizard.GetCachedParameter(Me.portnumber, 79).pi.nValue
 
-        'CR 57783
         If igrid = 0 Or igrid = 2 Then
             SetMinMax(Me.maxspeedTextBox, "320" & NumberFormatInfo.CurrentInfo.NumberDecimalSeparator & "0", "5" & NumberFormatInfo.CurrentInfo.NumberDecimalSeparator & "0")
             ' Min speed may not exceed the cached max speed, and reverse speed runs from minus max
@@ -508,7 +503,6 @@ Public Class PF700H_RampRates_Page
     ''' and P82 as they are at that moment.
     ''' </summary>
     Private Sub PF700H_RampRates_Page_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
-        'CR57977
         ModifyMinMax()
     End Sub
 End Class
