@@ -332,8 +332,6 @@ Public Class PF700H_RampRates_Page
             If acceltime1TextBox.IsValid Then
 
 
-                Dim ActualAcceleration As String = acceltime2TextBox.Text
-                Dim TestActualAccelerationInt As Double = -1
                 Dim decimalPosition As Double
 
 
@@ -375,8 +373,6 @@ Public Class PF700H_RampRates_Page
             Modify = False
             If deceltime1TextBox.IsValid Then
 
-                Dim ActualAcceleration As String = deceltime2TextBox.Text
-                Dim TestActualAccelerationInt As Double = -1
                 Dim decimalPosition As Double
 
 
