@@ -225,9 +225,9 @@ Public Class PF700H_RampRates_Page
 
         ' P79 at 0 or 2 selects the Hz limits; any other value selects the RPM limits. The RPM
         ' ceiling of 19200 is 320 × 60.
-        Dim igrid As Integer = Wizard.GetCachedParameter(Me.portnumber, 79).pi.nValue
+        Dim speedUnits As Integer = Wizard.GetCachedParameter(Me.portnumber, 79).pi.nValue
 
-        If igrid = 0 Or igrid = 2 Then
+        If speedUnits = 0 Or speedUnits = 2 Then
             SetMinMax(Me.maxspeedTextBox, "320" & NumberFormatInfo.CurrentInfo.NumberDecimalSeparator & "0", "5" & NumberFormatInfo.CurrentInfo.NumberDecimalSeparator & "0")
             ' Min speed may not exceed the cached max speed, and reverse speed runs from minus max
             ' speed up to zero, so this has to rerun whenever P82 changes.
@@ -332,7 +332,7 @@ Public Class PF700H_RampRates_Page
             If acceltime1TextBox.IsValid Then
 
 
-                Dim decimalPosition As Double
+                Dim sCurvePercent As Double
 
 
                 ' The actual time is refreshed from the set time whenever the set time holds text,
@@ -340,11 +340,11 @@ Public Class PF700H_RampRates_Page
                 If acceltime1TextBox.Text <> String.Empty Then
 
                     Dim i As Integer
-                    decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(portnumber, 146).piEng.strEngValue)
+                    sCurvePercent = Convert.ToDouble(Wizard.GetCachedParameter(portnumber, 146).piEng.strEngValue)
                     ' The actual time is the set time stretched by the S-curve percentage and kept
                     ' to one decimal. Example: 10.0 s with P146 at 20 gives CInt(10 × 1.2 × 10) =
                     ' 120, shown as "12.0". CInt rounds halves to even.
-                    i = CInt((Convert.ToDouble(acceltime1TextBox.Text)) * (1 + (decimalPosition / 100)) * 10)
+                    i = CInt((Convert.ToDouble(acceltime1TextBox.Text)) * (1 + (sCurvePercent / 100)) * 10)
 
                     acceltime2TextBox.Text = (Convert.ToDouble(i) / 10).ToString()
 
@@ -373,14 +373,14 @@ Public Class PF700H_RampRates_Page
             Modify = False
             If deceltime1TextBox.IsValid Then
 
-                Dim decimalPosition As Double
+                Dim sCurvePercent As Double
 
 
                 If deceltime1TextBox.Text <> String.Empty Then
 
                     Dim i As Integer
-                    decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
-                    i = CInt((Convert.ToDouble(deceltime1TextBox.Text)) * (1 + (decimalPosition / 100)) * 10)
+                    sCurvePercent = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
+                    i = CInt((Convert.ToDouble(deceltime1TextBox.Text)) * (1 + (sCurvePercent / 100)) * 10)
 
                     deceltime2TextBox.Text = (Convert.ToDouble(i) / 10).ToString()
 
@@ -408,11 +408,11 @@ Public Class PF700H_RampRates_Page
             ' clears the set-time box instead.
             If IsNumeric(acceltime2TextBox.Text) And acceltime2TextBox.Text.Length < 8 Then
                 Dim i As Integer
-                Dim decimalPosition As Double
-                decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
+                Dim sCurvePercent As Double
+                sCurvePercent = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
                 ' Inverse of the accel calculation. Example: 12.0 with P146 at 20 gives CInt(12 /
                 ' 1.2 × 10) = 100, so the set time becomes "10.0".
-                i = CInt((Convert.ToDouble(acceltime2TextBox.Text)) / (1 + (decimalPosition / 100)) * 10)
+                i = CInt((Convert.ToDouble(acceltime2TextBox.Text)) / (1 + (sCurvePercent / 100)) * 10)
                 acceltime1TextBox.Text = (Convert.ToDouble(i) / 10).ToString()
 
                 If (acceltime1TextBox.Text.IndexOf(NumberFormatInfo.CurrentInfo.NumberDecimalSeparator) < 0) Then
@@ -434,9 +434,9 @@ Public Class PF700H_RampRates_Page
             Modify = False
             If IsNumeric(deceltime2TextBox.Text) And deceltime2TextBox.Text.Length < 8 Then
                 Dim i As Integer
-                Dim decimalPosition As Double
-                decimalPosition = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
-                i = CInt((Convert.ToDouble(deceltime2TextBox.Text)) / (1 + (decimalPosition / 100)) * 10)
+                Dim sCurvePercent As Double
+                sCurvePercent = Convert.ToDouble(Wizard.GetCachedParameter(Me.portnumber, 146).piEng.strEngValue)
+                i = CInt((Convert.ToDouble(deceltime2TextBox.Text)) / (1 + (sCurvePercent / 100)) * 10)
                 deceltime1TextBox.Text = (Convert.ToDouble(i) / 10).ToString()
 
                 If (deceltime1TextBox.Text.IndexOf(NumberFormatInfo.CurrentInfo.NumberDecimalSeparator) < 0) Then
