@@ -140,7 +140,6 @@ Public Class PF700H_SpeedTorqueControl_Page
     End Function
 
     Public Overrides Function ApplyChanges() As SylaTec.WriteResult
-        Dim family As Boolean = False
         ' this code prevents settings from being updated prematurely
         If Not WizardPageLoaded Then
             Return New SylaTec.WriteResult
