@@ -447,14 +447,14 @@ Public Class PF700H_SpeedTorqueControl_Page
     ''' </summary>
     Protected Function IntToBinaryString(ByVal initialInt As Long) As String
         Dim count As Integer
-        Dim temp As Long = Math.Pow(2, Bits)
+        Dim bitValue As Long = Math.Pow(2, Bits)
         Dim scratch As String = ""
 
         For count = Bits - 1 To 0 Step -1
-            temp = temp / 2
-            If initialInt >= temp Then
+            bitValue = bitValue / 2
+            If initialInt >= bitValue Then
                 scratch = scratch + "1"
-                initialInt = initialInt - temp
+                initialInt = initialInt - bitValue
             Else
                 scratch = scratch + "0"
             End If
