@@ -80,7 +80,7 @@ Public Class PF700VC_StopBrakeModes_Page
         If IsOnline Then
             '27.10.2010: Maximum current rating is maintained even if 
             'a wrong name plate rating is selected
-            SetMinMax(dcbrakelevelTextBox, MultInternaltoEng(28, 1.0), CStr(0))
+            SetMinMax(dcbrakelevelTextBox, MultInternaltoEng(28, 1.0), "0")
 
         Else
 
@@ -110,7 +110,7 @@ Public Class PF700VC_StopBrakeModes_Page
                 If sCurrent.IndexOf("A") > 0 Then
                     sCurrent = sCurrent.Substring(0, sCurrent.IndexOf("A"))
                     If IsNumeric(sCurrent) Then
-                        SetMinMax(dcbrakelevelTextBox, (Convert.ToDouble(sCurrent) * 1.0).ToString, CStr(0))
+                        SetMinMax(dcbrakelevelTextBox, (Convert.ToDouble(sCurrent) * 1.0).ToString, "0")
                     Else
                         dcbrakelevelTextBox.OverrideParameterBounds = False
                     End If
