@@ -84,19 +84,19 @@ Public Class PF700VC_StopBrakeModes_Page
 
         Else
 
-            Dim EngValue As String
+            Dim ratingText As String
             Dim sCurrent As String
-            EngValue = ""
-            DeviceAccessObj.GetDeviceConfigurationText(portNumber, EngValue)
+            ratingText = ""
+            DeviceAccessObj.GetDeviceConfigurationText(portNumber, ratingText)
             sCurrent = "0"
             ' An "A" at index 0 is ignored. Starting from "V" skips the voltage digits. For
             ' example, "480V 12.5A" becomes "V 12.5A", then "12.5A", then "12.5", which is the
             ' max.
-            If EngValue.IndexOf("A") > 0 Then
-                If EngValue.IndexOf("V") > 0 Then
-                    sCurrent = EngValue.Substring(EngValue.IndexOf("V"))
+            If ratingText.IndexOf("A") > 0 Then
+                If ratingText.IndexOf("V") > 0 Then
+                    sCurrent = ratingText.Substring(ratingText.IndexOf("V"))
                 Else
-                    sCurrent = EngValue
+                    sCurrent = ratingText
                 End If
                 ' Strips leading non-digit characters. An empty string ends the loop and fails the
                 ' check below.
