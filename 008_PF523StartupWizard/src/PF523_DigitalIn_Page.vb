@@ -19,7 +19,7 @@ Public Class PF523_DigitalIn_Page
         InitializeComponent()
         ' The parent's port replaces the designer's 0, so each control addresses the same device
         ' port as the parent.
-        Me.portNumber = CType(parent, RADrvAPIForm).PortNumber
+        Me.portNumber = parent.PortNumber
         stopModeComboBox.PortNumber = portNumber
         startSourceComboBox.PortNumber = portNumber
         startSource2ComboBox.PortNumber = portNumber
