@@ -1523,9 +1523,7 @@ Public Class UploadThread
             End If
 
         Next
-        Dim myMessage1 As String
-        myMessage1 = System.Environment.NewLine
-        myMainForm.ThreadSafeAppendText(myMessage1)
+        myMainForm.ThreadSafeAppendText(System.Environment.NewLine)
 
     End Sub
 
@@ -1839,9 +1837,7 @@ Public Class UploadThread
         iReturnCode = myDeviceAccess.SendGeneric(port, 0, queueId, 0, 1, arrData, numInstances)
         ' If the count cannot be read, the section ends after its header and the upload continues.
         If iReturnCode <> 0 Then
-            Dim myMessage1 As String
-            myMessage1 = String.Format(My.Resources.UploadThread.CannotGetNumOfQueueEntries, queueName, port.ToString()) & System.Environment.NewLine
-            myMainForm.ThreadSafeAppendText(myMessage1)
+            myMainForm.ThreadSafeAppendText(String.Format(My.Resources.UploadThread.CannotGetNumOfQueueEntries, queueName, port.ToString()) & System.Environment.NewLine)
 
             Exit Sub
         End If
