@@ -15,8 +15,7 @@ Public Class PF525_MotorControl_Page
     End Sub
 
     ''' <summary>
-    ''' The parent must be a RADrvAPIForm or the cast throws InvalidCastException. The listed
-    ''' controls are moved from the designer's port 0 to the parent's port.
+    ''' The listed controls are moved from the designer's port 0 to the parent's port.
     ''' </summary>
     Public Sub New(ByVal parent As TreeWizardForm)
         MyBase.New()
@@ -25,7 +24,7 @@ Public Class PF525_MotorControl_Page
         InitializeComponent()
 
         'Add any initialization after the InitializeComponent() call
-        portNumber = CType(parent, RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
         torqperfmodeComboBox.PortNumber = portNumber
         startboostTextBox.PortNumber = portNumber
         breakvoltageTextBox.PortNumber = portNumber
@@ -79,13 +78,13 @@ Public Class PF525_MotorControl_Page
         If Me.DesignMode Then Exit Sub
 
         ' Set up Tooltip text
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.torqperfmodeLabel, "[P39 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 39).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.torqperfmodeLabel, "[P39 - " + Wizard.GetCachedParameter(portNumber, 39).pi.strName + "]")
         ' Each tooltip reads "[P<number> - <cached name>]".
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.boostselectLabel, "[P530 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 530).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.startboostLabel, "[P531 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 531).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.breakvoltageLabel, "[P532 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 532).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.breakfrequencyLabel, "[P533 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 533).pi.strName + "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(Me.maxvoltageLabel, "[P534 - " + CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 534).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.boostselectLabel, "[P530 - " + Wizard.GetCachedParameter(portNumber, 530).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.startboostLabel, "[P531 - " + Wizard.GetCachedParameter(portNumber, 531).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.breakvoltageLabel, "[P532 - " + Wizard.GetCachedParameter(portNumber, 532).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.breakfrequencyLabel, "[P533 - " + Wizard.GetCachedParameter(portNumber, 533).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(Me.maxvoltageLabel, "[P534 - " + Wizard.GetCachedParameter(portNumber, 534).pi.strName + "]")
 
     End Sub
 
@@ -100,7 +99,7 @@ Public Class PF525_MotorControl_Page
     End Sub
 
     Private Sub UnsetInfoDueToTextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles startboostTextBox.TextChanged, breakvoltageTextBox.TextChanged, breakfrequencyTextBox.TextChanged, maxvoltageTextBox.TextChanged
-        CType(Wizard, RADrvAPIForm).WizardInfoProvider.SetError(CType(sender, Control), "")
+        Wizard.WizardInfoProvider.SetError(CType(sender, Control), "")
     End Sub
 
     Protected Function MultInternaltoEng(ByVal Parameter As Integer, ByVal MultFactor As Double) As String
@@ -110,7 +109,7 @@ Public Class PF525_MotorControl_Page
         ' CInt rounds half to even and throws OverflowException outside the Integer range. For
         ' example, a cached value of 5 with a factor of 0.5 gives 2.5, which becomes 2, and that
         ' is then converted to engineering text.
-        tempValue = CInt(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Parameter).pi.nValue * MultFactor)
+        tempValue = CInt(Wizard.GetCachedParameter(portNumber, Parameter).pi.nValue * MultFactor)
 
         DeviceAccessObj.ConvertParameterInternalValueToEngineer(portNumber, Parameter, tempValue, retStr)
 
@@ -161,7 +160,7 @@ Public Class PF525_MotorControl_Page
 
 
         Dim fc As Integer
-        Dim port As Integer = CType(Wizard, RADrvAPIForm).PortNumber
+        Dim port As Integer = Wizard.PortNumber
         Dim maj As Integer, min As Integer, fr As String = ""
         Call DeviceAccessObj.GetFamilyCode(portNumber, fc)
         Call DeviceAccessObj.GetProductRev(port, maj, min, fr)
