@@ -56,42 +56,42 @@ Partial Public Class PF525_SpeedControl_Page
 
         ' Each tooltip reads "[Pnnn - name]", with the name taken from the cached parameter on
         ' this port. For example, lblPIDRefSelect shows P459.
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDRefSelect, "[P459 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 459).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDFdbackSel, "[P460 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 460).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDTrimSel, "[P458 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 458).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDTrimHi, "[P456 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 456).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDTrimLo, "[P457 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 457).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDPropGain, "[P461 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 461).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDIntegTime, "[P462 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 462).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDDiffRate, "[P463 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 463).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDSetpoint, "[P464 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 464).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDDeadband, "[P465 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 465).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDPreload, "[P466 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 466).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPIDInvertErr, "[P467 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 467).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDRefSelect, "[P459 - " & Wizard.GetCachedParameter(portNumber, 459).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDFdbackSel, "[P460 - " & Wizard.GetCachedParameter(portNumber, 460).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDTrimSel, "[P458 - " & Wizard.GetCachedParameter(portNumber, 458).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDTrimHi, "[P456 - " & Wizard.GetCachedParameter(portNumber, 456).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDTrimLo, "[P457 - " & Wizard.GetCachedParameter(portNumber, 457).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDPropGain, "[P461 - " & Wizard.GetCachedParameter(portNumber, 461).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDIntegTime, "[P462 - " & Wizard.GetCachedParameter(portNumber, 462).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDDiffRate, "[P463 - " & Wizard.GetCachedParameter(portNumber, 463).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDSetpoint, "[P464 - " & Wizard.GetCachedParameter(portNumber, 464).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDDeadband, "[P465 - " & Wizard.GetCachedParameter(portNumber, 465).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDPreload, "[P466 - " & Wizard.GetCachedParameter(portNumber, 466).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPIDInvertErr, "[P467 - " & Wizard.GetCachedParameter(portNumber, 467).pi.strName & "]")
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2RefSel, "[P471 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 471).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2FdbckSel, "[P472 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 472).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2TrimSel, "[P470 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 470).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2TrimHi, "[P468 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 468).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2TrimLo, "[P469 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 469).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2PropGain, "[P473 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 473).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2IntegTime, "[P474 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 474).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2DiffRate, "[P475 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 475).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2Setpoint, "[P476 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 476).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2Deadband, "[P477 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 477).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2Preload, "[P478 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 478).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPID2InvertErr, "[P479 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 479).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2RefSel, "[P471 - " & Wizard.GetCachedParameter(portNumber, 471).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2FdbckSel, "[P472 - " & Wizard.GetCachedParameter(portNumber, 472).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2TrimSel, "[P470 - " & Wizard.GetCachedParameter(portNumber, 470).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2TrimHi, "[P468 - " & Wizard.GetCachedParameter(portNumber, 468).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2TrimLo, "[P469 - " & Wizard.GetCachedParameter(portNumber, 469).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2PropGain, "[P473 - " & Wizard.GetCachedParameter(portNumber, 473).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2IntegTime, "[P474 - " & Wizard.GetCachedParameter(portNumber, 474).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2DiffRate, "[P475 - " & Wizard.GetCachedParameter(portNumber, 475).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2Setpoint, "[P476 - " & Wizard.GetCachedParameter(portNumber, 476).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2Deadband, "[P477 - " & Wizard.GetCachedParameter(portNumber, 477).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2Preload, "[P478 - " & Wizard.GetCachedParameter(portNumber, 478).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPID2InvertErr, "[P479 - " & Wizard.GetCachedParameter(portNumber, 479).pi.strName & "]")
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblAnalogLoss, "[P94 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 94).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblLineHigh, "[P92 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 92).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblLineLow, "[P91 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 91).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblAnalogLoss, "[P94 - " & Wizard.GetCachedParameter(portNumber, 94).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblLineHigh, "[P92 - " & Wizard.GetCachedParameter(portNumber, 92).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblLineLow, "[P91 - " & Wizard.GetCachedParameter(portNumber, 91).pi.strName & "]")
         ' P93 goes through UpdateToolTipAndVisible because it may be hidden. The neighbouring
         ' analog parameters always get a tooltip.
         UpdateToolTipAndVisible(lblBiPolar, Nothing, cmbBiPolar, portNumber, 93)
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblAnalogALoss, "[P97 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 97).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblLineHighA, "[P96 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 96).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblLineLowA, "[P95 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 95).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblAnalogALoss, "[P97 - " & Wizard.GetCachedParameter(portNumber, 97).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblLineHighA, "[P96 - " & Wizard.GetCachedParameter(portNumber, 96).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblLineLowA, "[P95 - " & Wizard.GetCachedParameter(portNumber, 95).pi.strName & "]")
 
         UpdateToolTipAndVisible(preset0Label, preset0Label2, preset0TextBox, portNumber, 410)
         UpdateToolTipAndVisible(preset1Label, preset1Label2, preset1TextBox, portNumber, 411)
@@ -116,12 +116,12 @@ Partial Public Class PF525_SpeedControl_Page
         UpdateToolTipAndVisible(lblSpeedReference2, Nothing, cmbSpeedReference2, portNumber, cmbSpeedReference2.ParameterNumber)
         UpdateToolTipAndVisible(lblSpeedReference3, Nothing, cmbSpeedReference3, portNumber, cmbSpeedReference3.ParameterNumber)
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblMOPResetSel, "[P428 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 428).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblMOPPreload, "[P429 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 429).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblMOPTime, "[P430 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 430).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblMOPResetSel, "[P428 - " & Wizard.GetCachedParameter(portNumber, 428).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblMOPPreload, "[P429 - " & Wizard.GetCachedParameter(portNumber, 429).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblMOPTime, "[P430 - " & Wizard.GetCachedParameter(portNumber, 430).pi.strName & "]")
 
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblPulse, "[P537 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 537).pi.strName & "]")
-        CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(lblEncoderPPR, "[P527 - " & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 527).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblPulse, "[P537 - " & Wizard.GetCachedParameter(portNumber, 537).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(lblEncoderPPR, "[P527 - " & Wizard.GetCachedParameter(portNumber, 527).pi.strName & "]")
 
         ' initialize state
         Dirty = False
@@ -149,7 +149,7 @@ Partial Public Class PF525_SpeedControl_Page
                                         ByVal portNumber As Integer, _
                                         ByVal parNum As Integer)
         ' Get the cached parameter
-        Dim parameter As CachedParameter = CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, parNum)
+        Dim parameter As CachedParameter = Wizard.GetCachedParameter(portNumber, parNum)
 
         ' If it is marked as hidden, hide it and disable it to avoid
         ' pages collecting its value and writing it to the device
@@ -162,7 +162,7 @@ Partial Public Class PF525_SpeedControl_Page
             ctrl.Enabled = False
         Else
             ' otherwise set the tooltip
-            CType(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(label, String.Format("[P{0} - {1}]", parNum, parameter.pi.strName))
+            Wizard.WizardToolTip.SetToolTip(label, String.Format("[P{0} - {1}]", parNum, parameter.pi.strName))
         End If
     End Sub
 

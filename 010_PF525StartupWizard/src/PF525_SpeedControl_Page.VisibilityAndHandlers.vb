@@ -19,7 +19,7 @@ Partial Public Class PF525_SpeedControl_Page
         ' The limit for txtMinFreq is symmetric around zero, taken from the cached value of
         ' parameter 43 and its negation. For example, "60.00" gives a maximum of "60.00" and a
         ' minimum of "-60.00".
-        SetMinMax(txtMinFreq, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 43).piEng.strEngValue, "-" & CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, 43).piEng.strEngValue)
+        SetMinMax(txtMinFreq, Wizard.GetCachedParameter(portNumber, 43).piEng.strEngValue, "-" & Wizard.GetCachedParameter(portNumber, 43).piEng.strEngValue)
     End Sub
 
     ''' <summary>
@@ -30,14 +30,14 @@ Partial Public Class PF525_SpeedControl_Page
     ''' </summary>
     Protected Sub SetMinMax(ByRef myTextBox As ParameterTextBox, ByVal newMax As String, ByVal newMin As String)
         If myTextBox.ParameterNumber > 0 Then
-            If Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
-                CType(Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF525_SpeedControl_Page2.NewMaxChange, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
+            If Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) > Convert.ToDouble(newMax) Then
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF525_SpeedControl_Page2.NewMaxChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMax))
                 myTextBox.Text = newMax
-                CType(Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
-            ElseIf Convert.ToDouble(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
-                CType(Wizard, RADrvAPIForm).WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF525_SpeedControl_Page2.NewMinChange, CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
+                Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMax)
+            ElseIf Convert.ToDouble(Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue) < Convert.ToDouble(newMin) Then
+                Wizard.WizardInfoProvider.SetError(myTextBox, String.Format(My.Resources.PF525_SpeedControl_Page2.NewMinChange, Wizard.GetCachedParameter(portNumber, myTextBox.ParameterNumber).piEng.strEngValue, newMin))
                 myTextBox.Text = newMin
-                CType(Wizard, RADrvAPIForm).SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
+                Wizard.SetCachedParameter(portNumber, myTextBox.ParameterNumber, newMin)
             End If
 
             myTextBox.UserEngMaxValue = newMax
@@ -233,7 +233,7 @@ Partial Public Class PF525_SpeedControl_Page
         Dim newEnabled As Boolean = False
         ' This reads the cached parameter, not the combo. A value of 0 means no trim source, and
         ' it disables both limits and their labels.
-        If CType(Wizard, RADrvAPIForm).GetCachedParameter(cmbPID2TrimSel.ParameterID).pi.nValue <> 0 Then
+        If Wizard.GetCachedParameter(cmbPID2TrimSel.ParameterID).pi.nValue <> 0 Then
             newEnabled = True
         End If
 
@@ -249,7 +249,7 @@ Partial Public Class PF525_SpeedControl_Page
         Dim newEnabled As Boolean = False
         ' As with PID2, the trim limits and labels are enabled only when the cached selection is
         ' nonzero.
-        If CType(Wizard, RADrvAPIForm).GetCachedParameter(cmbPIDTrimSel.ParameterID).pi.nValue <> 0 Then
+        If Wizard.GetCachedParameter(cmbPIDTrimSel.ParameterID).pi.nValue <> 0 Then
             newEnabled = True
         End If
 
