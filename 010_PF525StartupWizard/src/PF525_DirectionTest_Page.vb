@@ -80,7 +80,7 @@ Public Class PF525_DirectionTest_Page
         parametersToWrite.Add(37)
         parametersToWrite.Add(431)
         parametersToWrite.Add(47)
-        Dim nValue As Integer
+        Dim connectedPort As Integer
         Dim family As Integer
         Dim productRev As Integer
         Dim IDType As Integer
@@ -103,10 +103,10 @@ Public Class PF525_DirectionTest_Page
         ' This must run after the list is complete, because it snapshots each listed parameter
         ' once. The STOREDVALUES.Count guard keeps a second load from adding duplicates.
         CreatePendingChanges(True)
-        nValue = 0
+        connectedPort = 0
         'get portnumber connected
-        DeviceAccessObj.GetConnectedPortValue(nValue)
-        If nValue < 0 Then
+        DeviceAccessObj.GetConnectedPortValue(connectedPort)
+        If connectedPort < 0 Then
             speedReferenceComboBox.Visible = True
             speedReferenceComboBox.Enabled = True
             motorcontrolLabel.Visible = True
@@ -634,8 +634,8 @@ Public Class PF525_DirectionTest_Page
         End If
     End Sub
     Protected Sub checkStartSource()
-        Dim nValue As Integer
-        DeviceAccessObj.GetConnectedPortValue(nValue)
+        Dim connectedPort As Integer
+        DeviceAccessObj.GetConnectedPortValue(connectedPort)
         Dim expectedStartSource As Integer = GetStartSourceEnumForConnectedPort()
         ' Only the first override records the original. If 46 already matches, StartSourceSet
         ' stays False and nothing is restored later.
