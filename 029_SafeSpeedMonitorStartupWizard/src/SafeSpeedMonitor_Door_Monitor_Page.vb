@@ -26,8 +26,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     End Sub
 
     ''' <summary>
-    ''' The parent must be an RADrvAPIForm, or the cast below throws. portNumber selects which
-    ''' drive's cached parameters every later call reads and writes.
+    ''' portNumber selects which drive's cached parameters every later call reads and writes.
     ''' </summary>
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
         MyBase.New()
@@ -38,7 +37,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         'Add any initialization after the InitializeComponent() call
 
         'get number for this drive
-        portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        portNumber = parent.PortNumber
 
     End Sub
 
@@ -54,32 +53,32 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         End If
 
         'Setup the tooltips
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(InputLabel, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_1, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_2, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_3, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_4, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_5, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_6, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMInRadioButton_7, "[" & Param_DMInput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(OutputLabel, "[" & Param_DMOutput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMOutRadioButton_1, "[" & Param_DMOutput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMOutRadioButton_2, "[" & Param_DMOutput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(DMOutRadioButton_3, "[" & Param_DMOutput.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(PulseGroupBox, "[" & Param_PulseDoor.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOn, "[" & Param_PulseDoor.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOff, "[" & Param_PulseDoor.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(InputLabel, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_1, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_2, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_3, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_4, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_5, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_6, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMInRadioButton_7, "[" & Param_DMInput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMInput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(OutputLabel, "[" & Param_DMOutput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMOutRadioButton_1, "[" & Param_DMOutput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMOutRadioButton_2, "[" & Param_DMOutput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(DMOutRadioButton_3, "[" & Param_DMOutput.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DMOutput).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(PulseGroupBox, "[" & Param_PulseDoor.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(PulseTestOn, "[" & Param_PulseDoor.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(PulseTestOff, "[" & Param_PulseDoor.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_PulseDoor).pi.strName & "]")
 
         'Add change event handler
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, New SylaTec.ParameterValueEventHandler(AddressOf ChangeEventSafetyMode)
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, New SylaTec.ParameterValueEventHandler(AddressOf ChangeEventSafetyMode)
         ' Both events are handled because the allowed input choices depend on safety mode and
         ' cascaded configuration together, and the output choices depend on cascaded
         ' configuration.
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, New SylaTec.ParameterValueEventHandler(AddressOf ChangeEventCascadedConfig)
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).ParameterValueChangeEvent, New SylaTec.ParameterValueEventHandler(AddressOf ChangeEventCascadedConfig)
 
         'Get the cascaded configuration and safety mode
-        cascadedConfigValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
-        safetyModeValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        cascadedConfigValue = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
+        safetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
 
         ' The input needs both values, so both are read before any setup runs. Each Setup call may
         ' correct an invalid cached value and set Dirty before the page is shown.
@@ -113,20 +112,20 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         End If
 
         ' The cached internal value goes through a string and then CLng before it is written.
-        dataString = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue, String)
-        ret += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(dataString), Param_DMInput)
+        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue, String)
+        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_DMInput)
         If ret.HasMajorErrors Then
             Return ret
         End If
 
-        dataString = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue, String)
-        ret += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(dataString), Param_DMOutput)
+        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue, String)
+        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_DMOutput)
         If ret.HasMajorErrors Then
             Return ret
         End If
 
-        dataString = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).InternalValue, String)
-        ret += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(dataString), Param_PulseDoor)
+        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue, String)
+        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_PulseDoor)
         If ret.HasMajorErrors Then
             Return ret
         End If
@@ -152,9 +151,9 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         'Include the base pending changes.
         l = New System.Collections.ArrayList
         l.AddRange(MyBase.GetPendingChanges)
-        l.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_DMInput, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).piEng.strEngValue))
-        l.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_DMOutput, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).piEng.strEngValue))
-        l.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_PulseDoor, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).piEng.strEngValue))
+        l.AddRange(Wizard.GetPendingChangesForParameter(Param_DMInput, Wizard.GetCachedParameter(portNumber, Param_DMInput).piEng.strEngValue))
+        l.AddRange(Wizard.GetPendingChangesForParameter(Param_DMOutput, Wizard.GetCachedParameter(portNumber, Param_DMOutput).piEng.strEngValue))
+        l.AddRange(Wizard.GetPendingChangesForParameter(Param_PulseDoor, Wizard.GetCachedParameter(portNumber, Param_PulseDoor).piEng.strEngValue))
         Return l
 
     End Function
@@ -169,8 +168,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
 
         If Wizard IsNot Nothing Then
             If DMInRadioButton_1.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
                     Dirty = True
                 End If
             End If
@@ -181,8 +180,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_2.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_2.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 1 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 1 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
                     Dirty = True
                 End If
             End If
@@ -192,8 +191,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_3.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_3.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 2 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(2)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 2 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(2)
                     Dirty = True
                 End If
             End If
@@ -203,8 +202,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_4.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_4.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 3 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(3)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 3 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(3)
                     Dirty = True
                 End If
             End If
@@ -214,8 +213,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_5.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_5.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 4 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(4)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 4 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(4)
                     Dirty = True
                 End If
             End If
@@ -225,8 +224,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_6.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_6.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 5 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(5)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 5 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(5)
                     Dirty = True
                 End If
             End If
@@ -236,8 +235,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMInRadioButton_7_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMInRadioButton_7.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMInRadioButton_7.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 6 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(6)
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 6 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(6)
                     Dirty = True
                 End If
             End If
@@ -252,8 +251,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
 
         If Wizard IsNot Nothing Then
             If DMOutRadioButton_1.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 0 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(0)
                     Dirty = True
                 End If
             End If
@@ -264,8 +263,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMOutRadioButton_2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMOutRadioButton_2.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMOutRadioButton_2.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 1 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(1)
+                If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 1 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(1)
                     Dirty = True
                 End If
             End If
@@ -275,8 +274,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub DMOutRadioButton_3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DMOutRadioButton_3.CheckedChanged
         If Wizard IsNot Nothing Then
             If DMOutRadioButton_3.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
+                If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
+                    Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
                     Dirty = True
                 End If
             End If
@@ -293,7 +292,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
 
         Dim cascadedConfigValue As Integer
 
-        cascadedConfigValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
+        cascadedConfigValue = Wizard.GetCachedParameter(portNumber, Param_CascadedConfig).InternalValue
 
         SetupDMInput(e.InternalValue, cascadedConfigValue)
 
@@ -307,7 +306,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
 
         Dim safetyModeValue As Integer
 
-        safetyModeValue = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        safetyModeValue = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
 
         SetupDMInput(safetyModeValue, e.InternalValue)
         SetupDMOutput(e.InternalValue)
@@ -332,9 +331,9 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
             If SafetyModeValue = 1 Or SafetyModeValue = 3 Or SafetyModeValue = 5 Or SafetyModeValue = 7 Then
                 'input must be disabled
 
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
                     Dirty = True
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
                 End If
 
 
@@ -349,9 +348,9 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
             ElseIf SafetyModeValue = 2 Or SafetyModeValue = 4 Or SafetyModeValue = 6 Then
                 'input cannot be disabled
 
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue = 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue = 0 Then
                     Dirty = True
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
+                    Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
                 End If
 
                 Me.DMInRadioButton_1.Enabled = False
@@ -377,9 +376,9 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
 
         ElseIf SafetyModeValue = 0 Or SafetyModeValue = 8 Or SafetyModeValue = 9 Or SafetyModeValue = 10 Then
             'SLS, SMS, SMT, SBC
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue = 6 Then
+            If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue = 6 Then
                 Dirty = True
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
             End If
 
             Me.DMInRadioButton_1.Enabled = True
@@ -393,7 +392,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         End If
 
         'Find and check the correct DM input radio button
-        Select Case CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue
             Case 0
                 DMInRadioButton_1.Checked = True
             Case 1
@@ -412,15 +411,15 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
             ' value the even safety modes allow.
             Case Else
                 If DMInRadioButton_1.Enabled Then
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
+                    If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 0 Then
                         Dirty = True
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
+                        Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(0)
                     End If
                     DMInRadioButton_1.Checked = True
                 Else
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 1 Then
+                    If Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue <> 1 Then
                         Dirty = True
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
+                        Wizard.GetCachedParameter(portNumber, Param_DMInput).SetInternalValue(1)
                     End If
                     DMInRadioButton_2.Checked = True
                 End If
@@ -438,8 +437,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         If CascadedConfigValue = 1 Or CascadedConfigValue = 2 Then 'cascaded config is in-cabinet or cable
             'only "or" option is allowed so 
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
+            If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
+                Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
                 Dirty = True
             End If
 
@@ -457,7 +456,7 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
         End If
 
         'Find and check the correct DM output radio button, except in error
-        Select Case CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue
             Case 0
                 DMOutRadioButton_1.Checked = True
             Case 1
@@ -470,14 +469,14 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
                 'corrupt data, use first available setting
                 If DMOutRadioButton_2.Enabled Then
                     'set for_or
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 1 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(1)
+                    If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 1 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(1)
                         Dirty = True
                     End If
                     DMOutRadioButton_2.Checked = True
                 Else
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
+                    If Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue <> 2 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DMOutput).SetInternalValue(2)
                         Dirty = True
                     End If
                     DMOutRadioButton_3.Checked = True
@@ -492,8 +491,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub PulseTestOn_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PulseTestOn.CheckedChanged
         If Wizard IsNot Nothing Then
             If PulseTestOn.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 0 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(0)
                     Dirty = True
                 End If
             End If
@@ -503,8 +502,8 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub PulseTestOff_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PulseTestOff.CheckedChanged
         If Wizard IsNot Nothing Then
             If PulseTestOff.Checked Then
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 1 Then
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(1)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 1 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(1)
                     Dirty = True
                 End If
             End If
@@ -518,16 +517,16 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Private Sub SetupPulseTest()
 
         'Find and check the correct pulse radio button
-        Select Case CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue
             Case 0
                 PulseTestOn.Checked = True
             Case 1
                 PulseTestOff.Checked = True
             ' Any value other than 0 or 1 is reset to 0 (test on), and the page is marked dirty.
             Case Else
-                If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue <> 0 Then
                     Dirty = True
-                    CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(0)
+                    Wizard.GetCachedParameter(portNumber, Param_PulseDoor).SetInternalValue(0)
                 End If
                 PulseTestOn.Checked = True
         End Select
