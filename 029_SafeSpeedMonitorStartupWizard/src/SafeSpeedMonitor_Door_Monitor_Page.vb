@@ -97,7 +97,6 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
     Public Overrides Function ApplyChanges() As SylaTec.WriteResult
 
         Dim ret As SylaTec.WriteResult
-        Dim dataString As String
 
         ' A page that was never loaded has not checked or corrected its values, so it writes
         ' nothing and returns an empty result.
@@ -111,21 +110,17 @@ Public Class SafeSpeedMonitor_Door_Monitor_Page
             Return ret
         End If
 
-        ' The cached internal value goes through a string and then CLng before it is written.
-        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue, String)
-        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_DMInput)
+        ret += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_DMInput).InternalValue, Param_DMInput)
         If ret.HasMajorErrors Then
             Return ret
         End If
 
-        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue, String)
-        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_DMOutput)
+        ret += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_DMOutput).InternalValue, Param_DMOutput)
         If ret.HasMajorErrors Then
             Return ret
         End If
 
-        dataString = CType(Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue, String)
-        ret += Wizard.WriteInternalValueToParameter(CLng(dataString), Param_PulseDoor)
+        ret += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_PulseDoor).InternalValue, Param_PulseDoor)
         If ret.HasMajorErrors Then
             Return ret
         End If
