@@ -21,8 +21,7 @@ Public Class SafeSpeedMonitor_Feedback_Discrepancy_Page
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
         MyBase.New()
         InitializeComponent()
-        ' The parent must be an RADrvAPIForm, otherwise CType throws InvalidCastException.
-        Me.portNumber = CType(parent, SylaTec.RADrvAPIForm).PortNumber
+        Me.portNumber = parent.PortNumber
 
 
         ' The designer binds every field to port 0. The IDs are rebuilt for this drive's port,
