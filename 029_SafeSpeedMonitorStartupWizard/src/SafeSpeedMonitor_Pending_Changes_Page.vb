@@ -29,7 +29,7 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
     Public Sub New(ByVal parent As SylaTec.TreeWizardForm)
         InitializeComponent()
         ' The parent must be the wizard form type, or the cast throws.
-        Me.portNumber = CType(CType(parent, SafeSpeedMonitorStartupWizard), SylaTec.RADrvAPIForm).PortNumber
+        Me.portNumber = CType(parent, SafeSpeedMonitorStartupWizard).PortNumber
 
 
     End Sub
