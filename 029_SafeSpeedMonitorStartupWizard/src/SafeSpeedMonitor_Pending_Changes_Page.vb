@@ -318,9 +318,8 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
                     If (iError <> 0) Then
                         Dim message1 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
                         Dim caption2 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
-                        Dim resultMessageBox2 As DialogResult
 
-                        resultMessageBox2 = MessageBox.Show(message1, caption2)
+                        MessageBox.Show(message1, caption2)
                         Return
                     End If
                 End If
@@ -333,9 +332,8 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
             If errors.HasMajorErrors Then
                 Dim message4 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorWhileApplying
                 Dim caption5 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
-                Dim resultMessageBox5 As DialogResult
 
-                resultMessageBox5 = MessageBox.Show(message4, caption5)
+                MessageBox.Show(message4, caption5)
             End If
 
             Me.pendingChangesTextBox2.Text = GetPendingChangesString()
@@ -354,9 +352,8 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
                 If (iError <> 0) Then
                     Dim message3 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
                     Dim caption4 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
-                    Dim resultMessageBox4 As DialogResult
 
-                    resultMessageBox4 = MessageBox.Show(message3, caption4)
+                    MessageBox.Show(message3, caption4)
                 End If
             End If
         End If
