@@ -216,15 +216,15 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
             ' in machine byte order.
             Dim data(128) As Byte
             Dim length As Integer = 0
-            Dim error1 As Integer = DeviceAccessObj.SendGeneric(Me.portNumber, 0, 1, 0, 14, data, length)
-            If (error1 <> 0) Then
+            Dim requestError As Integer = DeviceAccessObj.SendGeneric(Me.portNumber, 0, 1, 0, 14, data, length)
+            If (requestError <> 0) Then
                 parentSerial = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.UnknownSerialNumber
             Else
                 statusWord = BitConverter.ToInt64(data, 0)
                 If (CBool(statusWord And &H200000000000000)) Then ' Bit that tell us if password reset is enabled.
                     length = 0
-                    error1 = DeviceAccessObj.SendGeneric(Me.portNumber, 0, 1, 0, 18, data, length)
-                    If (error1 <> 0) Then
+                    requestError = DeviceAccessObj.SendGeneric(Me.portNumber, 0, 1, 0, 18, data, length)
+                    If (requestError <> 0) Then
                         parentSerial = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.UnknownSerialNumber
                     Else
                         ' This hex-encodes the whole 129-byte buffer whatever length reports. 129
@@ -316,10 +316,10 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
                     ' Apply does not go on below if this switch to program mode fails.
                     Dim iError As Integer = DeviceAccessObj.SetParameterValue(portNumber, Param_OperatingMode, 0)
                     If (iError <> 0) Then
-                        Dim message1 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
-                        Dim caption2 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
+                        Dim modeErrorMessage As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
+                        Dim modeErrorCaption As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
 
-                        MessageBox.Show(message1, caption2)
+                        MessageBox.Show(modeErrorMessage, modeErrorCaption)
                         Return
                     End If
                 End If
@@ -330,30 +330,30 @@ Public Class SafeSpeedMonitor_Pending_Changes_Page
             errors = Wizard.ApplyChanges()
 
             If errors.HasMajorErrors Then
-                Dim message4 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorWhileApplying
-                Dim caption5 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
+                Dim applyErrorMessage As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorWhileApplying
+                Dim applyErrorCaption As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
 
-                MessageBox.Show(message4, caption5)
+                MessageBox.Show(applyErrorMessage, applyErrorCaption)
             End If
 
             Me.pendingChangesTextBox2.Text = GetPendingChangesString()
 
-            Dim message2 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.RunModePrompt
-            Dim caption3 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ChangingModesTitle
-            Dim resultMessageBox3 As DialogResult
+            Dim runModeMessage As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.RunModePrompt
+            Dim runModeCaption As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ChangingModesTitle
+            Dim runModeAnswer As DialogResult
 
-            resultMessageBox3 = MessageBox.Show(message2, caption3, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
+            runModeAnswer = MessageBox.Show(runModeMessage, runModeCaption, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation)
 
             ' Answering No leaves the drive in program mode.
-            If resultMessageBox3 = Windows.Forms.DialogResult.No Then
+            If runModeAnswer = Windows.Forms.DialogResult.No Then
                 Return
             Else
                 Dim iError As Integer = DeviceAccessObj.SetParameterValue(portNumber, Param_OperatingMode, 1)
                 If (iError <> 0) Then
-                    Dim message3 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
-                    Dim caption4 As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
+                    Dim modeErrorMessage As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.WrongPassword
+                    Dim modeErrorCaption As String = My.Resources.SafeSpeedMonitor_Pending_Changes_Page2.ErrorTitle
 
-                    MessageBox.Show(message3, caption4)
+                    MessageBox.Show(modeErrorMessage, modeErrorCaption)
                 End If
             End If
         End If
