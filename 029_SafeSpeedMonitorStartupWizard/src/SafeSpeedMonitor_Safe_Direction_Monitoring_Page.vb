@@ -20,7 +20,7 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
         ' The parent must be a SafeSpeedMonitorStartupWizard, or the cast throws. The designer
         ' binds port 0, so the tolerance controls are rebound to the drive's port here, keeping
         ' the parameter number and type.
-        MyBase.portNumber = CType(CType(parent, SafeSpeedMonitorStartupWizard), SylaTec.RADrvAPIForm).PortNumber
+        MyBase.portNumber = CType(parent, SafeSpeedMonitorStartupWizard).PortNumber
         Me.DirectionToleranceParameterDescUnits.ParameterID = New ZenmeTro.ParameterID(portNumber, Me.DirectionToleranceParameterDescUnits.ParameterID.Number, Me.DirectionToleranceParameterDescUnits.ParameterID.Type)
         Me.DirectionToleranceParameterTextBox.PortNumber = portNumber
 
@@ -34,25 +34,25 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
             Exit Sub
         End If
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.SafeDirectionMonitoringCheckBox, "[" & Param_DirectionMonitoring.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.ForwardRadioButton, "[" & Param_DirectionMonitoring.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.ReverseRadioButton, "[" & Param_DirectionMonitoring.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.WhenRadioButton_Always, "[" & Param_DirectionMonitoring.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(Me.WhenRadioButton_During, "[" & Param_DirectionMonitoring.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.SafeDirectionMonitoringCheckBox, "[" & Param_DirectionMonitoring.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.ForwardRadioButton, "[" & Param_DirectionMonitoring.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.ReverseRadioButton, "[" & Param_DirectionMonitoring.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.WhenRadioButton_Always, "[" & Param_DirectionMonitoring.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(Me.WhenRadioButton_During, "[" & Param_DirectionMonitoring.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).pi.strName & "]")
 
         ' These handlers keep the page in step when the same parameters change from another page
         ' or from the drive.
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).ParameterValueChangeEvent, AddressOf ChangeEventDirectionMonitoring
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).ParameterValueChangeEvent, AddressOf ChangeEventDirectionMonitoring
 
         ' All three values are read before any Setup call, because each Setup call ends in
         ' UpdateDirectionMonitoring, which writes the controls' current state into the cached
         ' parameter. The checkbox starts unchecked, so the first call would store 0 before the
         ' saved direction value is restored.
-        Dim SafetyModeValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
-        Dim FeedbackUnitsValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
-        Dim DirectionMonitoringValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue
+        Dim SafetyModeValue As Integer = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        Dim FeedbackUnitsValue As Integer = Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
+        Dim DirectionMonitoringValue As Integer = Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue
 
         ' SetupSafeDirectionMonitoring runs last so the controls end up matching the direction
         ' value read above, after the same safety mode coercion, and the final write reflects that value.
@@ -85,8 +85,8 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
             Return result
         End If
 
-        DirMon = CType(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue, String)
-        result += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(DirMon), Param_DirectionMonitoring)
+        DirMon = CType(Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue, String)
+        result += Wizard.WriteInternalValueToParameter(CLng(DirMon), Param_DirectionMonitoring)
         If result.HasMajorErrors Then
             Return result
         End If
@@ -107,7 +107,7 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
 
         ' Direction monitoring is reported separately because the base class only lists bound
         ' controls.
-        RetArray.AddRange(CType(Me.Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_DirectionMonitoring, CType(Me.Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).piEng.strEngValue))
+        RetArray.AddRange(Me.Wizard.GetPendingChangesForParameter(Param_DirectionMonitoring, Me.Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).piEng.strEngValue))
 
         Return RetArray
 
@@ -118,15 +118,15 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
     End Sub
 
     Private Sub ChangeEventSafetyMode(ByVal sender As Object, ByVal e As SylaTec.ParameterValueEventArgs)
-        SetupDuringRadioButton(CType(e.InternalValue, Integer))
+        SetupDuringRadioButton(e.InternalValue)
     End Sub
 
     Private Sub ChangeEventFeedbackUnits(ByVal sender As Object, ByVal e As SylaTec.ParameterValueEventArgs)
-        SetupFeedbackUnits(CType(e.InternalValue, Integer))
+        SetupFeedbackUnits(e.InternalValue)
     End Sub
 
     Private Sub ChangeEventDirectionMonitoring(ByVal sender As Object, ByVal e As SylaTec.ParameterValueEventArgs)
-        SetupSafeDirectionMonitoring(CType(e.InternalValue, Integer))
+        SetupSafeDirectionMonitoring(e.InternalValue)
     End Sub
 
 
@@ -136,9 +136,9 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
         ' (forward or reverse, during) is turned into 0, monitoring off; 0, 1 and 2 are kept.
         If SafetyModeValue = 1 Or SafetyModeValue = 2 Or SafetyModeValue = 8 Then
             Me.WhenRadioButton_During.Enabled = False
-            Dim DirectionMonitoringValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue
+            Dim DirectionMonitoringValue As Integer = Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue
             If Not (DirectionMonitoringValue = 0 Or DirectionMonitoringValue = 1 Or DirectionMonitoringValue = 2) Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(0)
+                Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(0)
                 Me.Dirty = True
             End If
         Else
@@ -218,35 +218,35 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
             If Me.ForwardRadioButton.Checked Then
                 If Me.WhenRadioButton_Always.Checked Then
                     'set to Dir Mon, Forward, Always
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 1 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(1)
+                    If Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 1 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(1)
                         Me.Dirty = True
                     End If
                 Else
                     'set to Dir Mon, Forward, During
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 3 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(3)
+                    If Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 3 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(3)
                         Me.Dirty = True
                     End If
                 End If
             Else
                 If Me.WhenRadioButton_Always.Checked Then
                     'set to Dir Mon, Reverse, Always
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 2 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(2)
+                    If Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 2 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(2)
                         Me.Dirty = True
                     End If
                 Else
                     'set to Dir Mon, Reverse, During
-                    If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 4 Then
-                        CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(4)
+                    If Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 4 Then
+                        Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(4)
                         Me.Dirty = True
                     End If
                 End If
             End If
         Else
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).SetInternalValue(0)
                 Me.Dirty = True
             End If
         End If
