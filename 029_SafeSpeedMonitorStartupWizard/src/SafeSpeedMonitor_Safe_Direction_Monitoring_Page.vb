@@ -69,7 +69,6 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
 
     Public Overloads Overrides Function ApplyChanges() As SylaTec.WriteResult
 
-        Dim DirMon As String
         Dim result As SylaTec.WriteResult
 
         ' If the page was never loaded its controls were never synced, so nothing is written and
@@ -85,8 +84,7 @@ Public Class SafeSpeedMonitor_Safe_Direction_Monitoring_Page
             Return result
         End If
 
-        DirMon = CType(Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue, String)
-        result += Wizard.WriteInternalValueToParameter(CLng(DirMon), Param_DirectionMonitoring)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_DirectionMonitoring).InternalValue, Param_DirectionMonitoring)
         If result.HasMajorErrors Then
             Return result
         End If
