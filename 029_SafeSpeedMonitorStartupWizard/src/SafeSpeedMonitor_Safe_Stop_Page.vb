@@ -152,7 +152,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
 
         bLoadingPage = True
 
-        ' Every step below casts Wizard and uses the real port, and at design time neither exists.
+        ' Every step below uses Wizard and the real port, and at design time neither exists.
         If (Me.DesignMode) Then
             ' if we are at design time, just skip the rest - nothing can be
             ' done untill the actual portNumber is set.
@@ -183,19 +183,19 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         BlueLinePenWithArrow.CustomStartCap = New AdjustableArrowCap(BlueLinePenWithArrow.Width * 2, BlueLinePenWithArrow.Width * 2, True)
 
         ' set tooltips
-        DirectCast(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseGroupBox, "[" + Param_PulseSS.ToString + " - " + DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(PulseGroupBox, "[" + Param_PulseSS.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
         ' The tooltip reads "[72 - name]" and is set by hand, since the pulse test has no
         ' description control to show the parameter.
-        DirectCast(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOn, "[" + Param_PulseSS.ToString + " - " + DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
-        DirectCast(Wizard, RADrvAPIForm).WizardToolTip.SetToolTip(PulseTestOff, "[" + Param_PulseSS.ToString + " - " + DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(PulseTestOn, "[" + Param_PulseSS.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
+        Wizard.WizardToolTip.SetToolTip(PulseTestOff, "[" + Param_PulseSS.ToString + " - " + Wizard.GetCachedParameter(portNumber, Param_PulseSS).pi.strName + "]")
 
         ' Setup the general page layout and any custom event handlers here.
 
         ' "link" the ParameterValueChangeEvent of SafetyMode parameter so the stop monitoring delay is setup depending on the current value of SafetyMode parameter
-        AddHandler DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafetyMode).ParameterValueChangeEvent, AddressOf ChangeEventSafetyMode
 
         ' get the internal value of the SafetyMode parameter
-        Dim SafetyModevalue As Integer = DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        Dim SafetyModevalue As Integer = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
 
         ' setup stop monitoring delay depending on the current value of SafetyMode parameter
         SetupStopMonitoringDelay(SafetyModevalue)
@@ -247,10 +247,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
 
         ' write the pulse test parameter
 
-        Dim stoType As String = CType(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).InternalValue, String)
+        Dim stoType As String = CType(Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue, String)
 
         ' The cached pulse test value is written on every apply, whether or not it changed.
-        writeResult += DirectCast(Wizard, RADrvAPIForm).WriteInternalValueToParameter(CLng(stoType), Param_PulseSS)
+        writeResult += Wizard.WriteInternalValueToParameter(CLng(stoType), Param_PulseSS)
 
         ' Check for major errors and return if there are any.
         If writeResult.HasMajorErrors Then
@@ -266,7 +266,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         End If
 
         ' get the internal value of the SafetyMode parameter
-        Dim SafetyModeValue As Integer = DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
+        Dim SafetyModeValue As Integer = Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue
 
         ' setup stop monitoring delay depending on the current value of SafetyMode parameter
         SetupStopMonitoringDelay(SafetyModeValue)
@@ -284,7 +284,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     Public Overrides Function GetPendingChanges() As System.Collections.ArrayList
         Dim changes As New ArrayList
         changes.AddRange(MyBase.GetPendingChanges)
-        changes.AddRange(DirectCast(Wizard, RADrvAPIForm).GetPendingChangesForParameter(Param_PulseSS, DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).piEng.strEngValue))
+        changes.AddRange(Wizard.GetPendingChangesForParameter(Param_PulseSS, Wizard.GetCachedParameter(portNumber, Param_PulseSS).piEng.strEngValue))
         Return changes
     End Function
 
@@ -308,7 +308,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If SafetyModeValue = 0 Or SafetyModeValue = 3 Then
 
             ' The text is replaced only when the cached delay (parameter 46) is not already zero.
-            If DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then
+            If Wizard.GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).InternalValue <> 0 Then
                 ' The current culture's decimal separator is used so the text parses in the user's
                 ' locale. For example it becomes "0.0" or "0,0".
                 StopMonitoringDelayParameterTextBox.Text = "0" + Globalization.NumberFormatInfo.CurrentInfo.NumberDecimalSeparator + "0"
@@ -364,7 +364,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         safestopCustomGraph.ClearGraph()
 
         ' get internal value of type of stop parameter
-        oStopCatagory = CType(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, SafeStopTypeParameterComboBox.ParameterNumber).InternalValue, StopCatagory)
+        oStopCatagory = CType(Wizard.GetCachedParameter(portNumber, SafeStopTypeParameterComboBox.ParameterNumber).InternalValue, StopCatagory)
 
         ' For STO, with standstill speed 10 and max stop time 10, the Y axis runs 0..35 and the X
         ' axis 0..(20+10)*2.5 = 75. Shading starts at the stop request.
@@ -374,7 +374,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.ShowGraph = True
 
             ' get current standstill speed value
-            nStandStillSpeedValue = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nStandStillSpeedValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset y axis depending on the standstill speed value
             safestopCustomGraph.YAxisRangeZeroTo = 3.5 * nStandStillSpeedValue
@@ -386,7 +386,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.AddVerticalLine("StopRequest", nStopRequest, My.Resources.SafeSpeedMonitor_Safe_Stop_Page2.StopRequest, RedDottedLinePenWithArrow)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' draw maximum stop time dotted vertical line
             safestopCustomGraph.AddVerticalLine("MaxStopTimeLine", nStopRequest + nMaxStopTime, "", DottedLinePen)
@@ -445,7 +445,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.ShowGraph = True
 
             ' get current standstill speed value
-            nStandStillSpeedValue = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nStandStillSpeedValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset y axis depending on the standstill speed value
             safestopCustomGraph.YAxisRangeZeroTo = 3.5 * nStandStillSpeedValue
@@ -460,13 +460,13 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.AddVerticalLine("StopRequest", nStopRequest, My.Resources.SafeSpeedMonitor_Safe_Stop_Page2.StopRequest, RedDottedLinePenWithArrow)
 
             ' get current Stop Monitoring Delay value
-            nSafeStopMonitorDelay = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeStopMonitorDelay = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' draw safe stop monitor time dotted vertical line
             safestopCustomGraph.AddVerticalLine("SafeStopMonitorTimeLine", nStopRequest + nSafeStopMonitorDelay, "", DottedLinePen)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' draw maximum stop time vertical line
             safestopCustomGraph.AddVerticalLine("MaxStopTimeLine", nStopRequest + nSafeStopMonitorDelay + nMaxStopTime, "", System.Drawing.Pens.Black)
@@ -501,7 +501,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.AddPointsCurve("SlopedCurve", BlackSlopedLine1PointFs, 0.0!, System.Drawing.Pens.Black)
 
             ' draw decleration tolerance dotted curve
-            nDecelTolerance = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nDecelTolerance = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
             ' The percentage becomes a factor, so 10 becomes 1.10. The label visibility test below
             ' relies on a factor of 1 or less meaning no tolerance.
             nDecelTolerance = 1 + nDecelTolerance / 100
@@ -546,7 +546,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.AddVerticalLine("StopRequest", nStopRequest, My.Resources.SafeSpeedMonitor_Safe_Stop_Page2.StopRequest, RedDottedLinePenWithArrow)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' draw maximum stop time dotted vertical line
             safestopCustomGraph.AddVerticalLine("MaxStopTimeLine", nStopRequest + nMaxStopTime, "", DottedLinePen)
@@ -610,7 +610,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If oStopCatagory = StopCatagory.SAFE_TORQUE_OFF Then
 
             ' get current standstill speed value
-            nStandStillSpeedValue = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nStandStillSpeedValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset y axis depending on the standstill speed value
             If (safestopCustomGraph.YAxisRangeZeroTo <> (3.5 * nStandStillSpeedValue)) Then
@@ -657,7 +657,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         ElseIf oStopCatagory = StopCatagory.SAFE_STOP_1 Or oStopCatagory = StopCatagory.SAFE_STOP_2 Then
 
             ' get current standstill speed value
-            nStandStillSpeedValue = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nStandStillSpeedValue = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StandstillSpeedParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset y axis depending on the standstill speed value
             If (safestopCustomGraph.YAxisRangeZeroTo <> (3.5 * nStandStillSpeedValue)) Then
@@ -683,7 +683,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.ChangePointsCurve("SlopedCurve", BlackSlopedLine1PointFs)
 
             ' draw decleration tolerance dotted curve
-            nDecelTolerance = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nDecelTolerance = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
             nDecelTolerance = 1 + nDecelTolerance / 100
             Dim BlackSlopedLine2PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay, Single), CType((((nRandomLineEndY - nStandStillSpeedValue) * nDecelTolerance) + nStandStillSpeedValue), Single))
             Dim BlackSlopedLine4PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay + nMaxStopTime, Single), CType(nStandStillSpeedValue, Single))
@@ -724,7 +724,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If (oStopCatagory = StopCatagory.SAFE_TORQUE_OFF) Then
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset x axis depending on stop request and max stop time
             If (safestopCustomGraph.XAxisRangeZeroTo <> ((nStopRequest + nMaxStopTime) * 2.5)) Then
@@ -764,10 +764,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         ElseIf oStopCatagory = StopCatagory.SAFE_STOP_1 Or oStopCatagory = StopCatagory.SAFE_STOP_2 Then
 
             ' get current Stop Monitoring Delay value
-            nSafeStopMonitorDelay = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeStopMonitorDelay = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset x axis depending on stop request and max stop monitor delay time 
             If (safestopCustomGraph.XAxisRangeZeroTo <> ((nStopRequest + nSafeStopMonitorDelay + nMaxStopTime) * 1.2)) Then
@@ -791,7 +791,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.ChangePointsCurve("SlopedCurve", BlackSlopedLine1PointFs)
 
             ' draw decleration tolerance dotted curve
-            nDecelTolerance = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nDecelTolerance = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
             nDecelTolerance = 1 + nDecelTolerance / 100
             Dim BlackSlopedLine2PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay, Single), CType((((nRandomLineEndY - nStandStillSpeedValue) * nDecelTolerance) + nStandStillSpeedValue), Single))
             Dim BlackSlopedLine4PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay + nMaxStopTime, Single), CType(nStandStillSpeedValue, Single))
@@ -823,7 +823,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         ElseIf (oStopCatagory = StopCatagory.SAFE_TORQUE_OFF_NO_CHECKING) Then
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reposition maximum stop time dotted vertical line depending on the maximum stop time value
             safestopCustomGraph.ChangeVerticalLineLocation("MaxStopTimeLine", nStopRequest + nMaxStopTime)
@@ -875,10 +875,10 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If oStopCatagory = StopCatagory.SAFE_STOP_1 Or oStopCatagory = StopCatagory.SAFE_STOP_2 Then
 
             ' get current Stop Monitoring Delay value
-            nSafeStopMonitorDelay = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeStopMonitorDelay = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' reset x axis depending on stop request and max stop monitor delay time 
             If (safestopCustomGraph.XAxisRangeZeroTo <> ((nStopRequest + nSafeStopMonitorDelay + nMaxStopTime) * 1.2)) Then
@@ -906,7 +906,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             safestopCustomGraph.ChangePointsCurve("SlopedCurve", BlackSlopedLine1PointFs)
 
             ' draw decleration tolerance dotted curve
-            nDecelTolerance = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nDecelTolerance = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
             nDecelTolerance = 1 + nDecelTolerance / 100
             Dim BlackSlopedLine2PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay, Single), CType((((nRandomLineEndY - nStandStillSpeedValue) * nDecelTolerance) + nStandStillSpeedValue), Single))
             Dim BlackSlopedLine4PointF As New PointF(CType(nStopRequest + nSafeStopMonitorDelay + nMaxStopTime, Single), CType(nStandStillSpeedValue, Single))
@@ -939,13 +939,13 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If oStopCatagory = StopCatagory.SAFE_STOP_1 Or oStopCatagory = StopCatagory.SAFE_STOP_2 Then
 
             ' get current Stop Monitoring Delay value
-            nSafeStopMonitorDelay = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nSafeStopMonitorDelay = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopMonitoringDelayParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' get current Maximum Stop Time value
-            nMaxStopTime = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nMaxStopTime = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, MaxStopTimeParameterTextBox.ParameterNumber).piEng.strEngValue)
 
             ' draw decleration tolerance dotted curve
-            nDecelTolerance = Convert.ToDouble(DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
+            nDecelTolerance = Convert.ToDouble(Wizard.GetCachedParameter(portNumber, StopDecelToleranceParameterTextBox.ParameterNumber).piEng.strEngValue)
             ' The percentage becomes a factor, so 10 becomes 1.10. It must stay in the same form
             ' as in SetupNewGraph for the visibility test below.
             nDecelTolerance = 1 + nDecelTolerance / 100
@@ -979,8 +979,8 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If PulseTestOn.Checked Then
             If Not (Wizard Is Nothing) Then
                 ' Without Wizard there is no parameter cache to update.
-                If DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 0 Then
-                    DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(0)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 0 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(0)
                     Dirty = True
                 End If
             End If
@@ -994,8 +994,8 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
         If PulseTestOff.Checked Then
             If Not (Wizard Is Nothing) Then
                 ' The value is updated only when it differs, as in the on handler.
-                If DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 1 Then
-                    DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(1)
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 1 Then
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(1)
                     Dirty = True
                 End If
             End If
@@ -1007,7 +1007,7 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
     ''' means on, and the page is marked dirty so the corrected value is written on apply.
     ''' </summary>
     Private Sub SetupPulseTest()
-        Select Case DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).InternalValue
+        Select Case Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue
             Case 0
                 PulseTestOn.Checked = True
             Case 1
@@ -1015,9 +1015,9 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
             ' The cache is set to 0 before PulseTestOn is checked. The CheckedChanged handler then
             ' finds 0 and leaves it alone.
             Case Else
-                If DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 0 Then
+                If Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue <> 0 Then
                     Dirty = True
-                    DirectCast(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(0)
+                    Wizard.GetCachedParameter(portNumber, Param_PulseSS).SetInternalValue(0)
                 End If
                 PulseTestOn.Checked = True
         End Select
