@@ -247,10 +247,8 @@ Partial Public Class SafeSpeedMonitor_Safe_Stop_Page
 
         ' write the pulse test parameter
 
-        Dim stoType As String = CType(Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue, String)
-
         ' The cached pulse test value is written on every apply, whether or not it changed.
-        writeResult += Wizard.WriteInternalValueToParameter(CLng(stoType), Param_PulseSS)
+        writeResult += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_PulseSS).InternalValue, Param_PulseSS)
 
         ' Check for major errors and return if there are any.
         If writeResult.HasMajorErrors Then
