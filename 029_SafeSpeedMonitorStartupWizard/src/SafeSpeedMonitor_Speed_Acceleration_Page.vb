@@ -54,23 +54,23 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
 
         ' Tooltips read "[number - name]", for example "[61 - <name of parameter 61>]". The name
         ' comes from the cached parameter info.
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxSpeedCheckBox, "[" & Param_MaxSpeedEnabled.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxSpeedStopTypeLabel, "[" & Param_MaxSpeedStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxSpeedStopTypeRadioButton1, "[" & Param_MaxSpeedStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxSpeedStopTypeRadioButton2, "[" & Param_MaxSpeedStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxSpeedCheckBox, "[" & Param_MaxSpeedEnabled.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxSpeedStopTypeLabel, "[" & Param_MaxSpeedStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxSpeedStopTypeRadioButton1, "[" & Param_MaxSpeedStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxSpeedStopTypeRadioButton2, "[" & Param_MaxSpeedStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).pi.strName & "]")
 
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxAccelerationCheckBox, "[" & Param_MaxAccelEnabled.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxAccelerationStopTypeLabel, "[" & Param_MaxAccelStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxAccelerationStopTypeRadioButton1, "[" & Param_MaxAccelStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
-        CType(Wizard, SylaTec.RADrvAPIForm).WizardToolTip.SetToolTip(MaxAccelerationStopTypeRadioButton2, "[" & Param_MaxAccelStopType.ToString & " - " & CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxAccelerationCheckBox, "[" & Param_MaxAccelEnabled.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxAccelerationStopTypeLabel, "[" & Param_MaxAccelStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxAccelerationStopTypeRadioButton1, "[" & Param_MaxAccelStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
+        Wizard.WizardToolTip.SetToolTip(MaxAccelerationStopTypeRadioButton2, "[" & Param_MaxAccelStopType.ToString & " - " & Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).pi.strName & "]")
 
         'add event handlers
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafeStopType).ParameterValueChangeEvent, AddressOf ChangeEventSafeStopType
-        AddHandler CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_SafeStopType).ParameterValueChangeEvent, AddressOf ChangeEventSafeStopType
+        AddHandler Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).ParameterValueChangeEvent, AddressOf ChangeEventFeedbackUnits
 
         'get the original internal value
-        Dim SafeStopTypeValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafeStopType).InternalValue
-        Dim FeedbackUnitsValue As Integer = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
+        Dim SafeStopTypeValue As Integer = Wizard.GetCachedParameter(portNumber, Param_SafeStopType).InternalValue
+        Dim FeedbackUnitsValue As Integer = Wizard.GetCachedParameter(portNumber, Param_FeedbackUnits).InternalValue
 
         ' SetupMaxSpeedAccelSafeStopType runs first because it may force the stop types to 0. That
         ' must happen before the controls are synced from the cache.
@@ -95,28 +95,28 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
             Return result
         End If
 
-        Dim MaxSpeedEnabled As String = CStr(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue)
+        Dim MaxSpeedEnabled As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue)
         ' Each write is added to the same result and stops at the first major error. Later
         ' parameters keep their cached values unwritten, and Dirty stays set.
-        result += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(MaxSpeedEnabled), Param_MaxSpeedEnabled)
+        result += Wizard.WriteInternalValueToParameter(CLng(MaxSpeedEnabled), Param_MaxSpeedEnabled)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxAccelEnabled As String = CStr(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue)
-        result += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(MaxAccelEnabled), Param_MaxAccelEnabled)
+        Dim MaxAccelEnabled As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue)
+        result += Wizard.WriteInternalValueToParameter(CLng(MaxAccelEnabled), Param_MaxAccelEnabled)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxSpeedStopType As String = CStr(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue)
-        result += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(MaxSpeedStopType), Param_MaxSpeedStopType)
+        Dim MaxSpeedStopType As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue)
+        result += Wizard.WriteInternalValueToParameter(CLng(MaxSpeedStopType), Param_MaxSpeedStopType)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxAccelerationStopType As String = CStr(CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue)
-        result += CType(Wizard, SylaTec.RADrvAPIForm).WriteInternalValueToParameter(CLng(MaxAccelerationStopType), Param_MaxAccelStopType)
+        Dim MaxAccelerationStopType As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue)
+        result += Wizard.WriteInternalValueToParameter(CLng(MaxAccelerationStopType), Param_MaxAccelStopType)
         If result.HasMajorErrors Then
             Return result
         End If
@@ -137,10 +137,10 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         Dim pendingChanges As New System.Collections.ArrayList
 
         pendingChanges.AddRange(MyBase.GetPendingChanges())
-        pendingChanges.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_MaxSpeedEnabled, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).piEng.strEngValue))
-        pendingChanges.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_MaxAccelEnabled, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).piEng.strEngValue))
-        pendingChanges.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_MaxSpeedStopType, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).piEng.strEngValue))
-        pendingChanges.AddRange(CType(Wizard, SylaTec.RADrvAPIForm).GetPendingChangesForParameter(Param_MaxAccelStopType, CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).piEng.strEngValue))
+        pendingChanges.AddRange(Wizard.GetPendingChangesForParameter(Param_MaxSpeedEnabled, Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).piEng.strEngValue))
+        pendingChanges.AddRange(Wizard.GetPendingChangesForParameter(Param_MaxAccelEnabled, Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).piEng.strEngValue))
+        pendingChanges.AddRange(Wizard.GetPendingChangesForParameter(Param_MaxSpeedStopType, Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).piEng.strEngValue))
+        pendingChanges.AddRange(Wizard.GetPendingChangesForParameter(Param_MaxAccelStopType, Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).piEng.strEngValue))
 
         Return pendingChanges
     End Function
@@ -180,13 +180,13 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
             MaxAccelerationStopTypeRadioButton2.Visible = False
             MaxAccelerationStopTypeRadioButton2.Enabled = False
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(0)
                 Dirty = True
             End If
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(0)
+            If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(0)
                 Dirty = True
             End If
 
@@ -197,7 +197,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
             MaxAccelerationStopTypeRadioButton2.Visible = True
             MaxAccelerationStopTypeRadioButton2.Enabled = True
 
-            Dim SafeStopTypeEngValue As String = CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_SafeStopType).piEng.strEngValue
+            Dim SafeStopTypeEngValue As String = Wizard.GetCachedParameter(portNumber, Param_SafeStopType).piEng.strEngValue
             ' The second radio button shows the engineering text of parameter 45, so it names
             ' whichever stop type the drive is set to.
             MaxSpeedStopTypeRadioButton2.Text = SafeStopTypeEngValue
@@ -217,7 +217,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     ''' a cached value of 2 would be rewritten as 1 and marked dirty.
     ''' </summary>
     Private Sub SetupMaxSpeedAccel()
-        If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue = 0 Then
             MaxSpeedGroupBox.Enabled = False
             MaxSpeedCheckBox.Checked = False
         Else
@@ -225,7 +225,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
             MaxSpeedCheckBox.Checked = True
         End If
 
-        If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue = 0 Then
             MaxAccelerationGroupBox.Enabled = False
             MaxAccelerationCheckBox.Checked = False
         Else
@@ -234,13 +234,13 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         End If
 
 
-        If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue = 0 Then
             MaxSpeedStopTypeRadioButton1.Checked = True
         Else
             MaxSpeedStopTypeRadioButton2.Checked = True
         End If
 
-        If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue = 0 Then
+        If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue = 0 Then
             MaxAccelerationStopTypeRadioButton1.Checked = True
         Else
             MaxAccelerationStopTypeRadioButton2.Checked = True
@@ -255,16 +255,16 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
 
         If ((Not (Wizard Is Nothing)) And (MaxSpeedCheckBox.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(1, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(1, Long))
                 Dirty = True
             End If
 
             MaxSpeedGroupBox.Enabled = True
 
         Else
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(0, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(0, Long))
                 Dirty = True
             End If
 
@@ -280,8 +280,8 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     Private Sub MaxSpeedStopTypeRadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxSpeedStopTypeRadioButton1.CheckedChanged
         If ((Not (Wizard Is Nothing)) And (MaxSpeedStopTypeRadioButton1.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(0, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(0, Long))
                 Dirty = True
             End If
         End If
@@ -290,8 +290,8 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     Private Sub MaxSpeedStopTypeRadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxSpeedStopTypeRadioButton2.CheckedChanged
         If ((Not (Wizard Is Nothing)) And (MaxSpeedStopTypeRadioButton2.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(1, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(1, Long))
                 Dirty = True
             End If
         End If
@@ -301,15 +301,15 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     Private Sub MaxAccelerationCheckBox_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxAccelerationCheckBox.CheckedChanged
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationCheckBox.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(1, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(1, Long))
                 Dirty = True
             End If
 
             MaxAccelerationGroupBox.Enabled = True
         Else
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(0, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(0, Long))
                 Dirty = True
             End If
 
@@ -321,8 +321,8 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     Private Sub MaxAccelerationStopTypeRadioButton1_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxAccelerationStopTypeRadioButton1.CheckedChanged
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationStopTypeRadioButton1.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 0 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(0, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 0 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(0, Long))
                 Dirty = True
             End If
         End If
@@ -331,8 +331,8 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
     Private Sub MaxAccelerationStopTypeRadioButton2_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles MaxAccelerationStopTypeRadioButton2.CheckedChanged
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationStopTypeRadioButton2.Checked)) Then
 
-            If CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 1 Then
-                CType(Wizard, SylaTec.RADrvAPIForm).GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(1, Long))
+            If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 1 Then
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(1, Long))
                 Dirty = True
             End If
         End If
