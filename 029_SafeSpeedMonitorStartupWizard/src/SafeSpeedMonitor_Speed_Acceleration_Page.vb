@@ -95,28 +95,24 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
             Return result
         End If
 
-        Dim MaxSpeedEnabled As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue)
         ' Each write is added to the same result and stops at the first major error. Later
         ' parameters keep their cached values unwritten, and Dirty stays set.
-        result += Wizard.WriteInternalValueToParameter(CLng(MaxSpeedEnabled), Param_MaxSpeedEnabled)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue, Param_MaxSpeedEnabled)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxAccelEnabled As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue)
-        result += Wizard.WriteInternalValueToParameter(CLng(MaxAccelEnabled), Param_MaxAccelEnabled)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue, Param_MaxAccelEnabled)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxSpeedStopType As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue)
-        result += Wizard.WriteInternalValueToParameter(CLng(MaxSpeedStopType), Param_MaxSpeedStopType)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue, Param_MaxSpeedStopType)
         If result.HasMajorErrors Then
             Return result
         End If
 
-        Dim MaxAccelerationStopType As String = CStr(Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue)
-        result += Wizard.WriteInternalValueToParameter(CLng(MaxAccelerationStopType), Param_MaxAccelStopType)
+        result += Wizard.WriteInternalValueToParameter(Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue, Param_MaxAccelStopType)
         If result.HasMajorErrors Then
             Return result
         End If
