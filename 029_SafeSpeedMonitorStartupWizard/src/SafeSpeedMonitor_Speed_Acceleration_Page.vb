@@ -252,7 +252,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxSpeedCheckBox.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 1 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(1, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(1)
                 Dirty = True
             End If
 
@@ -260,7 +260,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
 
         Else
             If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).InternalValue <> 0 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(CType(0, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedEnabled).SetInternalValue(0)
                 Dirty = True
             End If
 
@@ -277,7 +277,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxSpeedStopTypeRadioButton1.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 0 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(0, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(0)
                 Dirty = True
             End If
         End If
@@ -287,7 +287,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxSpeedStopTypeRadioButton2.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).InternalValue <> 1 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(CType(1, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxSpeedStopType).SetInternalValue(1)
                 Dirty = True
             End If
         End If
@@ -298,14 +298,14 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationCheckBox.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 1 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(1, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(1)
                 Dirty = True
             End If
 
             MaxAccelerationGroupBox.Enabled = True
         Else
             If Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).InternalValue <> 0 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(CType(0, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelEnabled).SetInternalValue(0)
                 Dirty = True
             End If
 
@@ -318,7 +318,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationStopTypeRadioButton1.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 0 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(0, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(0)
                 Dirty = True
             End If
         End If
@@ -328,7 +328,7 @@ Public Class SafeSpeedMonitor_Speed_Acceleration_Page
         If ((Not (Wizard Is Nothing)) And (MaxAccelerationStopTypeRadioButton2.Checked)) Then
 
             If Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).InternalValue <> 1 Then
-                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(CType(1, Long))
+                Wizard.GetCachedParameter(portNumber, Param_MaxAccelStopType).SetInternalValue(1)
                 Dirty = True
             End If
         End If
