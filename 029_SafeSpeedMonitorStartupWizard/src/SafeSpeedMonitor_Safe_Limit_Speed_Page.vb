@@ -165,7 +165,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
 
         'Abort now if we got major errors
         If result.HasMajorErrors Then
-            SetupForSafetyModeValue(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
+            SetupForSafetyModeValue(Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
             Return result
         End If
 
@@ -176,7 +176,7 @@ Public Class SafeSpeedMonitor_Safe_Limit_Speed_Page
 
         'Abort now if we got major errors
         If result.HasMajorErrors Then
-            SetupForSafetyModeValue(CType(Wizard, RADrvAPIForm).GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
+            SetupForSafetyModeValue(Wizard.GetCachedParameter(portNumber, Param_SafetyMode).InternalValue)
             Return result
         End If
 
