@@ -490,7 +490,7 @@ Public Class PF700H_DirectionTest_Page
         If Not DoNotBotherSpeedRef And speedReferenceComboBox.Visible = False Then
             Dim conPort, speedRef As Integer
             Dim promptStr As String
-            Dim retValx As MsgBoxResult
+            Dim answer As MsgBoxResult
 
             DeviceAccessObj.GetConnectedPortValue(conPort)
             DeviceAccessObj.GetParameterValue(portNumber, 90, speedRef)
@@ -499,8 +499,8 @@ Public Class PF700H_DirectionTest_Page
             ' must match a parameter 90 value of 19.
             If (conPort + CONNECTEDTHROUGHPORT1_MINUS1) <> speedRef Then
                 promptStr = String.Format(My.Resources.PF700H_DirectionTest_Page2.SpeedReferenceMessage, conPort.ToString)
-                retValx = MsgBox(promptStr, MsgBoxStyle.YesNo, My.Resources.PF700H_DirectionTest_Page2.SpeedReferenceTitle)
-                If retValx = MsgBoxResult.Yes Then
+                answer = MsgBox(promptStr, MsgBoxStyle.YesNo, My.Resources.PF700H_DirectionTest_Page2.SpeedReferenceTitle)
+                If answer = MsgBoxResult.Yes Then
                     Wizard.WriteInternalValueToParameter(conPort + CONNECTEDTHROUGHPORT1_MINUS1, 90, portNumber, False)
                     Dim getValStr As String = ""
                     DeviceAccessObj.GetParameterEngineerValueString(portNumber, 90, getValStr)
