@@ -103,15 +103,15 @@ Public Class PF525_MotorControl_Page
     End Sub
 
     Protected Function MultInternaltoEng(ByVal Parameter As Integer, ByVal MultFactor As Double) As String
-        Dim tempValue As Integer
+        Dim multipliedValue As Integer
         Dim retStr As String = ""
 
         ' CInt rounds half to even and throws OverflowException outside the Integer range. For
         ' example, a cached value of 5 with a factor of 0.5 gives 2.5, which becomes 2, and that
         ' is then converted to engineering text.
-        tempValue = CInt(Wizard.GetCachedParameter(portNumber, Parameter).pi.nValue * MultFactor)
+        multipliedValue = CInt(Wizard.GetCachedParameter(portNumber, Parameter).pi.nValue * MultFactor)
 
-        DeviceAccessObj.ConvertParameterInternalValueToEngineer(portNumber, Parameter, tempValue, retStr)
+        DeviceAccessObj.ConvertParameterInternalValueToEngineer(portNumber, Parameter, multipliedValue, retStr)
 
         Return retStr
     End Function
