@@ -335,8 +335,6 @@ Partial Public Class PF525_SpeedControl_Page
         End If
     End Sub
 
-    Private Delegate Function GetLabelText_Del(ByVal label As Label) As String
-
     Private Function GetLabelText(ByVal label As Label) As String
         If label.InvokeRequired Then
             If Me.IsHandleCreated Then

@@ -8,6 +8,7 @@ Partial Public Class PF525_SpeedControl_Page
     Protected Delegate Sub SetLabelText_Del(ByRef label As Label, ByRef Text As String)
     Protected Delegate Function GetSpeedControlComboBox_SelIndex_Del() As Integer
     Protected Delegate Function GetSpeedControlComboBox_SelItem_Del() As Object
+    Protected Delegate Function GetLabelText_Del(ByVal label As Label) As String
 #End Region
 #End Region
 
