@@ -16,4 +16,16 @@ public class ParameterLinkTextBoxTests
             Assert.Equal(6, box.ParameterNumber);
         }
     }
+
+    [Fact]
+    public void ABoxNotYetOnAFormIsInvalidRatherThanThrowing()
+    {
+        using (ParameterLinkTextBox box = new ParameterLinkTextBox())
+        {
+            box.ParameterNumber = 5;
+            box.LinkValue = 7;
+            box.Enabled = false;
+            Assert.False(box.IsValid());
+        }
+    }
 }
