@@ -545,6 +545,23 @@ namespace SylaTec
 			}
 
 			CachedParameter cp;
+			// Legality is checked before any write. In deferred mode an illegal link is still
+			// stored locally but not hooked to a source. In immediate-commit mode a refused or
+			// failed link returns before the old source is unhooked, so the old link keeps working.
+			bool bIsLinkLegal = apiForm.IsParameterLinkLegal(nSource, m_parameterID) == RADrvAPIForm.LinkLegalReasons.IsValid;
+
+			if (apiForm.IsImmediateCommit)
+			{
+				if (!bIsLinkLegal)
+				{
+					return false;
+				}
+				var l_WriteResult = apiForm.WriteLinkSourceToParameter(nSource, m_parameterID);
+				if (l_WriteResult.HasAnyErrors)
+				{
+					return false;
+				}
+			}
 			// Non-short-circuit & : both sides are always evaluated. This only unhooks the old
 			// source if it was hooked as legal.
 			if (pi.nLinkValue != 0 & m_bIsLinkLegal)
@@ -557,22 +574,7 @@ namespace SylaTec
 				}
 				cp.ParameterValueChangeEvent -= cp_ParameterValueChangeEvent;
 			}
-			// Legality is checked before any write. In deferred mode an illegal link is still
-			// stored locally but not hooked to a source.
-			m_bIsLinkLegal = apiForm.IsParameterLinkLegal(nSource, m_parameterID) == RADrvAPIForm.LinkLegalReasons.IsValid;
-
-			if (apiForm.IsImmediateCommit)
-			{
-				if (!m_bIsLinkLegal)
-				{
-					return false;
-				}
-				var l_WriteResult = apiForm.WriteLinkSourceToParameter(nSource, m_parameterID);
-				if (l_WriteResult.HasAnyErrors)
-				{
-					return false;
-				}
-			}
+			m_bIsLinkLegal = bIsLinkLegal;
 
 			// Link 0 means not linked. The value then stays as it is, with no source to copy from.
 			pi.nLinkValue = nSource;
