@@ -251,7 +251,7 @@ namespace SylaTec {
 		}
 
 		private void AcqUpdate_CommLost( object sender, CommLostEventArgs e ) {
-			m_bInCommunication = (e.CommLossType == CommLostTypes.Lost);
+			m_bInCommunication = (e.CommLossType != CommLostTypes.Lost);
 		}
 
 		public void Start() {
