@@ -84,15 +84,13 @@ Public Class PF700H_AutoTune_Page
         Dim appliedChangeList As New ArrayList
 
         If APPLIEDCHANGESTESTS <> "" Then
-            ' This drops the trailing Environment.NewLine, which is two characters. The field
-            ' itself is shortened, so every further call removes two more characters.
-            APPLIEDCHANGESTESTS = APPLIEDCHANGESTESTS.Substring(0, (APPLIEDCHANGESTESTS.Length - 2))
-            appliedChangeList.Add(APPLIEDCHANGESTESTS)
+            ' This drops the trailing Environment.NewLine from the copy reported. The field keeps
+            ' it, so every call reports the same text.
+            appliedChangeList.Add(APPLIEDCHANGESTESTS.Substring(0, (APPLIEDCHANGESTESTS.Length - Environment.NewLine.Length)))
         End If
 
         If APPLIEDCHANGESCHANGES <> "" Then
-            APPLIEDCHANGESCHANGES = APPLIEDCHANGESCHANGES.Substring(0, (APPLIEDCHANGESCHANGES.Length - 2))
-            appliedChangeList.Add(APPLIEDCHANGESCHANGES)
+            appliedChangeList.Add(APPLIEDCHANGESCHANGES.Substring(0, (APPLIEDCHANGESCHANGES.Length - Environment.NewLine.Length)))
         End If
 
         Return appliedChangeList

@@ -102,4 +102,18 @@ Public Class PF700HWizardTests
             Assert.Equal(1, closer.Texts.Count)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AutoTuneSummaryStaysWholeWhenReadAgain()
+        Using w = Open(), closer As New ModalCloser()
+            Dim tune As Button = WizardUi.Show(Of PF700H_AutoTune_Page)(w, "StaticTuneButton")
+            Dim idle As String = tune.Text
+            tune.PerformClick()
+            WaitFor(Function() tune.Text = idle, 20)
+            Dim page As PF700H_AutoTune_Page = w.Pages.OfType(Of PF700H_AutoTune_Page)().First()
+            Dim report As Object() = page.GetAppliedChanges().ToArray()
+            Assert.Equal("Static tune completed.", report(0))
+            Assert.Equal(report, page.GetAppliedChanges().ToArray())
+        End Using
+    End Sub
 End Class
