@@ -1777,7 +1777,7 @@ Public Class UploadThread
 
 
                 tempNumOfComp = 0
-                retval = myDeviceAccess.SendGeneric(port, 0, 1, componentID, 1, arrData, tempNumOfComp)
+                retval = myDeviceAccess.SendGeneric(port, 0, 1, componentID, 2, arrData, tempNumOfComp)
                 If retval <> 0 Then
                     myMainForm.ThreadSafeAppendText(String.Format(My.Resources.UploadThread.CannotGetMicroprocessorLanguage, componentID.ToString(), port.ToString()) & System.Environment.NewLine & myDeviceAccess.LastError & System.Environment.NewLine)
                 Else
