@@ -569,17 +569,17 @@ Public Class PF525_DirectionTest_Page
 
             'Create text for changes that were made.
             APPLIEDCHANGESCHANGES = ""
-            ' The counter advances only for entries that produce text. Changed entries are
-            ' therefore packed at the front of StoredValueAppliedStrings in list order, and later
-            ' slots keep whatever they held.
+            ' The counter advances for every entry, so each slot of StoredValueAppliedStrings
+            ' holds the text of the entry at the same position, or "" when it is unchanged.
             Dim counter As Short = 0
             Dim storedValue As StoredValue
             For Each storedValue In Me.STOREDVALUES
+                StoredValueAppliedStrings(counter) = ""
                 If storedValue.CreateUpdatedString().Length > 0 Then
                     StoredValueAppliedStrings(counter) = "   " & storedValue.CreateUpdatedString()
                     APPLIEDCHANGESCHANGES = APPLIEDCHANGESCHANGES + StoredValueAppliedStrings(counter)
-                    counter = counter + 1
                 End If
+                counter = counter + 1
             Next
             If APPLIEDCHANGESCHANGES = "" Then
                 'there were intially no changed and the user didn't make any now

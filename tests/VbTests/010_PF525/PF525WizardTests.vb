@@ -40,6 +40,22 @@ Public Class PF525WizardTests
     End Sub
 
     <Fact>
+    Public Sub DirectionTestSummaryListsEachChangeOnceAfterASecondVisit()
+        Using w = Open()
+            WizardUi.Show(Of PF525_DirectionTest_Page)(w, "jogBtn")
+            w.SetCachedParameter(0, 31, "400")
+            w.SetCachedParameter(0, 431, 20.0.ToString("F2"))
+            Push(w, "jogBtn")
+            WizardUi.Press(w, "Next >")
+            WizardUi.Show(Of PF525_DirectionTest_Page)(w, "jogBtn")
+            WizardUi.Press(w, "Next >")
+            Dim summary As String = String.Concat(w.Pages.OfType(Of PF525_DirectionTest_Page)().First().GetAppliedChanges().ToArray())
+            Assert.Single(Text.RegularExpressions.Regex.Matches(summary, "P31 \["))
+            Assert.Single(Text.RegularExpressions.Regex.Matches(summary, "P431 \["))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PresetFrequencyOfAReferenceIsWrittenFromAnotherTab()
         Using w = Open()
             Dim ref1 As SylaTec.ParameterComboBox = WizardUi.Show(Of PF525_SpeedControl_Page)(w, "cmbSpeedReference")
