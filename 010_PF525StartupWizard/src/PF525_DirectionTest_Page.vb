@@ -637,11 +637,11 @@ Public Class PF525_DirectionTest_Page
         Dim connectedPort As Integer
         DeviceAccessObj.GetConnectedPortValue(connectedPort)
         Dim expectedStartSource As Integer = GetStartSourceEnumForConnectedPort()
-        ' Only the first override records the original. If 46 already matches, StartSourceSet
-        ' stays False and nothing is restored later.
+        ' Only the first override records the original. If 46 already matches, or no start source
+        ' is expected (0), StartSourceSet stays False and nothing is restored later.
         If (StartSourceSet = False) Then
             StartSource = Wizard.GetCachedParameter(portNumber, 46).InternalValue
-            If (StartSource <> expectedStartSource) Then
+            If (expectedStartSource > 0 And StartSource <> expectedStartSource) Then
                 Wizard.WriteInternalValueToParameter(expectedStartSource, 46, portNumber, False)
                 StartSourceSet = True
             End If

@@ -56,6 +56,21 @@ Public Class PF525WizardTests
     End Sub
 
     <Fact>
+    Public Sub DirectionTestKeepsTheStartSourceWhenNoneIsExpected()
+        Dim other As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(other, "port: 1" & vbLf & "family: 25" & vbLf)
+        DriveStub.Drive.Load(other)
+        IO.File.Delete(other)
+        m_Drive.Info("connectedport") = "1"
+        Using w = Open(), closer As New ModalCloser("Ignore")
+            WizardUi.Show(Of PF525_DirectionTest_Page)(w, "jogBtn")
+            Push(w, "jogBtn")
+            Assert.Empty(closer.Texts)
+            Assert.Equal(1, Value(46))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub PresetFrequencyOfAReferenceIsWrittenFromAnotherTab()
         Using w = Open()
             Dim ref1 As SylaTec.ParameterComboBox = WizardUi.Show(Of PF525_SpeedControl_Page)(w, "cmbSpeedReference")
