@@ -5,8 +5,9 @@ Imports System.Threading.Thread
 
 ''' <summary>
 ''' Wizard page for the rotation direction test. Start temporarily clears digital inputs 62, 63 and
-''' 65 to 68 and may override start source 46. Those originals are written back on leaving the page,
-''' but only after Start was pressed and the drive reports bit 0 of parameter 6 clear.
+''' 65 to 68 and may override start source 46, as Jog may too. Those originals are written back on
+''' leaving the page, but only after Start was pressed or the start source overridden, and the drive
+''' reports bit 0 of parameter 6 clear.
 ''' </summary>
 Public Class PF525_DirectionTest_Page
 
@@ -250,10 +251,11 @@ Public Class PF525_DirectionTest_Page
         'Disable drive control if it is still running
         If (Me.driveControl.ControlThreadIsRunning) Then DisableDriveControl()
 
-        ' The restore below runs only after a Start press, and bMouseDown is cleared first so it
-        ' runs once. It polls parameter 6 up to 45 times at 500 ms (about 22.5 s) for bit 0 to
-        ' clear. If that never happens, nothing is restored and both flags stay set.
-        If (bMouseDown) Then
+        ' The restore below runs only after a Start press or a start source override, and
+        ' bMouseDown is cleared first so it runs once. It polls parameter 6 up to 45 times at
+        ' 500 ms (about 22.5 s) for bit 0 to clear. If that never happens, nothing is restored and
+        ' both flags stay set.
+        If (bMouseDown Or StartSourceSet) Then
             bMouseDown = False
             Dim count As Integer = 0
             Dim DriveLogicStatus As Integer

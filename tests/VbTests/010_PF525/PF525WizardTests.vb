@@ -56,6 +56,16 @@ Public Class PF525WizardTests
     End Sub
 
     <Fact>
+    Public Sub DirectionTestPutsTheStartSourceBackAfterAJog()
+        Using w = Open()
+            WizardUi.Show(Of PF525_DirectionTest_Page)(w, "jogBtn")
+            Push(w, "jogBtn")
+            WizardUi.Press(w, "Next >")
+            Assert.Equal(1, Value(46))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DirectionTestKeepsTheStartSourceWhenNoneIsExpected()
         Dim other As String = IO.Path.GetTempFileName()
         IO.File.WriteAllText(other, "port: 1" & vbLf & "family: 25" & vbLf)
