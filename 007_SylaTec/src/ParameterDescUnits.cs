@@ -771,7 +771,8 @@ namespace SylaTec
 			// once, so the panel holds at most one input control. A copy of the list is iterated
 			// because Controls cannot change during its own enumeration.
 			// Mono's error provider puts its icon beside the control in this panel; the icon stays.
-			if(e.Control != null && e.Control.GetType().DeclaringType == typeof(ErrorProvider))
+			// The description label the constructor adds is never taken as the input control.
+			if(e.Control != null && (e.Control.GetType().DeclaringType == typeof(ErrorProvider) || ReferenceEquals(e.Control, m_DescriptionLabel)))
 			{
 				base.OnControlAdded(e);
 			}
