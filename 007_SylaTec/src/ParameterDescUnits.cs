@@ -309,8 +309,8 @@ namespace SylaTec
 		/// </summary>
 		protected ContentAlignment GetFullAlignment(StringAlignment lineAlignment, StringAlignment alignment)
 		{
-			// StringAlignment.Near is mapped to the bottom row and Far to the top row.
-			if(lineAlignment == StringAlignment.Near)
+			// As in StringFormat, StringAlignment.Near is the top row and Far the bottom row.
+			if(lineAlignment == StringAlignment.Far)
 			{
 				if(alignment == StringAlignment.Near)
 				{

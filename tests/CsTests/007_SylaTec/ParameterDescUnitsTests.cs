@@ -16,4 +16,16 @@ public class ParameterDescUnitsTests
             Assert.Equal(new Rectangle(0, 0, 113, 24), descUnits.Controls[0].Bounds);
         }
     }
+
+    [Fact]
+    public void TheDescriptionSitsAtTheVerticalAlignmentTheUnitsUse()
+    {
+        using (ParameterDescUnits descUnits = new ParameterDescUnits())
+        {
+            descUnits.VerticalAlignment = StringAlignment.Near;
+            Assert.Equal(ContentAlignment.TopRight, ((Label)descUnits.Controls[0]).TextAlign);
+            descUnits.VerticalAlignment = StringAlignment.Far;
+            Assert.Equal(ContentAlignment.BottomRight, ((Label)descUnits.Controls[0]).TextAlign);
+        }
+    }
 }
