@@ -432,7 +432,7 @@ namespace SylaTec
 			} 		
 			if (this.SDKForm == null)
 			{
-				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl.GetType().ToString());
+				Debug.WriteLine("the TopLevelControl for this control must derived from RADrvAPIForm; instead it's a " + this.TopLevelControl?.GetType().ToString());
 				results.ResultType = WriteResult.WriteResultType.AtLeastOneMinorError;
 				return results;
 			} 

@@ -28,4 +28,14 @@ public class ParameterLinkTextBoxTests
             Assert.False(box.IsValid());
         }
     }
+
+    [Fact]
+    public void WritingFromABoxNotYetOnAFormReportsAnError()
+    {
+        using (ParameterLinkTextBox box = new ParameterLinkTextBox())
+        {
+            box.ParameterNumber = 5;
+            Assert.True(box.WriteToParameter().HasAnyErrors);
+        }
+    }
 }
