@@ -29,16 +29,16 @@ namespace TalroMex
         {
             get
             {
-                // Check the parameters
-                if (nPortValue < 0 || nPortValue >= Count)
+                // The list skips devices left out at construction, so the entry is found by its port
+                foreach (ControlAcquisition control in Items)
                 {
-                    // Returns null rather than throwing, unlike the status collection; callers
-                    // must check for null.
-                    return null;
+                    if (control.PortNumber == nPortValue)
+                        return control;
                 }
 
-                // The index is a list position; skipped devices shift later entries down.
-                return Items[nPortValue];
+                // Returns null rather than throwing, unlike the status collection; callers
+                // must check for null.
+                return null;
             }
         }
     }

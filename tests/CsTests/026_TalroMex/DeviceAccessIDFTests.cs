@@ -5,6 +5,8 @@ using System.Linq;
 using System.Windows.Forms;
 using DriveStub;
 using GalroLia;
+using RA.IDF.BasicObjects;
+using RA.IDF.DataModel;
 using RA.IDF.StdDrive.DPI;
 using RA.IDF.StdDrive.DSI;
 using TalroMex;
@@ -130,6 +132,22 @@ public class DeviceAccessIDFTests
         finally
         {
             s_drive.Online = true;
+            au.Dispose();
+        }
+    }
+
+    [Theory, InlineData("dpi")]
+    public void ControlOfADeviceAtPortOneIsFoundByItsPort(string family)
+    {
+        Module module = family == "dpi" ? DpiModule.Create(s_drive) : DsiModule.Create(s_drive, 1);
+        typeof(Port).GetProperty("Number").SetValue(module.Data.Values.OfType<IDeviceInfo>().Single().Port, 1);
+        IRAAcquisitionUpdate au = DeviceAccessIDF.CreateInstance(module, eClientApp.ConfigReductionWin32).GetNewAcquisitionUpdate(null);
+        try
+        {
+            Assert.Equal(1, au.Control[1].PortNumber);
+        }
+        finally
+        {
             au.Dispose();
         }
     }
