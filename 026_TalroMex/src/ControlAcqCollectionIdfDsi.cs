@@ -28,15 +28,15 @@ namespace TalroMex
         {
             get
             {
-                // Check the parameters
-                if (nPortValue < 0 || nPortValue >= Count)
+                // Devices skipped at construction are not in the list, so the entry is found by its port
+                foreach (ControlAcquisition control in Items)
                 {
-                    // Returns null when out of range; callers must check.
-                    return null;
+                    if (control.PortNumber == nPortValue)
+                        return control;
                 }
 
-                // Entries shift down when devices were skipped.
-                return Items[nPortValue];
+                // Returns null when no device is at that port; callers must check.
+                return null;
             }
         }
     }

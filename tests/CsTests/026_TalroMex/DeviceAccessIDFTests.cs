@@ -136,7 +136,7 @@ public class DeviceAccessIDFTests
         }
     }
 
-    [Theory, InlineData("dpi")]
+    [Theory, InlineData("dsi"), InlineData("dpi")]
     public void ControlOfADeviceAtPortOneIsFoundByItsPort(string family)
     {
         Module module = family == "dpi" ? DpiModule.Create(s_drive) : DsiModule.Create(s_drive, 1);
