@@ -26,17 +26,16 @@ namespace TalroMex
         {
             get
             {
-                // Check the parameters
-                if (nPortValue < 0 || nPortValue >= Count)
+                // The list skips devices without network IO, so the entry is found by its port
+                foreach (StatusAcquisition status in Items)
                 {
-                    // An out-of-range index throws here, while the control collection returns
-                    // null; callers must handle each differently.
-                    throw new ArgumentException();
+                    if (status.PortNumber == nPortValue)
+                        return status;
                 }
 
-                // The index is a list position, not a port number; the two match only if the list
-                // has no gaps.
-                return Items[nPortValue];
+                // A port without a status throws here, while the control collection returns
+                // null; callers must handle each differently.
+                throw new ArgumentException();
             }
         }
     }

@@ -26,15 +26,15 @@ namespace TalroMex
         {
             get
             {
-                // Check the parameters
-                if (nPortValue < 0 || nPortValue >= Count)
+                // The list skips devices without network IO, so the entry is found by its port
+                foreach (StatusAcquisition status in Items)
                 {
-                    // Throws when out of range, while the control collection returns null.
-                    throw new ArgumentException();
+                    if (status.PortNumber == nPortValue)
+                        return status;
                 }
 
-                // The index is a list position, not a port number.
-                return Items[nPortValue];
+                // Throws when no device is at that port, while the control collection returns null.
+                throw new ArgumentException();
             }
         }
     }

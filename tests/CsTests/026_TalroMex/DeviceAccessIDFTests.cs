@@ -137,7 +137,7 @@ public class DeviceAccessIDFTests
     }
 
     [Theory, InlineData("dsi"), InlineData("dpi")]
-    public void ControlOfADeviceAtPortOneIsFoundByItsPort(string family)
+    public void StatusAndControlOfADeviceAtPortOneAreFoundByItsPort(string family)
     {
         Module module = family == "dpi" ? DpiModule.Create(s_drive) : DsiModule.Create(s_drive, 1);
         typeof(Port).GetProperty("Number").SetValue(module.Data.Values.OfType<IDeviceInfo>().Single().Port, 1);
@@ -145,6 +145,7 @@ public class DeviceAccessIDFTests
         try
         {
             Assert.Equal(1, au.Control[1].PortNumber);
+            Assert.Equal(1, au.Status[1].PortNumber);
         }
         finally
         {
