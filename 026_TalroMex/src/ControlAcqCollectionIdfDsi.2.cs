@@ -20,13 +20,15 @@ namespace TalroMex
         {
             get
             {
-                // Out-of-range ports give null instead of throwing, so callers must null-check.
-                if (nPortValue < 0 || nPortValue >= Count)
+                // Devices skipped at construction are not in the list, so the entry is found by its port
+                foreach (ZenmeTro.ControlAcquisition control in base.Items)
                 {
-                    return null;
+                    if (control.PortNumber == nPortValue)
+                        return control;
                 }
 
-                return base.Items[nPortValue];
+                // A port without control gives null instead of throwing, so callers must null-check.
+                return null;
             }
         }
     }

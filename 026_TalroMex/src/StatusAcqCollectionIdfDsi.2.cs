@@ -22,17 +22,18 @@ namespace TalroMex
         {
             get
             {
-                // The index is a position in the list, not a port number looked up by value, so
-                // the list must be ordered so that position equals port. An out-of-range port
-                // throws here, while the control collection returns null for the same input.
-                if (nPortValue < 0 || nPortValue >= Count)
-                {
-                    throw new ArgumentException();
-                }
-
+                // The list skips devices without network IO, so the entry is looked up by its port.
                 // Items is the wrapped list passed to the constructor, so entries added to or
                 // removed from that list show up here.
-                return base.Items[nPortValue];
+                foreach (ZenmeTro.StatusAcquisition status in base.Items)
+                {
+                    if (status.PortNumber == nPortValue)
+                        return status;
+                }
+
+                // A port without a status throws here, while the control collection returns null
+                // for the same input.
+                throw new ArgumentException();
             }
         }
     }
