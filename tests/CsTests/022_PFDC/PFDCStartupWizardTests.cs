@@ -1,8 +1,12 @@
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
+using System.Threading;
 using System.Windows.Forms;
 using CsTests;
+using RADrvAPIDE;
 using Xunit;
+using ZenmeTro;
 using Wizard = PFDCStartupWizard.PFDCStartupWizard;
 
 /// <summary>The PowerFlex DC start-up wizard over its stand-in drive (pfdc.txt), which takes port 0 for each test.</summary>
@@ -15,9 +19,9 @@ public class PFDCStartupWizardTests : DriveTest
         m_drive.ParameterChanged += (s, e) => { if (e.Number == 452) m_writes452.Add(e.Value); };
     }
 
-    static Wizard OpenAt(int page)
+    static Wizard OpenAt(int page, DeviceAccess da = null)
     {
-        Wizard w = Shown(new Wizard(Access()));
+        Wizard w = Shown(new Wizard(da ?? Access()));
         for (int i = 0; i < page; i++) Click(w, "nextButton");
         return w;
     }
@@ -65,6 +69,36 @@ public class PFDCStartupWizardTests : DriveTest
             Assert.Equal("Apply the pending changes (Apply button) before tuning.", Find<Label>(w.CurrentPage, "infoLabel").Text);
             Click(w, "applyButton");
             Assert.True(Find<Button>(w.CurrentPage, "SelfTuneButton").Enabled);
+        }
+    }
+
+    /// <summary>The drive's access whose online query fails once the link is lost.</summary>
+    sealed class LinkLostAccess : DeviceAccessDE
+    {
+        public bool Lost;
+        public LinkLostAccess() : base(0, eClientApp.OEM) { }
+        public override int IsDeviceOnline(out bool bDeviceIsOnline)
+        {
+            int ret = base.IsDeviceOnline(out bDeviceIsOnline);
+            return Lost ? -1 : ret;
+        }
+    }
+
+    [Theory, InlineData(4, 452)]
+    public void ALinkLostDuringATuneLeavesItsThreadRunning(int page, int tuneParameter)
+    {
+        LinkLostAccess da = new LinkLostAccess();
+        m_drive.ParameterChanged += (s, e) => da.Lost |= e.Number == tuneParameter && e.Value == 1;
+        using (Wizard w = OpenAt(page, da))
+        {
+            using (new ModalCloser("OK"))
+            {
+                Find<Button>(w.CurrentPage, "SelfTuneButton").PerformClick();
+                for (int i = 0; i < 100 && !Find<Button>(w.CurrentPage, "SelfTuneButton").Enabled; i++) Pump();
+            }
+            Pump(50);
+            Assert.True(da.Lost);
+            Assert.True(((Thread)w.CurrentPage.GetType().GetField("m_Thread", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(w.CurrentPage)).IsAlive);
         }
     }
 }

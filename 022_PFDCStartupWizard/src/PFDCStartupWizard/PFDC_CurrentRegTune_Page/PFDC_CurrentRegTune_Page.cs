@@ -176,7 +176,7 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
         // We do this to indicate the current status of the drive
         bool bOnline = false;
         int ret = DeviceAccessObj.IsDeviceOnline(out bOnline);
-        // A failed online query throws, and none of the callers catches the exception.
+        // A failed online query throws; the worker thread's final step catches it.
         if (ret < 0) throw new Exception(DeviceAccessObj.LastError);
 
         m_bAbleToTune = bOnline;
@@ -817,8 +817,13 @@ public partial class PFDC_CurrentRegTune_Page : PFDC_WizardPage
                     this.Invoke(enableButtonDel);
                     CloseStopForm();
                     // The run state is checked again on the UI thread, since the tune may have
-                    // raised start inhibits or changed pending writes.
-                    this.Invoke(new noArgDel(UpdateAbleToRun));
+                    // raised start inhibits or changed pending writes. A failed online query (link
+                    // lost) throws back here; the tune result already shows, so the thread goes on.
+                    try
+                    {
+                        this.Invoke(new noArgDel(UpdateAbleToRun));
+                    }
+                    catch { }
                     break;
 
                 case TuningSteps.NoTuning:
