@@ -84,7 +84,7 @@ public class PFDCStartupWizardTests : DriveTest
         }
     }
 
-    [Theory, InlineData(4, 452)]
+    [Theory, InlineData(4, 452), InlineData(5, 1027)]
     public void ALinkLostDuringATuneLeavesItsThreadRunning(int page, int tuneParameter)
     {
         LinkLostAccess da = new LinkLostAccess();

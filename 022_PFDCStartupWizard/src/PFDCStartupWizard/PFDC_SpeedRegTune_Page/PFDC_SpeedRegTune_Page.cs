@@ -723,8 +723,13 @@ namespace PFDCStartupWizard.PFDC_SpeedRegTune_Page
                         CloseStopForm();
 
                         // UpdateAbleToRun touches page controls, so it is marshalled to the UI
-                        // thread.
-                        Invoke(new noArgDel(UpdateAbleToRun));
+                        // thread. A failed online query (link lost) throws back here; the tune
+                        // result already shows, so the thread goes on.
+                        try
+                        {
+                            Invoke(new noArgDel(UpdateAbleToRun));
+                        }
+                        catch { }
                         break;
                 }
 
