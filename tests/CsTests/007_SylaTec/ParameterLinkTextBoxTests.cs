@@ -6,7 +6,7 @@ using ZenmeTro;
 public class ParameterLinkTextBoxTests
 {
     [Fact]
-    public void SettingTheParameterBeforeTheBoxIsOnAFormDoesNotThrow()
+    public void ABoxNotYetOnAFormTakesItsParameterIsInvalidAndReportsAWriteErrorRatherThanThrowing()
     {
         using (ParameterLinkTextBox box = new ParameterLinkTextBox())
         {
@@ -14,28 +14,10 @@ public class ParameterLinkTextBoxTests
             box.PortNumber = 1;
             box.ParameterID = new ParameterID(0, 6, ParameterType.RealParameter);
             Assert.Equal(6, box.ParameterNumber);
-        }
-    }
-
-    [Fact]
-    public void ABoxNotYetOnAFormIsInvalidRatherThanThrowing()
-    {
-        using (ParameterLinkTextBox box = new ParameterLinkTextBox())
-        {
-            box.ParameterNumber = 5;
+            Assert.True(box.WriteToParameter().HasAnyErrors);
             box.LinkValue = 7;
             box.Enabled = false;
             Assert.False(box.IsValid());
-        }
-    }
-
-    [Fact]
-    public void WritingFromABoxNotYetOnAFormReportsAnError()
-    {
-        using (ParameterLinkTextBox box = new ParameterLinkTextBox())
-        {
-            box.ParameterNumber = 5;
-            Assert.True(box.WriteToParameter().HasAnyErrors);
         }
     }
 }
