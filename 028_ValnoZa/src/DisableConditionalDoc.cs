@@ -508,8 +508,9 @@ namespace ValnoZa
 
         private void ConditionalInfo_ParChanged(object sender, EventArgs e)
         {
-            // Listeners are told the tracked set changed before the shown parameter is recomputed.
-            OnUpdatingParametersChanged(e);
+            // The tracked set is rebuilt from the changed entry, which tells listeners, before the
+            // shown parameter is recomputed.
+            ClearAndRemakeLastReadParameters();
             UpdateShownParameter();
         }
 
