@@ -183,9 +183,12 @@ namespace ValnoZa
                 lstChecks.Add(new ConditionalCheck(new ParameterID(DiagramDocOwner.Port,
                     scc.m_nConditionalParm[2], ParameterType.RealParameter),
                     scc.m_CondBitNum[2], scc.m_CondValues[2] != 0));
-                m_ConditionalInfo.Add(new ConditionalInfo(scc.m_bSelected, new ParameterID(
+                ConditionalInfo ci = new ConditionalInfo(scc.m_bSelected, new ParameterID(
                     DiagramDocOwner.Port, scc.m_nDisplayParm, ParameterType.RealParameter),
-                    lstChecks));
+                    lstChecks);
+                ci.ParamChanged_ReevaluateCondition += new EventHandler<EventArgs>(ConditionalInfo_ParChanged);
+                ci.ReevaluateCondition += new EventHandler<EventArgs>(ConditionalInfo_Reevaluate);
+                m_ConditionalInfo.Add(ci);
             }
 
             // This must come after the list is built, because it derives the tracked parameters
