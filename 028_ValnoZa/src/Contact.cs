@@ -252,8 +252,8 @@ public class Contact : Control, IDiagramControl
     }
 
     /// <summary>
-    /// Same as OnResize: outside moves are reset to the document's unscaled location through the
-    /// thread invoker.
+    /// Same as OnResize: outside moves are reset through the thread invoker to the place
+    /// SetZoomScale gives, the document's centre at the current scale less half the size.
     /// </summary>
     protected override void OnMove(System.EventArgs e)
     {
@@ -262,7 +262,8 @@ public class Contact : Control, IDiagramControl
                 m_bSelfSizing = true;
                 try {
                     SetLocation_del a = (c, p) => c.Location = p;
-                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), a, this, ((IDisableObjDoc)m_Document).UnscaledLocation);
+                    Point unsLoc = ((IDisableObjDoc)m_Document).UnscaledLocation;
+                    Document.DiagramDocOwner.DiagramSet.ThreadInvoker.TryThreadInvoke(new TimeSpan(0, 3, 0), a, this, new Point((int)Math.Round(unsLoc.X * m_OldScale.Width - Size.Width / 2), (int)Math.Round(unsLoc.Y * m_OldScale.Height - Size.Height / 2)));
                 } finally {
                     m_bSelfSizing = false;
                 }

@@ -138,6 +138,25 @@ public class ValnoZaTests : IDisposable
     }
 
     [Fact]
+    public void ContactMovedFromOutsideGoesBackToItsZoomedPlace()
+    {
+        WriteFile();
+        using (var viewer = new DiagramViewer())
+        {
+            var set = LoadSet();
+            viewer.DiagramSet = set;
+            SelectSpeedControl(set);
+            viewer.ZoomIn();
+            Control contact = viewer.Controls.OfType<Diagram>().SelectMany(d => d.Controls.OfType<Contact>()).Single();
+            Point placed = contact.Location;
+            contact.Location = new Point(5, 5);
+            Point back = contact.Location;
+            set.SetSelectedDiagramID(null);
+            Assert.Equal(placed, back);
+        }
+    }
+
+    [Fact]
     public void EnglishUserInterfaceDoesNotTakeTheFrenchFolder()
     {
         string path = WriteFile(), name = Path.GetFileName(path);
