@@ -284,8 +284,7 @@ namespace ValnoZa
                         }
 
                         // The indexer throws if this parameter was not tracked. Check parameters
-                        // are tracked only for entries whose display parameter number is above
-                        // zero.
+                        // are tracked for every used entry, whatever its display parameter.
                         ParameterValue_ID pv = m_LastReadParamValues[cParamID];
 
                         // A negative bit ends the whole search, not just this entry. Later entries
@@ -343,11 +342,12 @@ namespace ValnoZa
 
             for (int i = 0; i < Count; i++)
             {
-                // The check parameters of an entry are added only inside this branch.
-                if (this[i].Parameter.Number > 0)
+                // The check parameters of an entry are added only inside this branch. A display
+                // parameter numbered 0 shows nothing and is not tracked itself.
+                if (this[i].Parameter.Number > 0 || this[i].Used)
                 {
                     ParameterID param = this[i].Parameter;
-                    if (!m_ParamUpdateList.Contains(param))
+                    if (param.Number > 0 && !m_ParamUpdateList.Contains(param))
                     {
                         m_ParamUpdateList.Add(param);
                         m_LastReadParamValues.Add(param, null);

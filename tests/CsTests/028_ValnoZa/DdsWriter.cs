@@ -10,7 +10,7 @@ using OpenMcdf;
 /// </summary>
 public static class DdsWriter
 {
-    public static string Write(string root, int brand, int family, int config, int custom, int major, int minor, byte[] background)
+    public static string Write(string root, int brand, int family, int config, int custom, int major, int minor, byte[] background, int[][] linkConditions = null)
     {
         string name = $"{brand:X4}0000{family:X4}{config:X4}{custom:X4}{major:d3}{minor:d3}";
         string dir = Path.Combine(root, $"B_{brand:X4}", "L_0000", $"F_{family:X4}{custom:X4}");
@@ -30,7 +30,7 @@ public static class DdsWriter
             {
                 w.Write((ushort)4);
                 Obj(w, "CDrawText", 10, 5, 200, 25); CStr(w, "Speed reference"); w.Write((ushort)0); w.Write((ushort)0); Font(w);
-                Obj(w, "CLinkParm", 20, 40, 153, 76); Ddo(w, 90, -1, 0); w.Write(1);
+                Obj(w, "CLinkParm", 20, 40, 153, 76); Ddo(w, 90, -1, 0, linkConditions); w.Write(1);
                 Obj(w, "CContact", 200, 40, 296, 104); Ddo(w, 209, 0, 0); w.Write(1); w.Write(0); w.Write(2); w.Write(2); w.Write(0u); w.Write(0);
                 Obj(w, "CShowDiagramButton", 20, 120, 120, 150); Ddo(w, 0, -1, 0); w.Write(2);
             });
@@ -86,10 +86,13 @@ public static class DdsWriter
         w.Write((ushort)0); w.Write(0);
     }
 
-    /// <summary>Parameter number, bit, display mode, no conditions.</summary>
-    private static void Ddo(BinaryWriter w, int parameter, int bit, int mode)
+    /// <summary>Parameter number, bit, display mode and the conditions, used when given (each: selected,
+    /// display parameter, three check parameters, three bits, three values).</summary>
+    private static void Ddo(BinaryWriter w, int parameter, int bit, int mode, int[][] conditions = null)
     {
-        w.Write(parameter); w.Write(bit); w.Write(mode); w.Write(0); w.Write((ushort)0);
+        conditions = conditions ?? new int[0][];
+        w.Write(parameter); w.Write(bit); w.Write(mode); w.Write(conditions.Length > 0 ? 1 : 0); w.Write((ushort)conditions.Length);
+        foreach (int[] c in conditions) foreach (int v in c) w.Write(v);
     }
 
     private static byte[] Bytes(this ushort[] values)

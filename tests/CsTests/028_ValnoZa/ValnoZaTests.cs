@@ -40,13 +40,13 @@ public class ValnoZaTests : IDisposable
         return path;
     }
 
-    string WriteFile()
+    string WriteFile(int[][] linkConditions = null)
     {
         using (var bmp = new Bitmap(320, 180))
         using (var ms = new MemoryStream())
         {
             bmp.Save(ms, ImageFormat.Png);
-            return DdsWriter.Write(m_dir, s_drive.Brand, s_drive.Family, s_drive.Config, s_drive.Custom, s_drive.MajorRev, s_drive.MinorRev, ms.ToArray());
+            return DdsWriter.Write(m_dir, s_drive.Brand, s_drive.Family, s_drive.Config, s_drive.Custom, s_drive.MajorRev, s_drive.MinorRev, ms.ToArray(), linkConditions);
         }
     }
 
@@ -111,6 +111,23 @@ public class ValnoZaTests : IDisposable
         s_drive.Write(209, 3);
         WaitFor(() => contact.Contact_IsEnergized && contact.Contact_IsActive);
         set.SetSelectedDiagramID(null);
+    }
+
+    [Fact]
+    public void ConditionShowingNoParameterFollowsItsCheck()
+    {
+        // While bit 0 of P209 is set the link shows no parameter, otherwise P90.
+        WriteFile(new[] { new[] { 1, 0, 209, 0, 0, 0, 0, 0, 1, 0, 0 }, new[] { 1, 90, 0, 0, 0, 0, 0, 0, 0, 0, 0 } });
+        s_drive.Write(209, 0);
+        var set = LoadSet();
+        try
+        {
+            ILinkParameterDoc link = SelectSpeedControl(set).LinkParameterDiagramDocs[0];
+            WaitFor(() => link.Active_Parameter.Number == 90);
+            s_drive.Write(209, 1);
+            WaitFor(() => link.Active_Parameter.Number == 0);
+        }
+        finally { set.SetSelectedDiagramID(null); }
     }
 
     [Fact]
