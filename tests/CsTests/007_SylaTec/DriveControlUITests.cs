@@ -1,4 +1,6 @@
+using System.Linq;
 using System.Windows.Forms;
+using DriveStub;
 using CsTests;
 using SylaTec;
 using Xunit;
@@ -26,10 +28,19 @@ public class DriveControlUITests : DriveTest
             TextBox status = Find<TextBox>(control, "statusTextBox");
             for (int i = 0; i < 20 && status.Text == ""; i++) Pump();
             Assert.Equal("Stopped", status.Text);
-            m_drive.SetRegistered(false);
-            for (int i = 0; i < 20 && status.Enabled; i++) Pump();
-            Assert.False(status.Enabled);
-            Assert.False(Find<TextBox>(control, "fdbckTextBox").Enabled);
+            // Drives that other tests keep at port 0 are set aside, so that port is left with none.
+            Drive[] others = Drive.All.Where(d => d.Ports.Contains(0)).ToArray();
+            foreach (Drive d in others) d.SetRegistered(false);
+            try
+            {
+                for (int i = 0; i < 20 && status.Enabled; i++) Pump();
+                Assert.False(status.Enabled);
+                Assert.False(Find<TextBox>(control, "fdbckTextBox").Enabled);
+            }
+            finally
+            {
+                foreach (Drive d in others) if (d != m_drive) d.SetRegistered(true);
+            }
         }
     }
 }
