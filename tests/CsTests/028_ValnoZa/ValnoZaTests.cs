@@ -158,9 +158,9 @@ public class ValnoZaTests : IDisposable
     public void ContactMovedFromOutsideGoesBackToItsZoomedPlace()
     {
         WriteFile();
+        var set = LoadSet();
         using (var viewer = new DiagramViewer())
         {
-            var set = LoadSet();
             viewer.DiagramSet = set;
             SelectSpeedControl(set);
             viewer.ZoomIn();
