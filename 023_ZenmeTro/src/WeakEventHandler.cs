@@ -265,6 +265,12 @@ public class WeakEventHandler<T> where T : EventArgs
         if (handler == null)
             return;
 
+        // A removal cancels an add of the same handler that is still queued, since removals are
+        // applied before adds.
+        lock (m_ToAdd)
+            if (m_ToAdd.Remove(handler))
+                return;
+
         lock (m_ToRemove)
             m_ToRemove.Add(handler);
 

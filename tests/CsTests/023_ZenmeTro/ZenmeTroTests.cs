@@ -1,5 +1,7 @@
+using System;
 using System.ComponentModel;
 using System.Linq;
+using System.Threading;
 using CsTests;
 using Xunit;
 using ZenmeTro;
@@ -44,5 +46,27 @@ public class ZenmeTroTests
         string text = converter.ConvertToString(id);
         var back = (ParameterID)converter.ConvertFromString(text);
         Assert.Equal(new object[] { 3, 12, ParameterType.VirtualParameter }, new object[] { back.Port, back.Number, back.Type });
+    }
+
+    [Fact]
+    public void AHandlerAddedAndRemovedWhileTheListIsBusyStaysUnsubscribed()
+    {
+        var handlers = new WeakEventHandler<EventArgs>();
+        int lateCalls = 0;
+        bool queued = false;
+        EventHandler<EventArgs> late = (s, e) => lateCalls++;
+        // While Invoke holds the list, another thread's add and remove are both queued.
+        handlers.Add((s, e) =>
+        {
+            if (queued) return;
+            queued = true;
+            var other = new Thread(() => { handlers.Add(late); handlers.Remove(late); });
+            other.Start();
+            other.Join();
+        });
+        handlers.Invoke(null, EventArgs.Empty);
+        handlers.Invoke(null, EventArgs.Empty);
+        Assert.Equal(0, lateCalls);
+        GC.KeepAlive(late);
     }
 }
